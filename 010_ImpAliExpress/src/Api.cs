@@ -1,0 +1,273 @@
+using Inf_Collecting;
+using Sy;
+using Sy.Data;
+using Sy.Text;
+using Sy.Windows.Forms;
+using System;
+using System.Collections.Generic;
+using System.Linq;
+using Attribute = Inf_Collecting.Attribute;
+
+
+namespace Imp_AliExpress
+{
+    public class Api : SingletonObject<Api>, Inf_AliExpress.IApi
+    {
+        /// <summary>
+        /// Marker of the script assignment that holds the page data; both product and result pages
+        /// are found by it.
+        /// </summary>
+        public string Key { get => "window.runParams = {"; }
+        public Inf_AliExpress.INF_Product DetailSlover(string html)
+        {
+            string Key = this.Key;
+            string KeyEnd = "};";
+
+            Sy.String Html = (Sy.String)html;
+
+            // Both markers must be present, otherwise the page is saved for inspection and null is
+            // returned.
+            if (!html.Contains(Key) || !html.Contains(KeyEnd))
+            {
+                Debug.PrintHtmltoFile("AliExpress:GetDetail", html, "");
+
+                return null;
+            }
+
+            // Takes the text between the marker and the first "};", which is the whole data
+            // assignment.
+            var subHtml = Html.Mid(Key, KeyEnd);
+
+            var KeyJson = "data:";
+            var KeyJsonEnd = "},";
+
+            if (!subHtml.Contains(KeyJson) || !subHtml.Contains(KeyJsonEnd))
+            {
+                Debug.PrintHtmltoFile("AliExpress:GetDetail", html, "");
+
+                return null;
+            }
+
+            // Keeps the text after the first "data:" up to the first "},", then puts back the
+            // closing brace that split removed.
+            string jsonHtml = (string)subHtml.Split(new string[] { KeyJson }, StringSplitOptions.None)[1].Before(KeyJsonEnd) + "}";
+
+            // Returns null on bad JSON instead of throwing, so the check below catches it.
+            var obj = JsonObject.DeserializeSafety<ProductJson>(jsonHtml);
+
+            if (obj == null)
+            {
+                Debug.PrintHtmltoFile("AliExpress:GetDetail_JsonToClass_Error", jsonHtml, "");
+
+                return null;
+            }
+
+            // A page whose data has no title section yields a placeholder product rather than
+            // null.
+            if (obj.titleModule != null)
+            {
+                var title = obj.titleModule.subject;
+                // Reads commonModule without a null check, so a title section without a common
+                // section throws here.
+                var pid = obj.commonModule.productId.ToString();
+
+                var price = Mod_Global.NotFound;
+                UnitEnum unit = 0;
+                var pm = obj.priceModule;
+                if (pm != null)
+                {
+                    // The activity price wins over the regular one; when neither is present the
+                    // price stays NotFound and the unit 0.
+                    ProductJson.Amount pa = pm.maxActivityAmount ?? pm.maxAmount;
+                    if (pa != null)
+                    {
+                        price = pa.value.ToString();
+                        unit = Cls_DefaultProperty.Instance.GetUnit(pa.currency);
+                    }
+                }
+                string sketch = Mod_Global.NotFound;
+
+                var shopName = obj.storeModule?.storeName;
+
+                List<Attribute> attributes = null;
+
+                List<string> PageImages = obj.imageModule?.imagePathList;
+
+                List<Inf_Collecting.VariantAttr> vas = null;
+
+                var sm = obj.skuModule;
+                if (sm != null)
+                {
+                    List<ProductJson.SkuModule.ProductSKUPropertyListItem> pslis = sm.productSKUPropertyList;
+                    if (pslis != null)
+                    {
+                        attributes = new List<Attribute>();
+                        List<string> imgs = new List<string>();
+
+                        foreach (var psli in pslis)
+                        {
+                            var name = psli.skuPropertyName;
+                            // order is an int, so this string is never empty and only the name
+                            // decides below.
+                            var orders = psli.order.ToString();
+                            List<string> orderS = new List<string>();
+                            // Images of option values are gathered so they can serve as page
+                            // images when the page lists none.
+                            foreach (ProductJson.SkuModule.ProductSKUPropertyListItem.SkuPropertyValuesItem sp in psli.skuPropertyValues)
+                            {
+                                orderS.Add(sp.propertyValueDisplayName);
+                                if (sp.skuPropertyImagePath != null)
+                                    imgs.Add(sp.skuPropertyImagePath);
+                            }
+                            if (!string.IsNullOrEmpty(name) && !string.IsNullOrEmpty(orders))
+                            {
+                                if (orderS.Count > 0)
+                                {
+                                    // The attribute index is its position in the list, so skipped
+                                    // groups leave no gaps.
+                                    Attribute attribute = new Attribute(attributes.Count, name, orders, orderS.ToArray());
+                                    attributes.Add(attribute);
+                                }
+                            }
+                        }
+                        // Page images from the image section win; option images are used only when
+                        // that list is absent.
+                        PageImages = PageImages ?? imgs;
+                    }
+                    List<ProductJson.SkuModule.SkuPriceListItem> spl = sm.skuPriceList;
+                    if (spl != null)
+                    {
+                        vas = new List<VariantAttr>();
+                        foreach (ProductJson.SkuModule.SkuPriceListItem v in spl)
+                        {
+                            string pms = v.skuPropIds;
+                            ProductJson.Amount pa = v.skuVal.skuActivityAmount ?? v.skuVal.skuAmount;
+                            string prices = pa?.value.ToString() ?? Mod_Global.NotFound;
+                            char CharAttr = ',';
+                            if (pms.Length > 0)
+                            {
+
+                                string[] pmsArr = pms.Split(CharAttr);
+                                // Only variants naming exactly one value per option group are
+                                // kept; others are skipped quietly.
+                                if (pmsArr.Length == pslis.Count)
+                                {
+                                    List<string> attrValues = new List<string>();
+                                    // The first page image is the fallback picture for a variant
+                                    // whose options have no images.
+                                    string defImg = Convert.ToBoolean(PageImages?.Count) ? PageImages[0] : "";
+                                    List<string> Imgs = new List<string>();
+                                    for (int i = 0; i < pmsArr.Length; i++)
+                                    {
+                                        var attrValueId = pmsArr[i];
+
+                                        // Position i in skuPropIds maps to option group i; an id
+                                        // missing from that group throws KeyNotFoundException.
+                                        var AttrValueItem = pslis[i].AttrValues[long.Parse(attrValueId)];
+
+                                        attrValues.Add(AttrValueItem.propertyValueDisplayName);
+                                        if (AttrValueItem.skuPropertyImagePath != null)
+                                            Imgs.Add(AttrValueItem.skuPropertyImagePath);
+                                    }
+                                    vas.Add(new VariantAttr(pid, attrValues, attributes,
+                                        Imgs.Count > 0 ? Imgs : new List<string>() { defImg }, prices));
+                                }
+                            }
+                        }
+                    }
+                }
+
+                Dictionary<string, string> description = null;
+                if (obj.specsModule != null && obj.specsModule.props != null)
+                {
+                    description = new Dictionary<string, string>();
+                    foreach (var prop in obj.specsModule.props)
+                    {
+                        // Only the first value of a repeated specification name is kept.
+                        if (!description.ContainsKey(prop.AttrName))
+                            description.Add(prop.AttrName, prop.attrValue);
+                    }
+                }
+
+                var descriptiontext = "";
+                if (obj.pageModule != null)
+                {
+                    descriptiontext = obj.pageModule.description ?? "";
+                }
+                return new Product(shopName, title, pid, price, attributes, unit, sketch, PageImages, vas, description, descriptiontext);
+            }
+            else
+            {
+                // Fixed placeholder for a page whose data has no title section.
+                return new Product("", "Page Not Found", "", "", null, 0, "", null, null, null, "");
+            }
+        }
+
+        /// <summary>
+        /// Returns null when the page has no data marker, and an empty list when it has one but no
+        /// product entries.
+        /// </summary>
+        public List<Inf_AliExpress.INF_DetailSimple> GetProductsFromListPage(string HTML, string DomHtml)
+        {
+            string Key = this.Key;
+            if (!HTML.Contains(Key))
+            {
+                return null;
+            }
+
+            var Datas = new List<Inf_AliExpress.INF_DetailSimple>();
+            // Escapes are removed first so the quoted keys below match the plain text.
+            Sy.String Html = (Sy.String)Encode.RemoveEscape_HTML(HTML);
+            Sy.String[] spliterJsonbefores = Html.Split(Key, StringSplitOptions.None);
+
+            for (var i = 0; i < spliterJsonbefores.Length; i++)
+            {
+                var currHtml = spliterJsonbefores[i];
+                string spliterJsonFirst = "{\"discount\":";
+
+                // Only the first section holding product entries is read; the loop stops after it.
+                if (currHtml.Contains(spliterJsonFirst))
+                {
+                    List<Sy.String> stringLists = currHtml.Split(spliterJsonFirst, StringSplitOptions.None).ToList();
+
+                    // Starts at 1 because the text before the first product entry holds no
+                    // product.
+                    for (var j = 1; j < stringLists.Count; j++)
+                    {
+                        Sy.String ProPage = stringLists[j];
+                        var aItemUrls = GetValue(ProPage, "\"productDetailUrl\":\"", "\"");
+                        var aItemTitles = GetValue(ProPage, "\"title\":\"", "\"");
+                        var aProductIds = GetValue(ProPage, "\"productId\":", ",");
+                        var aStoreNames = GetValue(ProPage, "\"storeName\":\"", "\"");
+
+                        // A product is kept only when all four fields were found and are
+                        // non-empty.
+                        if (!string.IsNullOrEmpty(aItemUrls) && !string.IsNullOrEmpty(aItemTitles) && !string.IsNullOrEmpty(aProductIds)
+                            && !string.IsNullOrEmpty(aStoreNames))
+                        {
+                            // Protocol-relative links, such as "//host/item", become absolute by
+                            // adding "https:".
+                            if (!aItemUrls.Contains("https:")) aItemUrls = "https:" + aItemUrls;
+                            var detail = new DetailSimple(aItemTitles, aProductIds, aStoreNames, aItemUrls);
+                            Datas.Add(detail);
+                        }
+                    }
+                    break;
+                }
+            }
+            return Datas;
+        }
+        /// <summary>
+        /// Returns the text between the two markers, or null when the start marker is missing.
+        /// </summary>
+        private string GetValue(Sy.String ProPage, string SpliterParaS, string SpliterParaE)
+        {
+            if (ProPage.Contains(SpliterParaS))
+            {
+                return (string)ProPage.Mid(SpliterParaS, SpliterParaE);
+            }
+            return null;
+        }
+
+    }
+}

@@ -1,0 +1,98 @@
+Imports Sy.UI.Common
+
+
+''' <summary>
+''' Report record that keeps raw data text and turns it into grid columns only once Analysis has
+''' parsed it; before that each column shows a placeholder.
+''' </summary>
+Public Class MwsReport
+    Inherits Sy.Data.JsonObject(Of MwsReport)
+    Public id As String
+    Public guid As String
+    Public lang As String
+    Public data As String
+
+    ''' <summary>
+    ''' Parsed result; Nothing until Analysis runs, and all display properties depend on it.
+    ''' </summary>
+    Private INF_Report As Inf_Collecting.INF_Report
+
+
+    ''' <summary>
+    ''' 解析
+    ''' </summary>
+    Sub Analysis()
+        ' Call after data is set, e.g. after JSON loading; a repeat call re-parses data through
+        ' the shared singleton parser and overwrites the earlier result.
+        INF_Report = SingletonOtherObject(Of Imp_Amazon.TarckReport).Instance.Analysis(Me.data)
+    End Sub
+
+    <UIAdapter(True, Title:="标题", Sort:=0, Width:=280)>
+    ReadOnly Property Title As String
+        Get
+            ' While unparsed, NameOf returns the literal "Title", so the row displays column names
+            ' instead of values.
+            Return If(INF_Report Is Nothing, NameOf(Title), INF_Report.Title)
+        End Get
+    End Property
+
+    <UIAdapter("价格", 70)>
+    ReadOnly Property Price As String
+        Get
+            Return If(INF_Report Is Nothing, NameOf(Price), INF_Report.Price)
+        End Get
+    End Property
+
+    <UIAdapter("上传时间", 120)>
+    ReadOnly Property Time As String
+        Get
+            Return If(INF_Report Is Nothing, NameOf(Time), INF_Report.Time)
+        End Get
+    End Property
+
+    <UIAdapter("状态", 100)>
+    ReadOnly Property UIresult As String
+        Get
+            Return If(INF_Report Is Nothing, NameOf(UIresult), INF_Report.UIresult)
+        End Get
+    End Property
+
+    <UIAdapter(True, Title:="进度", Width:=100)>
+    ReadOnly Property ProgressValue As Integer
+        Get
+            ' Unparsed rows show 0 progress.
+            Return If(INF_Report Is Nothing, 0, INF_Report.ProgressValue)
+        End Get
+    End Property
+
+    <ColorAttribute(True)>
+    ReadOnly Property Color As Color
+        Get
+            ' Unparsed rows and any StateColor besides Red, Green and Yellow all fall back to
+            ' White.
+            If INF_Report Is Nothing Then Return System.Drawing.Color.White
+            Select Case INF_Report.Color
+                Case Inf_Collecting.StateColor.Red
+                    ' Opaque RGB 255,128,128, a paler shade than Color.Red.
+                    Return System.Drawing.Color.FromArgb(&HFF, &H80, &H80)
+                Case Inf_Collecting.StateColor.Green
+                    Return System.Drawing.Color.LimeGreen
+                Case Inf_Collecting.StateColor.Yellow
+                    Return System.Drawing.Color.Yellow
+                Case Else
+                    Return System.Drawing.Color.White
+            End Select
+        End Get
+    End Property
+
+    ReadOnly Property NeedUpdate As String
+        Get
+            Return If(INF_Report Is Nothing, False, CStr(INF_Report.NeedUpdate))
+        End Get
+    End Property
+
+    ''' <summary>附加信息</summary>
+    Public Property Tag As Object
+
+
+End Class
