@@ -883,7 +883,7 @@ Public Class Detail
         Return SingletonOtherObject(Of Cls_DefaultProperty).Instance.GetImageSavePath(Me, URL, p, t, i, m)
     End Function
 
-    Private mUploadResult As UploadResult = Inf_Collecting.UploadResult.Inited
+    Private mUploadResult As UploadResult = Inf_Collecting.UploadResult.Nop
 
     Public Property [PriceValue] As String Implements INF_Detail_Property.PriceValue
     Public ReadOnly Property Price As String Implements INF_Detail_Property.Price

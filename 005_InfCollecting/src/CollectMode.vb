@@ -6,4 +6,8 @@ Public Enum CollectMode
     Browser
     Slow
     Fast
+    ''' <summary>
+    ''' 停止: collecting was asked to pause.
+    ''' </summary>
+    [Stop]
 End Enum

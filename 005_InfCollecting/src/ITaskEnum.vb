@@ -17,6 +17,8 @@ Public Enum TaskState
     Suspend_VerificationCode
     <EnumExtension.Description("完成")>
     Complete
+    <EnumExtension.Description("失败")>
+    Failed
 End Enum
 
 ''' <summary>

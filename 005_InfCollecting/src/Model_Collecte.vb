@@ -41,6 +41,10 @@ Public Enum TaskScope
     ''' </summary>
     ''' <remarks></remarks>
     Browser
+    ''' <summary>
+    ''' 未清除的任务: the tasks the task list shows
+    ''' </summary>
+    UnClear
 End Enum
 ''' <summary>
 ''' 页面类型

@@ -187,7 +187,7 @@ Public Class Detail
         If Not Me.Task.DoPage Then
             Me.CollectTime = Sy.DataTimeFormat.[Default](Nothing)
         Else
-            Me.Unit = UnitEnum.元
+            Me.Unit = UnitEnum.RMB
             If Me.IsMobile Then
                 Me.DealByMobile(Nothing)
             Else
@@ -1076,7 +1076,7 @@ Public Class Detail
             End If
         End Set
     End Property
-    Private mUploadResult As UploadResult = UploadResult.平台未上传
+    Private mUploadResult As UploadResult = UploadResult.Nop
 
     ''' <summary>
     '''描述 

@@ -930,7 +930,7 @@ Public Class Detail
         End Set
     End Property
 
-    Private mUploadResult As UploadResult = UploadResult.NotUpload
+    Private mUploadResult As UploadResult = UploadResult.Nop
 
     <Color(True)>
     Public Function GetColor() As System.Drawing.Color Implements INF_Detail_Function.GetColor

@@ -54,7 +54,7 @@ namespace Imp_Amazon
         public PageType GetPageTypeFormUrl(string URL)
         {
             if (URL.ToLower().Contains("/dp/")) return PageType.Detail;
-            return PageType.ListPage;
+            return PageType.List;
         }
 
 
@@ -83,8 +83,8 @@ namespace Imp_Amazon
         {
             switch ((TaskMode)(Int32)Mode)
             {
-                case TaskMode.IsFind: return PageType.ListPage;
-                case TaskMode.IsCost: return PageType.ListPage;
+                case TaskMode.IsFind: return PageType.List;
+                case TaskMode.IsCost: return PageType.List;
                 case TaskMode.IsSeller: return PageType.Detail;
                 case TaskMode.IsSeller_other: return PageType.Detail;
             }

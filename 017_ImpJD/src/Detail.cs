@@ -88,7 +88,7 @@ namespace Imp_JD
             {
                 // "-1" marks an unknown price, whether the unit was never set or the value is
                 // missing.
-                if (Unit == UnitEnum.Default || PriceValue == "-1")
+                if (Unit == UnitEnum.Unknow || PriceValue == "-1")
                 {
                     return "-1";
                 }

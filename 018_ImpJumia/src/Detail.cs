@@ -70,7 +70,7 @@ namespace Imp_Jumia
             // list page.
             if (URL.Contains(_detailSuffix))
                 return PageType.Detail;
-            return PageType.ListPage;
+            return PageType.List;
         }
 
         public Sy.Enum.Item[] GetSupportedTaskMode()
@@ -86,7 +86,7 @@ namespace Imp_Jumia
                 case TaskMode.DetailPage:
                     return PageType.Detail;
                 case TaskMode.ProductList:
-                    return PageType.ListPage;
+                    return PageType.List;
                 default:
                     throw new NotSupportedException("本平台不支持的任务模式");
             }
@@ -151,7 +151,7 @@ namespace Imp_Jumia
         public Model_Task Task { get; set; }
         [Sy.Data.NonSQL]
         [UIAdapter("价格", Width = 80)]
-        public string Price { get { if (Unit == UnitEnum.None || PriceValue == "-1") { return "-1"; } else return Unit.ToString() + " " + PriceValue; } }
+        public string Price { get { if (Unit == UnitEnum.Unknow || PriceValue == "-1") { return "-1"; } else return Unit.ToString() + " " + PriceValue; } }
         [Sy.Data.NonSQL]
         public string Unit_Str { get { return Unit.ToString(); } }
         [Sy.Data.NonSQL]

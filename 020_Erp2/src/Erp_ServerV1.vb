@@ -132,7 +132,7 @@ Partial Public Class Erp_ServerV1
         If HasSize Then
             ' Preset so that any path that does not assign a more specific result, including
             ' exceptions, leaves the product marked as a failed upload.
-            Inf.UploadResult = UploadResult.上传失败
+            Inf.UploadResult = UploadResult.Unknow
             Try
                 Dim req = New Request_CheckTitle(Inf.Name)
                 ' Every request in this class is posted the same way: the request object
@@ -162,26 +162,26 @@ Partial Public Class Erp_ServerV1
                         ' Success is true only for the Ok state; every other reply falls into the
                         ' mapping below.
                         If rsp.Success(Me) Then
-                            Inf.UploadResult = UploadResult.上传完成
+                            Inf.UploadResult = UploadResult.Success
                         Else
                             Select Case prsp(Me)
                                 Case Response.ResultEnum.UnField
-                                    Inf.UploadResult = UploadResult.内容不合法
+                                    Inf.UploadResult = UploadResult.UnField
                                 Case Response.ResultEnum.Unknown
                                 Case Response.ResultEnum.FailAnalysis
-                                    Inf.UploadResult = UploadResult.服务器分析出错
+                                    Inf.UploadResult = UploadResult.FailAnalysis
                                 Case Response.ResultEnum.UnNet
-                                    Inf.UploadResult = UploadResult.网络异常
+                                    Inf.UploadResult = UploadResult.UnNet
                                 Case Response.ResultEnum.UnPassword
-                                    Inf.UploadResult = UploadResult.密码校验失败
+                                    Inf.UploadResult = UploadResult.UnPassword
                                 Case Response.ResultEnum.UnSize
-                                    Inf.UploadResult = UploadResult.空间不足
+                                    Inf.UploadResult = UploadResult.UnSize
                                 Case Response.ResultEnum.UnUser
-                                    Inf.UploadResult = UploadResult.用户名错误
+                                    Inf.UploadResult = UploadResult.UnUser
                                 Case Response.ResultEnum.UnVersion
-                                    Inf.UploadResult = UploadResult.授权失效
+                                    Inf.UploadResult = UploadResult.UnVersion
                                 Case Response.ResultEnum.UnParameter
-                                    Inf.UploadResult = UploadResult.提交参数错误
+                                    Inf.UploadResult = UploadResult.UnParameter
                                 Case Else
                                     ' States without a mapping are only logged, and the product
                                     ' keeps the preset failed-upload result.
@@ -195,7 +195,7 @@ Partial Public Class Erp_ServerV1
                         Log?.Invoke("产品跳过:图片上传失败")
                         ' The uploaders return False only after five failed attempts on one image,
                         ' so this path means an image was rejected repeatedly.
-                        Inf.UploadResult = UploadResult.图片处理失败
+                        Inf.UploadResult = UploadResult.Image
                         Return True
                     End If
                 Else
@@ -204,14 +204,14 @@ Partial Public Class Erp_ServerV1
                     ' the non-prohibited states went to the upload branch.
                     Select Case prsp(Me)
                         Case Response.ResultEnum.TitleNull
-                            Inf.UploadResult = UploadResult.空白标题
+                            Inf.UploadResult = UploadResult.TitleNull
                         Case Response.ResultEnum.TitleProhibitedWords
-                            Inf.UploadResult = UploadResult.出现违禁词
+                            Inf.UploadResult = UploadResult.TitleProhibitedWords
                             ' For prohibited words, the server's Content is logged in brackets
                             ' after the skip message.
                             Log?.Invoke($"[{prsp.Content}]")
                         Case Response.ResultEnum.TitleRepetition
-                            Inf.UploadResult = UploadResult.标题重复
+                            Inf.UploadResult = UploadResult.TitleRepetition
                         Case Else
                             Log?.Invoke($"警告[113]:未发发现与ResultEnum->{prsp(Me).ToString}对应的UploadResult")
                     End Select

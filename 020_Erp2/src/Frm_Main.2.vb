@@ -63,7 +63,7 @@ Partial Public Class Frm_Main
 
             ' The combo indexes are shifted down by one: index 0 becomes -1, index 1 becomes 0 and
             ' index 2 becomes 1.
-            Dim NewTask = New Model_Task(Txt_TaskName.Text, TaskState.Accord,
+            Dim NewTask = New Model_Task(Txt_TaskName.Text, TaskState.NoStart,
                               AddTask_Mode_0_url.Text, AddTask_Mode_0_PageStart.Value, AddTask_Mode_0_PageEnd.Value, Chk_Info.Checked, ExtendTaskPageCount, AddTask_Coment_isTop.SelectedIndex - 1, AddTask_Coment_isAll.SelectedIndex - 1)
             ' The task is stored before the file is read, so it stays in the list even when
             ' reading fails below.
@@ -98,7 +98,7 @@ Partial Public Class Frm_Main
         Else
             ' Page-mode tasks are created in the Stop state and are scraped only when later
             ' started from the list.
-            Dim NewTask = New Model_Task(Txt_TaskName.Text, TaskState.Stop,
+            Dim NewTask = New Model_Task(Txt_TaskName.Text, TaskState.NoStart,
                                    AddTask_Mode_0_url.Text, AddTask_Mode_0_PageStart.Value, AddTask_Mode_0_PageEnd.Value, Chk_Info.Checked, ExtendTaskPageCount, AddTask_Coment_isTop.SelectedIndex - 1, AddTask_Coment_isAll.SelectedIndex - 1)
             NewTask.Add()
         End If
@@ -246,7 +246,7 @@ Finish:
         End If
 
         Select Case pltfrmcollecte.GetPageTypeTaskMode(itm)
-            Case PageType.Detial
+            Case PageType.Detail
                 ShowURLInput(False)
                 CheckURL = AddressOf pltfrmcollecte.CheckFormURL
                 Lab_IDPath.Text = String.Format("{0}文件:", pltfrmcollecte.PidAbbreviation)
@@ -324,7 +324,7 @@ Finish:
             ' Only the first selected row counts; Stop is offered only when that task is not
             ' already stopped.
             Select Case SelTask.State
-                Case TaskState.Stop
+                Case TaskState.NoStart
                     But_Stop.Enabled = False
                 Case Else
                     But_Stop.Enabled = True
@@ -339,7 +339,7 @@ Finish:
         If Lst_Task.SelectedItems.Count > 0 Then
             Dim SelTask = DirectCast(Lst_Task.SelectedItems(0).Tag, Model_Task)
             ' Only the task state changes here; the rebuilt list then displays it.
-            SelTask.State = TaskState.Stop '停止采集
+            SelTask.State = TaskState.NoStart '停止采集
             LoadTaskView()
         End If
     End Sub
@@ -347,7 +347,7 @@ Finish:
     Public Sub ExitWebCollectMode(NeedSetOther As Boolean)
         ' Leaving web mode always returns to Accurate; the slow radio button is checked only when
         ' requested.
-        CurCollectMode = CollectMode.Accurate
+        CurCollectMode = CollectMode.Slow
         If NeedSetOther Then
             Rdb_5_Slow.Checked = True
         End If

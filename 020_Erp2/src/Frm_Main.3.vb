@@ -187,7 +187,7 @@ Partial Public Class Frm_Main
         ElseIf Rdb_5_Fast.Checked Then
             Return CollectMode.Fast
         Else
-            Return CollectMode.None
+            Return CollectMode.Unknow
         End If
     End Function
 
@@ -430,7 +430,7 @@ Partial Public Class Frm_Main
             Dim ok As Boolean = True
             ' Listing pages are crawled again only for list tasks not already Collecting, so a
             ' resumed task keeps the products it stored before.
-            If ctx.ModelTask.IsListPage And Not ctx.ModelTask.State = TaskState.Collecting Then
+            If ctx.ModelTask.IsListPage And Not ctx.ModelTask.State = TaskState.DealDetialing Then
                 ctx.ModelTask.Adapter.Clear()
                 Dim adapter As IAdapter = ctx.ModelTask.Adapter
                 ' The progress callback is created once and reused on later calls.
@@ -453,8 +453,8 @@ Partial Public Class Frm_Main
                     progress.Context = ctx
                     ' The collect time is stamped only on the first entry into Collecting, so
                     ' resuming a task does not reset it.
-                    If Not progress.Context.ModelTask.State = TaskState.Collecting Then progress.Context.ModelTask.Adapter.EdtCollectTime()
-                    progress.Context.ModelTask.State = TaskState.Collecting
+                    If Not progress.Context.ModelTask.State = TaskState.DealDetialing Then progress.Context.ModelTask.Adapter.EdtCollectTime()
+                    progress.Context.ModelTask.State = TaskState.DealDetialing
                     Pauser.Owner.UpdateView(ListItem, UITaskCol.State, progress.Context.ModelTask.UIState, False)
                     If Pauser.Owner.isStop Then Return
                     products = Nothing
@@ -468,7 +468,7 @@ Partial Public Class Frm_Main
                     progress.Done = progress.Total - products.Count()
                     If progress.Total = 0 Then
                         Pauser.Owner.UILog.Invoke(String.Format("{0}:任务数量为0，请检查任务。", progress.Context.ModelTask.Name))
-                        progress.Context.ModelTask.State = TaskState.Completed
+                        progress.Context.ModelTask.State = TaskState.Complete
                     Else
                         ' Integer division keeps the percentage whole; Done 3 of Total 8 shows 300
                         ' \ 8 = 37.
@@ -484,12 +484,12 @@ Partial Public Class Frm_Main
                                 Pauser.Owner.SyMulThread.AddTask(New Action(AddressOf worker.Process))
                             Next
                         Else
-                            progress.Context.ModelTask.State = TaskState.Completed
+                            progress.Context.ModelTask.State = TaskState.Complete
                             Pauser.Owner.UpdateView(ListItem, UITaskCol.State, progress.Context.ModelTask.UIState, True)
                         End If
                     End If
                 Else
-                    ctx.ModelTask.State = TaskState.Completed
+                    ctx.ModelTask.State = TaskState.Complete
                     Pauser.Owner.UpdateView(ListItem, UITaskCol.State, ctx.ModelTask.UIState, True)
                 End If
             Else
@@ -549,7 +549,7 @@ Partial Public Class Frm_Main
             ' Only the worker whose increment makes Done equal Total marks the task Completed;
             ' every other worker sleeps Config_Interval seconds afterwards.
             If Page.Done = Page.Total Then
-                Page.Context.ModelTask.State = TaskState.Completed
+                Page.Context.ModelTask.State = TaskState.Complete
                 Page.Context.Owner.Pauser.Owner.UpdateView(Page.Context.Owner.ListItem, UITaskCol.State, Page.Context.ModelTask.UIState, True)
             Else
                 Thread.Sleep(Mod_GlobalVariables.Config_Interval * 1000)

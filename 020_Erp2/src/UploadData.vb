@@ -80,7 +80,7 @@ Public Class UploadProductData
         End If
         ' A unit of None falls back to USD. For example, Inf.Unit = None sends "USD", and any
         ' other unit sends its own enum name.
-        Currency = If(Inf.Unit = UnitEnum.None, UnitEnum.USD, Inf.Unit).ToString
+        Currency = If(Inf.Unit = UnitEnum.Unknow, UnitEnum.USD, Inf.Unit).ToString
         Me.Attributes = Inf.Attributes
         Me.Shopname = Inf.Shopname
         Me.PID = Inf.PID

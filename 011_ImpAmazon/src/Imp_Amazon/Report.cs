@@ -74,11 +74,11 @@ namespace Imp_Amazon
         {
             get
             {
-                if(result == INF_Mws.Result.同步完成) return StateColor.绿色;
+                if(result == INF_Mws.Result.同步完成) return StateColor.Green;
                 // States past completion or negative show white, completion shows green and
                 // anything still running shows black.
-                if(result > INF_Mws.Result.同步完成 || result < 0) return StateColor.白色;
-                return StateColor.黑色;
+                if(result > INF_Mws.Result.同步完成 || result < 0) return StateColor.Red;
+                return StateColor.Yellow;
             }
         }
         public DateTime Time { get; set; }

@@ -58,7 +58,7 @@ namespace Imp_Flipkart
             }
             else
             {
-                return PageType.ListPage;
+                return PageType.List;
             }
         }
 
@@ -70,7 +70,7 @@ namespace Imp_Flipkart
                     return PageType.Detail;
 
                 case TaskMode.List:
-                    return PageType.ListPage;
+                    return PageType.List;
 
                 default:
                     throw new NotSupportedException("本平台不支持的任务模式");
@@ -91,7 +91,7 @@ namespace Imp_Flipkart
                     return PageType.Detail;
 
                 case TaskMode.List:
-                    return PageType.ListPage;
+                    return PageType.List;
 
                 default:
                     throw new NotSupportedException("本平台不支持的任务模式");

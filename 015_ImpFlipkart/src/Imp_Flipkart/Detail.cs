@@ -59,9 +59,9 @@ namespace Imp_Flipkart
         {
             get
             {
-                // "-1" is the sentinel for an unparsed price, set together with UnitEnum.Error in
+                // "-1" is the sentinel for an unparsed price, set together with UnitEnum.Unknow in
                 // Deal.
-                if (this.Unit == UnitEnum.Error || this.PriceValue == "-1")
+                if (this.Unit == UnitEnum.Unknow || this.PriceValue == "-1")
                 {
                     return "-1";
                 }
@@ -250,7 +250,7 @@ namespace Imp_Flipkart
             }
             else
             {
-                Unit = UnitEnum.Error;
+                Unit = UnitEnum.Unknow;
                 PriceValue = "-1";
             }
 

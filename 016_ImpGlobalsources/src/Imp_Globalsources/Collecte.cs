@@ -49,7 +49,7 @@ namespace Imp_Globalsources
         {
             // Any URL containing "/p/" counts as a product page; everything else is treated as a
             // store.
-            return URL.Contains("/p/") ? PageType.Product : PageType.Store;
+            return URL.Contains("/p/") ? PageType.Detail : PageType.List;
         }
 
         public Item[] GetSupportedTaskMode()
@@ -63,9 +63,9 @@ namespace Imp_Globalsources
             switch (_TaskMode)
             {
                 case TaskMode.StoreMode:
-                    return PageType.Store;
+                    return PageType.List;
                 case TaskMode.KeywordGlobalMode:
-                    return PageType.Product;
+                    return PageType.Detail;
                 default:
                     // Reached for any task mode other than the two handled above.
                     throw new NotSupportedException("本平台不支持的任务模式");

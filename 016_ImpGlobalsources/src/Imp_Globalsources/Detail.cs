@@ -46,7 +46,7 @@ namespace Imp_Globalsources
             {
                 // Either a missing currency or the "-1" marker yields "-1", so exports never show
                 // a currency with no amount.
-                if (Unit == UnitEnum.Nothing || PriceValue == "-1")
+                if (Unit == UnitEnum.Unknow || PriceValue == "-1")
                 {
                     return "-1";
                 }
@@ -262,12 +262,12 @@ namespace Imp_Globalsources
                 }
                 if (ProductInfo.offers == null)
                 {
-                    Unit = UnitEnum.Nothing;
+                    Unit = UnitEnum.Unknow;
                     PriceValue = "-1";
                 }
                 else
                 {
-                    Unit = ProductInfo.offers.priceCurrency == null ? UnitEnum.Nothing : Singleton.Cls_DefaultProperty.GetUnit(ProductInfo.offers.priceCurrency);
+                    Unit = ProductInfo.offers.priceCurrency == null ? UnitEnum.Unknow : Singleton.Cls_DefaultProperty.GetUnit(ProductInfo.offers.priceCurrency);
                     // The high price is preferred over the single and low price; "-1" is the
                     // shared marker for no price, checked by Price.
                     PriceValue = ProductInfo.offers.highPrice ?? ProductInfo.offers.Price ?? ProductInfo.offers.lowPrice ?? "-1";

@@ -92,11 +92,11 @@ namespace Imp_Lightinthebox
             string subUrl = "/p/";
             if (URL.Contains(subUrl))
             {
-                return PageType.详细页;
+                return PageType.Detail;
             }
             else
             {
-                return PageType.列表页;
+                return PageType.List;
             }
         }
 
@@ -116,10 +116,10 @@ namespace Imp_Lightinthebox
             switch (tm)
             {
                 case Inf_Lightinthebox.TaskMode.按分类采集:
-                    return PageType.列表页;
+                    return PageType.List;
 
                 case Inf_Lightinthebox.TaskMode.按关键字采集:
-                    return PageType.详细页;
+                    return PageType.Detail;
 
                 default:
                     throw new NotSupportedException("本平台不支持的任务模式");
