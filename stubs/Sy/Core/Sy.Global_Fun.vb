@@ -1,0 +1,27 @@
+' Stand-in for the in-house framework Sy: the page fetching the collectors share.
+Imports System.Text
+
+Namespace Sy
+    Public Module Global_Fun
+        ''' <summary>Cookies sent with every page request; Nothing sends none.</summary>
+        Public Property Cookie As Net.CookieContainer
+
+        Private Const UserAgent = "Mozilla/5.0 (Windows NT 10.0; WOW64) AppleWebKit/537.36 (KHTML, like Gecko) Chrome/70.0.3538.25 Safari/537.36"
+        Private Const Accept = "text/html,application/xhtml+xml,application/xml;q=0.9,image/webp,image/apng,*/*;q=0.8"
+
+        ''' <summary>
+        ''' The page at url (posted with post when one is given), read in encoding or the charset
+        ''' the server names; empty when the request fails.
+        ''' </summary>
+        Public Function GetHtml(url As String, Optional post As Net.Data.PostDataBuilder = Nothing, Optional encoding As Encoding = Nothing) As String
+            Try
+                If post Is Nothing Then
+                    Return Net.Mod_HTTP.Get(url, userAgent:=UserAgent, accept:=Accept, cookies:=Cookie, encoding:=encoding)
+                End If
+                Return Net.Mod_HTTP.Post(url, post.GetBytes, userAgent:=UserAgent, contentType:=post.ContentType, accept:=Accept, cookies:=Cookie, encoding:=encoding)
+            Catch ex As Exception
+                Return ""
+            End Try
+        End Function
+    End Module
+End Namespace
