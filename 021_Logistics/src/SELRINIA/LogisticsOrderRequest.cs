@@ -44,12 +44,14 @@ namespace Logistics.SELRINIA
             addOrderRequestInfoArray.goodsDeclareWorth = iOrderInfo.order_total.ToString();
             List<goodsDetailsArray> detailsArrays = new List<goodsDetailsArray>();
             // Each product adds one detail entry, but every entry takes the same description,
-            // customs code and Chinese name from ext, so per-product values are never sent. With
-            // no products the goods detail array is empty.
+            // quantity, unit worth, customs code and Chinese name from ext, so per-product values
+            // are never sent. With no products the goods detail array is empty.
             foreach (IOrderProduct orderProduct in orderProducts)
             {
                 goodsDetailsArray goodsDetailsArray = new goodsDetailsArray();
                 goodsDetailsArray.detailDescription = ext.detailDescription;
+                goodsDetailsArray.detailQuantity = ext.detailQuantity;
+                goodsDetailsArray.detailWorth = ext.detailWorth;
                 goodsDetailsArray.detailCustomLabel = ext.detailCustomLabel;
                 goodsDetailsArray.detailDescriptionCN = ext.detailDescriptionCN;
                 detailsArrays.Add(goodsDetailsArray);
@@ -100,9 +102,8 @@ namespace Logistics.SELRINIA
             ShipRate httpUrlClient = new ShipRateClient();
             getOrdersResponse getOrdersResponse = httpUrlClient.getOrders(wsmetod);
 
-            // The status message is read but the method always returns an empty string.
             string actionStatus = getOrdersResponse.message;
-            return "";
+            return actionStatus;
         }
     }
 
