@@ -200,7 +200,7 @@ namespace Imp_Amazon
         /// <returns></returns>
         public static INF_Mws.Result Upload(String xml, String FeedType, Imp_ShopInfo shop,out String FeedSubmissionId)
         {
-            INF_Mws.Result re = INF_Mws.Result.链接失败;
+            INF_Mws.Result re = INF_Mws.Result.UploadBasicProFaile;
             FeedSubmissionId =null;
             OrderParameter OP = new OrderParameter(shop, DateTime.Now, DateTime.Now, true);
             Sy.String ss = (Sy.String)Gethtml(OP, "SubmitFeed", "", "", "", xml, FeedType);
@@ -212,7 +212,7 @@ namespace Imp_Amazon
                     XmlSerializer Singelseries = new XmlSerializer(typeof(SubmitFeedResponse));
                     feedsubmit = Singelseries.Deserialize(orderstream) as SubmitFeedResponse;
                     FeedSubmissionId = feedsubmit.SubmitFeedResult.FeedSubmissionInfo.FeedSubmissionId;
-                    re = INF_Mws.Result.Upload提交成功;
+                    re = INF_Mws.Result.Successed;
                 }
             }
             catch
@@ -326,9 +326,8 @@ namespace Imp_Amazon
                         {
                            outmessage = outmessage+ss.ResultCode + "：MessageID:" + ss.MessageID +
                                 "\r\nResultDescription:" +ss.ResultDescription+ "\r\n";
-                            // Reads AdditionalInfo of every result, so a result without it throws
-                            // here.
-                            Amazonsku = Amazonsku + "\"" + ss.AdditionalInfo.SKU + "\",";
+                            // A result without AdditionalInfo adds an empty SKU.
+                            Amazonsku = Amazonsku + "\"" + ss.AdditionalInfo?.SKU + "\",";
 
                         }
                     }

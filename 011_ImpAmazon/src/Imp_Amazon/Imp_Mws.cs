@@ -80,8 +80,8 @@ namespace Imp_Amazon
             //发送主商品信息
             INF_Mws.Result Result = MWS.Upload(xml, "_POST_PRODUCT_DATA_", shop, out string _FeedSubmissionId);
             #endregion
-            // Failure is detected only by comparing with UploadBasicProFaile. Any other
-            // non-success value from MWS.Upload is treated as success.
+            // MWS.Upload gives UploadBasicProFaile when the feed was not accepted, Successed
+            // otherwise.
             if (Result.Equals(INF_Mws.Result.UploadBasicProFaile))
             {
                 HtmlReport.Parent = new Session(_FeedSubmissionId, 0);
@@ -101,7 +101,7 @@ namespace Imp_Amazon
                 // With children, the parent step is worth 30 and the child step another 30.
                 // Without children, the parent alone gets 60, so the total stays the same.
                 HtmlReport.Parent = new Session(_FeedSubmissionId, 30);
-                HtmlReport.result = INF_Mws.Result.UploadChildSuccessed;
+                HtmlReport.result = INF_Mws.Result.Amazon正在提交产品文件;
                 AmazonEnvelope ChildInfo = GetChildInfo(Up, ProductData, ProductType);
                 if (ChildInfo == null)
                 {
@@ -143,7 +143,7 @@ namespace Imp_Amazon
                 // No children, so no child feed is sent. The parent takes the child step's 30 as
                 // well, giving 60.
                 HtmlReport.Parent = new Session(_FeedSubmissionId, 60);
-                HtmlReport.result = INF_Mws.Result.UploadChildSuccessed;
+                HtmlReport.result = INF_Mws.Result.Amazon正在提交产品文件;
             }
             #endregion
             #region 上传价格库存等其他信息
@@ -865,7 +865,7 @@ namespace Imp_Amazon
             UpMessage.Price.StandardPrice = new Cls_StandardPrice();
             Cls_StandardPrice StandardPrice = new Cls_StandardPrice();
             StandardPrice.currency = Up.Product.Currency.ToString();
-            StandardPrice.PriceValue = Up.Product.Price.ToString();
+            StandardPrice.PriceValue = (AttrPro != null ? AttrPro.Price : Up.Product.Price).ToString();
             UpMessage.Price.StandardPrice = StandardPrice;
             return UpMessage;
         }
@@ -994,7 +994,7 @@ namespace Imp_Amazon
         /// Lists orders for the date range, then for each order fetches its items, attaches each
         /// item's product URL, and sends the order as JSON through OP.UpLoadServer. When OP.Current
         /// is false, the range must be ordered and must end before now. The start must never be
-        /// after now. Only the first page is read; no NextToken is followed here.
+        /// after now. Further pages of orders and of items are followed through NextToken.
         /// </summary>
         public void GetOrderList(OrderParameter OP)
         {
@@ -1050,6 +1050,8 @@ namespace Imp_Amazon
                 OP.Log("该时间段内订单数量为0！");
                 return;
             }
+            if (!string.IsNullOrEmpty(ListOrder.ListOrdersResult.NextToken))
+                GetOrdersByNextToToken(OP, ListOrder.ListOrdersResult.NextToken, Order);
             int i = 1;
             foreach (ListOrdersResponse.Cls_ListOrdersResult.Cls_Orders.OrderItem item in Order)
             {
@@ -1066,6 +1068,8 @@ namespace Imp_Amazon
                 OP.Log(string.Format("获取第{0}个订单详细信息成功！", i));
                 List<Cls_ListOrderItemsResponse.Cls_ListOrderItemsResult.Cls_OrderItems.OrderItemItem> OrderItem = new List<Cls_ListOrderItemsResponse.Cls_ListOrderItemsResult.Cls_OrderItems.OrderItemItem>();
                 OrderItem = ListOrderItems.ListOrderItemsResult.OrderItems.OrderItem;
+                if (!string.IsNullOrEmpty(ListOrderItems.ListOrderItemsResult.NextToken))
+                    GetOrderItemsByNextToToken(OP, ListOrderItems.ListOrderItemsResult.NextToken, OrderItem);
                 List<Cls_ListOrderItemsResponse.Cls_ListOrderItemsResult.Cls_OrderItems.OrderItemItem> ValidOrderItem = new List<Cls_ListOrderItemsResponse.Cls_ListOrderItemsResult.Cls_OrderItems.OrderItemItem>();
                 foreach (Cls_ListOrderItemsResponse.Cls_ListOrderItemsResult.Cls_OrderItems.OrderItemItem Item in OrderItem)
                 {

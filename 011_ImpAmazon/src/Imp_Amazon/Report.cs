@@ -1,22 +1,13 @@
 using System;
 using System.Collections.Generic;
 using System.Net.Mail;
-using Aml = Inf_Amazon.AmazonEnvelopeMessage;
-using MessageType = Inf_Amazon.MessageType;
-using Sy.IO;
 using Sy.Data;
 using ThreadState = System.Threading.ThreadState;
 using Inf_Amazon;
 using System.Threading;
 using Mod_GlobalVariables;
-using Mod_Amazon;
-using Sy.ExceptionExtension;
-using Mod_Amazon.DataOrm_Helper;
-using Sy.Windows.Threading;
 using System.IO.Compression;
 using System.Xml.Serialization;
-using Mod_Amazon.MWS_Helper;
-using Amazon.MWS.Model;
 using Inf_Collecting;
 
 namespace Imp_Amazon
@@ -89,11 +80,12 @@ namespace Imp_Amazon
             {
                 // Each handler polls or reads one stage and returns the next state; an unchanged
                 // state means the stage is still pending, so the loop stops.
+                var last = result;
                 result = AllProgress[result](this);
                 Log(result.GetDescription());
-                if (i == result)
+                if (last == result)
                 {
-                    return false;
+                    break;
                 }
             }
             // The server is written only when the state moved, using the state it had on entry as

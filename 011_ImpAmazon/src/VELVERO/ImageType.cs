@@ -1,5 +1,4 @@
 using Mod_GlobalVariables;
-using Sy.ExceptionExtension;
 
 namespace VELVERO
 {
