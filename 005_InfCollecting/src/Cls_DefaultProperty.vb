@@ -20,10 +20,10 @@ Public Class Cls_DefaultProperty
     ''' </summary>
     Private Shared ReadOnly RegBr As New Regex("<br/> *<br/>")
     ''' <summary>
-    ''' Matches the first run of digits and dots. "US $12.50 - 15" yields "12.50", but a thousands
-    ''' comma cuts it short: "1,299" yields "1".
+    ''' Matches the first run of digits and dots, with its thousands commas. "US $12.50 - 15" yields
+    ''' "12.50"; "1,299.00" yields "1,299.00", which PriceValue gives without the commas.
     ''' </summary>
-    Private Shared ReadOnly ValReg As New Regex("[\d\.]+")
+    Private Shared ReadOnly ValReg As New Regex("[\d\.]+(?:,\d{3}[\d\.]*)*")
     ''' <summary>
     '''  只要带有Brand的属性都过滤掉。反五洲亚欧澳南北美洲的方言出现的Brand关键字
     ''' </summary>
@@ -249,7 +249,7 @@ Public Class Cls_DefaultProperty
     ReadOnly Property PriceValue(Str As String) As String
         Get
             ' Returns "" when no digit or dot appears; Nothing makes Match throw.
-            Return ValReg.Match(Str).Value
+            Return ValReg.Match(Str).Value.Replace(",", "")
         End Get
     End Property
 

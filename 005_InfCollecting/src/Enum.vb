@@ -649,7 +649,7 @@ Public Enum UnitEnum
     ''' 印度卢比
     ''' </summary>
     <EnumExtension.DescriptionAttribute( _
-       ""), EnumExtension.DescriptionAttribute("CnName", "印度卢比")> _
+       "₹"), EnumExtension.DescriptionAttribute("CnName", "印度卢比")> _
     INR = 85
 
     ''' <summary>
@@ -695,6 +695,13 @@ Public Enum UnitEnum
        ""), EnumExtension.DescriptionAttribute("CnName", "白俄罗斯卢布") _
     > _
     BYR = 91
+
+    ''' <summary>
+    ''' 尼日利亚奈拉
+    ''' </summary>
+    <EnumExtension.DescriptionAttribute( _
+       "₦"), EnumExtension.DescriptionAttribute("CnName", "尼日利亚奈拉")> _
+    NGN = 92
 
 End Enum
 

@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using Sy;
-using Sy.Collecting_Data;
 using Sy.Text;
 
 namespace Imp_Ali88

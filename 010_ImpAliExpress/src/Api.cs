@@ -2,7 +2,6 @@ using Inf_Collecting;
 using Sy;
 using Sy.Data;
 using Sy.Text;
-using Sy.Windows.Forms;
 using System;
 using System.Collections.Generic;
 using System.Linq;

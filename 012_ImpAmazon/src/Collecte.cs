@@ -5,8 +5,6 @@ using Sy.Data;
 using Sy.Net;
 using Sy.Net.Data;
 using Sy.Threading;
-using Sy.Windows.Forms;
-using Sy.Windows.Forms.ControlEx;
 using Inf_Collecting;
 using Inf_Amazon;
 
@@ -36,7 +34,7 @@ namespace Imp_Amazon
         { get { return Platform.Amazon; } }
 
         public string CreateSQL
-        { get { return CreateSQLBuilder<Detail, Comment, Config>.CreateSQL; } }
+        { get { return CreateSQLBuilder<Detail, Comment, Config>.CreateSQL(); } }
 
 
 
@@ -76,17 +74,17 @@ namespace Imp_Amazon
         }
 
         /// <summary>
-        /// Find and cost modes crawl listing pages, both seller modes start from product pages; any
-        /// other mode throws.
+        /// The list and store modes crawl listing pages, both import modes (Asin or URL lines)
+        /// start from product pages; any other mode throws.
         /// </summary>
         public PageType GetPageTypeTaskMode(Sy.Enum.Item Mode)
         {
             switch ((TaskMode)(Int32)Mode)
             {
-                case TaskMode.IsFind: return PageType.List;
-                case TaskMode.IsCost: return PageType.List;
-                case TaskMode.IsSeller: return PageType.Detail;
-                case TaskMode.IsSeller_other: return PageType.Detail;
+                case TaskMode.Amazon_List: return PageType.List;
+                case TaskMode.Amazon_Shop: return PageType.List;
+                case TaskMode.Amazon_ID: return PageType.Detail;
+                case TaskMode.Amazon_Url: return PageType.Detail;
             }
             throw new NotSupportedException("本平台不支持的任务模式");
         }
@@ -106,11 +104,11 @@ namespace Imp_Amazon
 
 
         /// <summary>
-        /// Returns true when the import result is null.
+        /// Returns true when the line was imported, i.e. the import result is not null.
         /// </summary>
         public bool ImportDetail(Model_Task task, string str, Mod_GlobalVariables.LogSub uILog)
         {
-            return Detail.Import(task, str, uILog).IsNull();
+            return !Detail.Import(task, str, uILog).IsNull();
         }
 
         /// <summary>

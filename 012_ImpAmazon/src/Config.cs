@@ -1,8 +1,6 @@
 using System;
 using Sy;
 using Sy.Data;
-using Sy.Windows.Forms;
-using Sy.Windows.Forms.ControlEx;
 
 
 

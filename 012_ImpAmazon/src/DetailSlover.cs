@@ -4,8 +4,6 @@ using Sy;
 using Sy.Data;
 using Sy.Net;
 using Sy.Net.Data;
-using Sy.Windows.Forms;
-using Sy.Windows.Forms.ControlEx;
 using Inf_Collecting;
 
 

@@ -8,11 +8,10 @@ using Sy.Data;
 using Sy.Net;
 using Sy.Net.Data;
 using Sy.Threading;
-using Sy.Windows.Forms;
-using Sy.Windows.Forms.ControlEx;
 using Inf_Collecting;
 using static Inf_Collecting.Mod_Global;
 using String = System.String;
+using Debug = System.Diagnostics.Debug;
 
 
 

@@ -53,8 +53,8 @@ namespace VELVERO
                     Cls_FitmentData rtn = Cls_FitmentData.DeserializeSafety( ( string )j );
                     string x = "SUCCESS";
                     // The match is case-sensitive and exact. An error body such as Status Id 1000
-                    // "ERROR" falls through to null.
-                    if( rtn != null && rtn.Status.Name.Equals( x ) ) return rtn;
+                    // "ERROR", or a body without Status, falls through to null.
+                    if( rtn != null && rtn.Status?.Name == x ) return rtn;
                 }
             }
 

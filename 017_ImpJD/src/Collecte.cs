@@ -90,7 +90,7 @@ namespace Imp_JD
 
         public bool ImportDetail(Model_Task task, string str, LogSub uILog)
         {
-            if (!str.ToLower().Contains("https"))
+            if (!str.ToLower().Contains("http"))
             {
                 str = "https://item.jd.com/" + str + ".html";
             }

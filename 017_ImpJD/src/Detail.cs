@@ -6,8 +6,6 @@ using System.Linq;
 using Sy;
 using Sy.Data;
 using Sy.UI.Common;
-using static Sy.IO.Img;
-using Sy.Network;
 using System.Threading;
 
 using Sy.Text;
@@ -74,7 +72,7 @@ namespace Imp_JD
 
         #region MyRegion
 
-        [SQLEnumKey(EnumType.JD_Task)]
+        [SQLEnumKey(SQLKey.Task)]
         public Model_Task Task { get; set; }
 
         /// <summary>
@@ -240,7 +238,7 @@ namespace Imp_JD
         #endregion
 
         [NonSQL]
-        public string PageImageJson => SingletonOtherObject<Cls_DefaultProperty>.Instance.get_Image_Json(this);
+        public string PageImageJson => SingletonOtherObject<Cls_DefaultProperty>.Instance[this];
 
         [NonSQL]
         public string PageImagesVerticalLine => SingletonOtherObject<Cls_DefaultProperty>.Instance.get_ImagesVerticalLine(this);

@@ -4,11 +4,8 @@ using Inf_Collecting;
 using Inf_JD;
 using Sy;
 using Sy.IO;
-using Sy.Network;
-using Sy.Validate;
 using Sy.Text;
 using Sy.Threading;
-using Sy.Reflection;
 
 using Site_CU = Imp_JD.Collecte;
 using VELVERO;

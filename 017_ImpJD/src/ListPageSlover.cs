@@ -9,7 +9,6 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using VELVERO;
-using Global_Var = Mod_GlobalVariables.Global_Var;
 
 namespace Imp_JD
 {
@@ -40,7 +39,7 @@ namespace Imp_JD
                 }
                 else
                 {
-                    task.IsUrl = string.Format("{0}&page={1}", task.IsUrl, 2 * i - 1);
+                    task.IsUrl = string.Format("{0}{1}&page={2}", task.IsUrl, task.IsUrl.Contains("?") ? "" : "?", 2 * i - 1);
                 }
 
                 string url = task.IsUrl;
@@ -145,7 +144,7 @@ namespace Imp_JD
                     else if (PriceBlock != null && PriceBlock.Contains("<strong class=\"J_price\""))
                     {
                         Price = SpliterPara(PriceBlock, "<strong class=\"J_price\"", "</i>");
-                        if (Price.Contains("<em>"))
+                        if (Price != null && Price.Contains("<em>"))
                         {
                             int Star = Price.IndexOf("<em>");
                             // Skips past "<em>" (4 characters) to reach the price text.

@@ -94,9 +94,9 @@ namespace Imp_Jumia
         }
          public bool ImportDetail(Model_Task task, string str, Mod_GlobalVariables.LogSub uILog)
         {
-            // Input without "https" is taken as a bare product slug and wrapped in the Nigerian
+            // Input without "http" is taken as a bare product slug and wrapped in the Nigerian
             // domain plus ".html". Only full URLs are checked against the platform.
-            if (!str.ToLower().Contains("https"))
+            if (!str.ToLower().Contains("http"))
             {
                 str = "https://www.jumia.com.ng/" + str + ".html";
             }
@@ -235,7 +235,7 @@ namespace Imp_Jumia
             }
         }
         [Sy.Data.NonSQL]
-        public string PageImageJson { get { return SingletonOtherObject<Cls_DefaultProperty>.Instance.get_Image_Json(this); } }
+        public string PageImageJson { get { return SingletonOtherObject<Cls_DefaultProperty>.Instance[this]; } }
         [Sy.Data.NonSQL]
         public string PageImagesVerticalLine { get { return SingletonOtherObject<Cls_DefaultProperty>.Instance.get_ImagesVerticalLine(this); } }
         [Sy.Data.NonSQL]
@@ -259,7 +259,6 @@ namespace Imp_Jumia
                 return SingletonOtherObject<Cls_DefaultProperty>.Instance.get_AllImagesWithInfo(this);
             }
         }
-        [Sy.Data.NonSQL]
         public string Description_Text { get; set; }
         public INF_Detail_Property Clone()
         {
@@ -351,7 +350,7 @@ namespace Imp_Jumia
             #region ShopName
             //"shopName":"限攻u",
             var ShopNameSpliter = "\"shopName\":\"";
-            if (html.Contains(TitleSpliter))
+            if (html.Contains(ShopNameSpliter))
             {
                 Shopname = html_str.Mid(ShopNameSpliter, "\"");
             }
@@ -674,9 +673,9 @@ namespace Imp_Jumia
                 }
                 else
                 {
-                    // The URL has no page parameter yet, so one is appended. After this iteration
-                    // the next one goes through the branch above.
-                    task.IsUrl = string.Format("{0}&page={1}", task.IsUrl, i);
+                    // The URL has no page parameter yet, so one is appended (after a "?" when it has
+                    // no query). After this iteration the next one goes through the branch above.
+                    task.IsUrl = string.Format("{0}{1}&page={2}", task.IsUrl, task.IsUrl.Contains("?") ? "" : "?", i);
                 }
 
                 var url = task.IsUrl;

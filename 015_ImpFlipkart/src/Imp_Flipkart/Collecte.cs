@@ -100,9 +100,9 @@ namespace Imp_Flipkart
 
         public bool ImportDetail(Model_Task task, string str, LogSub uILog)
         {
-            // Input without "https" is taken as a relative path on the main site and prefixed with
+            // Input without "http" is taken as a relative path on the main site and prefixed with
             // the host. Only absolute URLs are checked for host and "/p/".
-            if (!str.ToLower().Contains("https"))
+            if (!str.ToLower().Contains("http"))
             {
                 str = "https://www.flipkart.com/" + str;
             }

@@ -159,7 +159,7 @@ namespace Imp_Flipkart
         }
 
         [NonSQL]
-        public string PageImageJson => SingletonOtherObject<Cls_DefaultProperty>.Instance.get_Image_Json(this);
+        public string PageImageJson => SingletonOtherObject<Cls_DefaultProperty>.Instance[this];
 
         [NonSQL]
         public string PageImagesVerticalLine => SingletonOtherObject<Cls_DefaultProperty>.Instance.get_ImagesVerticalLine(this);

@@ -30,15 +30,15 @@ namespace Imp_Flipkart
             {
                 // Everything from "page=" onward is dropped before the new page number is
                 // appended, so parameters after it are lost. For example, "?q=x&page=2&s=y"
-                // becomes "?q=x&&page=3".
+                // becomes "?q=x&page=3"; a URL without a query gets "?page=".
                 var str = "page=";
                 if (task.IsUrl.Contains(str))
                 {
                     var dd = task.IsUrl.Split(new string[] { str }, System.StringSplitOptions.None);
-                    task.IsUrl = string.Format("{0}&page={1}", dd[0], i);
+                    task.IsUrl = string.Format("{0}page={1}", dd[0], i);
                 }
                 else
-                    task.IsUrl = string.Format("{0}&page={1}", task.IsUrl, i);
+                    task.IsUrl = string.Format("{0}{1}page={2}", task.IsUrl, task.IsUrl.Contains("?") ? "&" : "?", i);
                 string URL = task.IsUrl;
                 // Lets the worker thread be paused or stopped between page fetches.
                 MultiThread.SetSafePoint();

@@ -4,7 +4,7 @@ using Sy.Data;
 using System;
 using System.Collections.Generic;
 using static Sy.Enum;
-using static Mod_GlobalVariables;
+using Mod_GlobalVariables;
 
 namespace Imp_Globalsources
 {
@@ -74,9 +74,9 @@ namespace Imp_Globalsources
 
         public bool ImportDetail(Model_Task task, string str, LogSub uILog)
         {
-            // Input without "https" is taken as a relative path and gets the site root prefixed;
+            // Input without "http" is taken as a relative path and gets the site root prefixed;
             // such input skips the platform check below.
-            if (!str.ToLower().Contains("https")) str = "https://www.globalsources.com/" + str;
+            if (!str.ToLower().Contains("http")) str = "https://www.globalsources.com/" + str;
             else
             if (!(CheckFormURL(str.ToLower()) && str.Contains("/p/")) || !str.Contains("/sm/"))
             {

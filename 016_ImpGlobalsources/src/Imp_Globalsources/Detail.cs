@@ -27,8 +27,8 @@ namespace Imp_Globalsources
         {
             Task = task;
             DetailUrl = url;
-            PriceValue = Singleton.Cls_DefaultProperty.get_PriceValue(price);
-            Unit = Singleton.Cls_DefaultProperty.GetUnit(price);
+            PriceValue = SingletonOtherObject<Cls_DefaultProperty>.Instance.get_PriceValue(price);
+            Unit = SingletonOtherObject<Cls_DefaultProperty>.Instance.GetUnit(price);
             Name = title;
             // Without a list the record is saved at once; with one it is only queued there.
             if (lst == null)
@@ -116,14 +116,14 @@ namespace Imp_Globalsources
         public List<VariantAttr> Products { get; set; }
         public string Sketch { get; set; }
         [NonSQL]
-        public string Sketch_Html => Singleton.Cls_DefaultProperty.get_Sketch_Html(this);
+        public string Sketch_Html => SingletonOtherObject<Cls_DefaultProperty>.Instance.get_Sketch_Html(this);
         public Dictionary<string, string> Description_Kv { get; set; }
         [NonSQL]
-        public string Description => Singleton.Cls_DefaultProperty.get_Description_Html(this, true);
-        public string DescriptionNoBrand => Singleton.Cls_DefaultProperty.get_Description_Html(this, false);
+        public string Description => SingletonOtherObject<Cls_DefaultProperty>.Instance.get_Description_Html(this, true);
+        public string DescriptionNoBrand => SingletonOtherObject<Cls_DefaultProperty>.Instance.get_Description_Html(this, false);
         [NonSQL]
         [UIAdapter("简介", Width = 270)]
-        public string Description_Kv_Json => Sy.Text.Encode.RemoveEscape_Java(Singleton.Cls_DefaultProperty.get_Description_Json(this));
+        public string Description_Kv_Json => Sy.Text.Encode.RemoveEscape_Java(SingletonOtherObject<Cls_DefaultProperty>.Instance.get_Description_Json(this));
 
         public string Category { get; set; }
         public string CategoryDetail { get; set; }
@@ -139,17 +139,17 @@ namespace Imp_Globalsources
         public string EnPlatform { get { return Task.AdtPlatform().ToString(); } }
         public string TaskName { get { return Task.Name; } }
         [NonSQL]
-        public string PageImageJson => Singleton.Cls_DefaultProperty.get_Image_Json(this);
+        public string PageImageJson => SingletonOtherObject<Cls_DefaultProperty>.Instance[this];
         [NonSQL]
-        public string PageImagesVerticalLine => Singleton.Cls_DefaultProperty.get_ImagesVerticalLine(this);
+        public string PageImagesVerticalLine => SingletonOtherObject<Cls_DefaultProperty>.Instance.get_ImagesVerticalLine(this);
         [NonSQL]
-        public string PageImagesComma => Singleton.Cls_DefaultProperty.get_ImagesComma(this);
+        public string PageImagesComma => SingletonOtherObject<Cls_DefaultProperty>.Instance.get_ImagesComma(this);
         [NonSQL]
-        public string PageImagesSemicolon => Singleton.Cls_DefaultProperty.get_ImagesSemicolon(this);
+        public string PageImagesSemicolon => SingletonOtherObject<Cls_DefaultProperty>.Instance.get_ImagesSemicolon(this);
         [NonSQL]
-        public string AllImageJson => Singleton.Cls_DefaultProperty.get_AllImage_Json(this);
+        public string AllImageJson => SingletonOtherObject<Cls_DefaultProperty>.Instance.get_AllImage_Json(this);
         [NonSQL]
-        public List<string> AllImages => Singleton.Cls_DefaultProperty.get_AllImage(this);
+        public List<string> AllImages => SingletonOtherObject<Cls_DefaultProperty>.Instance.get_AllImage(this);
         public List<string> Keyword { get; set; }
         [NonSQL]
         public UploadResult UploadResult { get; set; }
@@ -159,7 +159,7 @@ namespace Imp_Globalsources
         /// 包含图片来源
         /// </summary>
         [NonSQL]
-        public List<ImageInfo> AllImagesWithInfo => Singleton.Cls_DefaultProperty.get_AllImagesWithInfo(this);
+        public List<ImageInfo> AllImagesWithInfo => SingletonOtherObject<Cls_DefaultProperty>.Instance.get_AllImagesWithInfo(this);
         string _CollectTime;
         public string CollectTime
         {
@@ -210,14 +210,14 @@ namespace Imp_Globalsources
         /// <param name="Str">创建图片文件名的来源</param>
         public string GetImageName(string Str)
         {
-            return Singleton.Cls_DefaultProperty.GetImageName(this, Str);
+            return SingletonOtherObject<Cls_DefaultProperty>.Instance.GetImageName(this, Str);
         }
         /// <summary>
         /// 获取图片保存路径
         /// </summary>
         public string GetImageSavePath(ImageInfo url, bool LocalDownloadSuccess, bool NetDownloadSuccess, bool UploadSuccess, bool CopyToClipBoard)
         {
-            return Singleton.Cls_DefaultProperty.GetImageSavePath(this, url, LocalDownloadSuccess, NetDownloadSuccess, UploadSuccess, CopyToClipBoard);
+            return SingletonOtherObject<Cls_DefaultProperty>.Instance.GetImageSavePath(this, url, LocalDownloadSuccess, NetDownloadSuccess, UploadSuccess, CopyToClipBoard);
         }
         public void Deal(string Page, Action<string> UILog = null)
         {
@@ -267,7 +267,7 @@ namespace Imp_Globalsources
                 }
                 else
                 {
-                    Unit = ProductInfo.offers.priceCurrency == null ? UnitEnum.Unknow : Singleton.Cls_DefaultProperty.GetUnit(ProductInfo.offers.priceCurrency);
+                    Unit = ProductInfo.offers.priceCurrency == null ? UnitEnum.Unknow : SingletonOtherObject<Cls_DefaultProperty>.Instance.GetUnit(ProductInfo.offers.priceCurrency);
                     // The high price is preferred over the single and low price; "-1" is the
                     // shared marker for no price, checked by Price.
                     PriceValue = ProductInfo.offers.highPrice ?? ProductInfo.offers.Price ?? ProductInfo.offers.lowPrice ?? "-1";
@@ -277,6 +277,8 @@ namespace Imp_Globalsources
                 Shopname = "";
                 Sketch = ProductInfo.description;
                 Dictionary<string, string> DescriptionValue = new Dictionary<string, string>();
+                // GetDesItem appends to Description_Text, so a page read again starts it afresh.
+                Description_Text = "";
                 string spliterDescriptionStr = @"<div class=""pp_section mt25"">";
                 if (Page.Contains(spliterDescriptionStr))
                 {

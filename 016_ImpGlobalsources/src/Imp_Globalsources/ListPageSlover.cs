@@ -1,4 +1,3 @@
-using Imp_Common;
 using Inf_Collecting;
 using Inf_Globalsources;
 using Sy;
@@ -41,9 +40,9 @@ namespace Imp_Globalsources
                     string key = "?";
                     if (task.IsUrl.Contains(key)) {
                         var _index = task.IsUrl.IndexOf(key);
-                        // Without prodNo, the parameter is inserted just before "?". A URL with
+                        // Without prodNo, the parameter is inserted just after "?". A URL with
                         // neither "&prodNo=" nor "?" is fetched unchanged on every page.
-                        task.IsUrl = task.IsUrl.Insert(_index, string.Format("{0}{1}{2}", prodNo, 80 * i, end));
+                        task.IsUrl = task.IsUrl.Insert(_index + 1, string.Format("{0}{1}{2}", prodNo, 80 * i, end));
                     }
                 }
                 string Url = task.IsUrl;
@@ -92,7 +91,7 @@ namespace Imp_Globalsources
                     }
                     if (Products == null || Products.Count <= 0)
                     {
-                        UILog("解析Deal_Jumia:Error#72");
+                        UILog("解析Deal_Globalsources:Error#72");
                         Debug.PrintHtmltoFile("Deal_Globalsources_Html#73", Html, task.IsUrl);
                         Debug.PrintHtmltoFile("Deal_Globalsources_DomHtml#74", DomHtml, task.IsUrl);
                     }
@@ -102,7 +101,7 @@ namespace Imp_Globalsources
                         {
                             // Constructing a Detail is what stores the product; the count returned
                             // is the number parsed.
-                            new Detail(task, item);
+                            new Detail(task, item, null);
                         }
                     }
                     return Products.Count;

@@ -126,15 +126,15 @@ namespace Imp_Lightinthebox
             }
         }
         /// <summary>
-        /// Input without "https" is taken as a bare product id and wrapped into a detail URL; full
+        /// Input without "http" is taken as a bare product id and wrapped into a detail URL; full
         /// links must pass the platform check. Constructing Detail is the import itself, so the
         /// result is not kept.
         /// </summary>
         public bool ImportDetail(Model_Task task, string str, LogSub uILog)
         {
-            if (!str.ToLower().Contains("https"))
+            if (!str.ToLower().Contains("http"))
             {
-                str = "https://www.lightinthebox.com/en/p/" + str + ".html";
+                str = "https://www.lightinthebox.com/en/p/_p" + str + ".html";
             }
             else
             {

@@ -182,7 +182,7 @@ namespace Imp_Lightinthebox
         /// <summary>
         /// 产品图片的Json
         /// </summary>
-        public string PageImageJson => Cls_DefaultProperty.Instance.get_Image_Json(this);
+        public string PageImageJson => Cls_DefaultProperty.Instance[this];
         /// <summary>
         /// 产品图片的竖线连接
         /// </summary>
@@ -355,8 +355,8 @@ namespace Imp_Lightinthebox
                 // the inner URLs joined by ",".
                 string Images = ((Sy.String)html1.Mid(ImageStart, ImageEnd));
                 string Images_splitStart = "\",\"";
-                // A single image with no separator leaves PageImages null.
-                if (!Images.Contains(Images_splitStart))
+                // An empty image list leaves PageImages null.
+                if (Images.Length == 0)
                 {
                     PageImages = null;
                 }
@@ -390,7 +390,7 @@ namespace Imp_Lightinthebox
             Attributes = new List<Attribute>();
 
             //描述简介。
-            Sketch = oProductInfo.is_limit_text
+            Sketch = (oProductInfo.is_limit_text ?? "")
                 .Replace("<strong>","").Replace("</strong>","");
 
             Dictionary<string, string> dicToDescription = new Dictionary<string, string>();

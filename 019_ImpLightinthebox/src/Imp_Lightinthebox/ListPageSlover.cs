@@ -38,9 +38,9 @@ namespace Imp_Lightinthebox
             for (int i = task.PageStart; i <= task.PageEnd; i++)
             {
                 // Both rewrites start from the untouched task URL each pass, so only one "&page="
-                // ever ends up in the request.
+                // ever ends up in the request ("?page=" for a URL without a query).
                 var IsUrl = ReplaceUrlPage.Replace(task.IsUrl, "?");
-                IsUrl = ReplaceUrlPageE.Replace(IsUrl, "") + string.Format("&page={0}", i);
+                IsUrl = ReplaceUrlPageE.Replace(IsUrl, "") + string.Format(IsUrl.Contains("?") ? "&page={0}" : "?page={0}", i);
                 // Safe point lets the multithreaded runner pause or cancel between page fetches.
                 Sy.Threading.MultiThread.SetSafePoint();
                 var Html = Global_Fun.GetHtml(IsUrl);
@@ -124,7 +124,7 @@ namespace Imp_Lightinthebox
             {
                 foreach (var item in Lst)
                 {
-                    var detail = new Detail(task, item);
+                    var detail = new Detail(task, item, null);
                 }
             }
             return Lst.Count;
@@ -154,9 +154,9 @@ namespace Imp_Lightinthebox
 
         private void GetAjaxList(string html, List<INF_Product> Lst, System.Action<string> UILog)
         {
-            // Unparseable JSON gives null and adds nothing.
+            // Unparseable JSON, or a reply without a product list, adds nothing.
             var obj = JsonObject.DeserializeSafety<Cls_AjaxJson>(html);
-            if (obj == null)
+            if (obj == null || obj.product_list == null)
             {
                 return;
             }
@@ -168,7 +168,7 @@ namespace Imp_Lightinthebox
                 DetailSimple pItem = new DetailSimple();
                 pItem.URL = item.prod_url;
                 pItem.Title = Sy.Text.Encode.RemoveEscape_Java(item.title);
-                pItem.Price = item.products_price;
+                pItem.Price = item.products_price ?? "";
                 Lst.Add(pItem);
                 string pid = "";
                 String str = pItem.URL;

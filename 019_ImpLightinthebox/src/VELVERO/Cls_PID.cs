@@ -1,4 +1,3 @@
-using Sy.Common;
 using Sy.Data;
 using Sy.Text;
 using System.Collections.Generic;

@@ -1,0 +1,8 @@
+''' <summary>
+''' One product of a Globalsources list page.
+''' </summary>
+Public Interface INF_Product
+    ReadOnly Property URL As String
+    ReadOnly Property Title As String
+    ReadOnly Property Price As String
+End Interface

@@ -1,0 +1,64 @@
+using System.Collections.Generic;
+using System.Linq;
+using Imp_Collecting;
+using Inf_Collecting;
+using Sy.Data;
+using Xunit;
+using Detail = Imp_Flipkart.Detail;
+
+namespace Collectors.Tests
+{
+    public class FlipkartTests
+    {
+        [Fact]
+        public void ListTaskStoresProductsAndDealFillsOne()
+        {
+            Shop.Register(new Adapter<Detail>(), Imp_Flipkart.Collecte.Instance);
+            using (new TestDatabase())
+            using (var site = new ShopSite("www.flipkart.com",
+                ("/search", "flipkart_list.html"), ("/nova-phone/p/itm1", "flipkart_detail.html")))
+            {
+                var task = new Model_Task("Phones", TaskState.NoStart, "https://www.flipkart.com/search?q=nova", 1, 1, true, 0, false, false);
+                task.Add();
+                var log = new List<string>();
+                var progress = new List<string>();
+
+                // As the program's collect routine: the list pages, then each product without a collect time.
+                var adapter = task.Adapter;
+                adapter.Clear();
+                Assert.True(adapter.DealListPage((p, isState) => progress.Add(p), log.Add, null));
+                Assert.Equal(new[] { "/search?q=nova&page=1" }, site.Requests);
+                Assert.Equal(new[] { "100" }, progress);
+
+                Assert.Equal(2, adapter.GetProductsCount());
+                adapter.EdtCollectTime();
+                var open = new SqlCondition { Where = new WhereCondition("Task", task).Add("CollectTime", null) };
+                var products = adapter.GetProductsByCondition(open).Cast<Detail>().ToList();
+                var max = products.Single(p => p.PID == "mobb2");
+                Assert.Equal("Nova Max 128 GB", max.Name);
+                Assert.Equal("14999", max.PriceValue);
+                Assert.Equal(UnitEnum.INR, max.Unit);
+                var phone = products.Single(p => p.PID == "moba1");
+                Assert.Equal("https://www.flipkart.com/nova-phone/p/itm1?pid=MOBA1&lid=L1", phone.DetailUrl);
+
+                adapter.Deal(phone);
+                Assert.Contains("/nova-phone/p/itm1?pid=MOBA1&lid=L1", site.Requests);
+
+                var stored = Detail.Find(phone.ObjectDBID);
+                Assert.Equal("Nova Phone 64 GB (Black)", stored.Name);
+                Assert.Equal("1,199", stored.PriceValue);
+                Assert.Equal(UnitEnum.INR, stored.Unit);
+                Assert.Equal(new[] { "https://rukminim1.flixcart.com/image/1500/1500/a.jpeg", "https://rukminim1.flixcart.com/image/1500/1500/b.jpeg" }, stored.PageImages);
+                Assert.Equal(new[] { "Color", "Storage" }, stored.Attributes.Select(a => a.Name));
+                Assert.Equal(new[] { "Black", "Blue" }, stored.Attributes[0].Values);
+                Assert.Equal(2, stored.Products.Count);
+                Assert.Equal("Nova", stored.Description_Kv["Brand"]);
+                Assert.Equal("RAM:4 GB", stored.Sketch);
+                Assert.Equal("Home>Mobiles", stored.CategoryDetail);
+                Assert.Equal(new[] { "Nova", "Phone" }, stored.Keyword);
+                Assert.NotNull(stored.CollectTime);
+                Assert.Single(adapter.GetProductsByCondition(open));
+            }
+        }
+    }
+}
