@@ -56,6 +56,7 @@ Public Class Frm_Main
             End If
         Else
             Log.Invoke("ArgTemp Not Contains Splitor")
+            Environment.Exit(0)
         End If
 
         InitUI(Lab_Title, Ctl_Down, Ctl_Deploy, Btn_Exit)

@@ -117,6 +117,7 @@ Module Mod_Update
     End Sub
 
     Public Sub Start()
+        UpdateThread.IsBackground = True
         UpdateThread.Start()
     End Sub
 
@@ -347,7 +348,7 @@ Module Mod_Update
                                                        Log($"{State.ToString()}:{f.ToString()}")
                                                        Return False
                                                End Select
-                                           End Function) Then
+                                           End Function, True) Then
                 Log("Folder Success")
             Else
                 UIDeploy.ShowData.Title.Value = "安装失败"
@@ -513,6 +514,7 @@ Module Mod_Update
                                                      Dim CacheCurrentLength As Integer
                                                      Do Until CurLen = MaxLen
                                                          CacheCurrentLength = ResponseStream.Read(ServerByte, CurLen, MaxLen - CurLen)
+                                                         If CacheCurrentLength = 0 Then Return ""
                                                          CurLen += CacheCurrentLength
                                                          If CallBack IsNot Nothing Then
                                                              CallBack(CacheCurrentLength)
