@@ -1,4 +1,3 @@
-Imports Sy
 Imports Sy.Data
 Imports Sy.Net
 Imports Sy.Net.Data
@@ -164,7 +163,7 @@ Partial Public Class Erp_ServerV1
                         If rsp.Success(Me) Then
                             Inf.UploadResult = UploadResult.Success
                         Else
-                            Select Case prsp(Me)
+                            Select Case rsp(Me)
                                 Case Response.ResultEnum.UnField
                                     Inf.UploadResult = UploadResult.UnField
                                 Case Response.ResultEnum.Unknown
@@ -185,7 +184,7 @@ Partial Public Class Erp_ServerV1
                                 Case Else
                                     ' States without a mapping are only logged, and the product
                                     ' keeps the preset failed-upload result.
-                                    Log?.Invoke($"警告[94]:未发发现与ResultEnum->{prsp(Me).ToString}对应的UploadResult")
+                                    Log?.Invoke($"警告[94]:未发发现与ResultEnum->{rsp(Me).ToString}对应的UploadResult")
                             End Select
                         End If
                         ' True even after a server-side rejection; the caller reads the outcome
@@ -451,7 +450,7 @@ Partial Public Class Erp_ServerV1
                 Return {sketch}.ToList
             End Get
         End Property
-        Public ReadOnly Property Sid As String Implements IServerProduct.Sid
+        Public ReadOnly Property Sid As String
             Get
                 Return guid
             End Get
@@ -459,7 +458,7 @@ Partial Public Class Erp_ServerV1
         Public ReadOnly Property HasProduceCode As Boolean Implements IServerProduct.HasProduceCode
             Get
                 ' True whenever upc or ean is non-empty.
-                Return ProduceCodeType <> CodeType.Null
+                Return ProduceCodeType <> CodeType.NullType
             End Get
         End Property
         Public ReadOnly Property ProduceCode As String Implements IServerProduct.ProduceCode
@@ -467,9 +466,9 @@ Partial Public Class Erp_ServerV1
                 ' Follows ProduceCodeType, so when both codes are filled the UPC is returned and
                 ' the EAN is ignored.
                 Select Case ProduceCodeType
-                    Case CodeType.Null : Return String.Empty
+                    Case CodeType.NullType : Return String.Empty
                     Case CodeType.UPC : Return upc
-                    Case CodeType.EAN : Return ean
+                    Case CodeType.EAN13or14 : Return ean
                     Case Else : Throw New NotSupportedException
                 End Select
             End Get
@@ -479,8 +478,8 @@ Partial Public Class Erp_ServerV1
                 ' UPC wins over EAN. Example: upc "" and ean "400" gives EAN; upc "012" and ean
                 ' "400" gives UPC; both empty gives Null.
                 If String.IsNullOrEmpty(upc) = False Then Return CodeType.UPC
-                If String.IsNullOrEmpty(ean) = False Then Return CodeType.EAN
-                Return CodeType.Null
+                If String.IsNullOrEmpty(ean) = False Then Return CodeType.EAN13or14
+                Return CodeType.NullType
             End Get
         End Property
 
@@ -554,15 +553,15 @@ Partial Public Class Erp_ServerV1
             Public ean As String
             Public ReadOnly Property HasProduceCode As Boolean Implements IVaritantProduct.HasProduceCode
                 Get
-                    Return ProduceCodeType <> CodeType.Null
+                    Return ProduceCodeType <> CodeType.NullType
                 End Get
             End Property
             Public ReadOnly Property ProduceCode As String Implements IVaritantProduct.ProduceCode
                 Get
                     Select Case ProduceCodeType
-                        Case CodeType.Null : Return String.Empty
+                        Case CodeType.NullType : Return String.Empty
                         Case CodeType.UPC : Return upc
-                        Case CodeType.EAN : Return ean
+                        Case CodeType.EAN13or14 : Return ean
                         Case Else : Throw New NotSupportedException
                     End Select
                 End Get
@@ -570,8 +569,8 @@ Partial Public Class Erp_ServerV1
             Public ReadOnly Property ProduceCodeType As CodeType Implements IVaritantProduct.ProduceCodeType
                 Get
                     If String.IsNullOrEmpty(upc) = False Then Return CodeType.UPC
-                    If String.IsNullOrEmpty(ean) = False Then Return CodeType.EAN
-                    Return CodeType.Null
+                    If String.IsNullOrEmpty(ean) = False Then Return CodeType.EAN13or14
+                    Return CodeType.NullType
                 End Get
             End Property
 
@@ -707,7 +706,7 @@ Partial Public Class Erp_ServerV1
             ' among AllImagesWithInfo and uploaded; a missing key throws KeyNotFoundException.
             Dim deal As New SourceFunc(Of List(Of String), List(Of String))(Function(Source)
                                                                                 Dim ret As New List(Of String)
-                                                                                For Each url In Source
+                                                                                For Each url As String In Source
                                                                                     ret.Add(AlreadUpLoadUrl(url))
                                                                                 Next
                                                                                 Return ret
@@ -780,7 +779,7 @@ Partial Public Class Erp_ServerV1
                             Dim stream As New IO.MemoryStream
                             bitmap.Save(stream, Drawing.Imaging.ImageFormat.Jpeg)
                             bitmap.Dispose()
-                            bytes = stream.GetBuffer
+                            bytes = stream.ToArray
                             stream.Dispose()
                         Else
                             Try

@@ -75,7 +75,7 @@ Public Class ServerProduct
         ''' </summary>
         Public ReadOnly Property HasProduceCode As Boolean Implements Inf_Amazon.IVaritantProduct.HasProduceCode
             Get
-                Return ProduceCodeType <> Inf_Amazon.CodeType.NULL_TYPE
+                Return ProduceCodeType <> Inf_Amazon.CodeType.NullType
             End Get
 
         End Property
@@ -96,7 +96,7 @@ Public Class ServerProduct
                                               End Function).Select(
                                                  Function(o)
                                                      Return New Cls_imgs(Parent.AllImgs(o))
-                                                 End Function).ToList
+                                                 End Function).Cast(Of Inf_Amazon.IImage).ToList
 
             End Get
 
@@ -139,7 +139,7 @@ Public Class ServerProduct
     ''' <summary>
     ''' Gives the attribute names joined by commas, or an empty string when there are no attributes.
     ''' </summary>
-    ReadOnly Property AllAttributeText As String
+    ReadOnly Property AllAttributeText As String Implements Inf_Amazon.IServerProduct.AllAttributeText
         Get
             If Attribute Is Nothing Then Return String.Empty
             Dim d = Attribute.Keys
@@ -167,7 +167,7 @@ Public Class ServerProduct
     ''' Drops null and blank keywords. If keywords is Nothing, the result is Nothing, not an empty
     ''' list.
     ''' </summary>
-    Public ReadOnly Property SearchTerms As List(Of String)
+    Public ReadOnly Property SearchTerms As List(Of String) Implements Inf_Amazon.IServerProduct.SearchTerms
         Get
             Return keywords?.Where(Function(o)
                                        Return Not String.IsNullOrWhiteSpace(o)
@@ -211,7 +211,7 @@ Public Class ServerProduct
     Public guid As String
     ReadOnly Property HasProduceCode As Boolean Implements Inf_Amazon.IServerProduct.HasProduceCode
         Get
-            Return ProduceCodeType <> Inf_Amazon.CodeType.NULL_TYPE
+            Return ProduceCodeType <> Inf_Amazon.CodeType.NullType
         End Get
 
     End Property
@@ -236,8 +236,8 @@ Public Class ServerProduct
 
     Public Property Images As List(Of String)
     ''' <summary>
-    ''' Keeps the distinct image keys found in AllImgs and wraps the key itself, not the URL it maps
-    ''' to.
+    ''' Keeps the distinct image keys found in AllImgs and wraps the URL each key maps to, as the
+    ''' variants do.
     ''' </summary>
     Private Readonly Property Images__1 As List(Of Inf_Amazon.IImage) Implements Inf_Amazon.IServerProduct.Images
         Get
@@ -245,8 +245,8 @@ Public Class ServerProduct
                                               Return AllImgs?.ContainsKey(o)
                                           End Function).Select(
                                               Function(o)
-                                                  Return New Cls_imgs(o)
-                                              End Function).ToList
+                                                  Return New Cls_imgs(AllImgs(o))
+                                              End Function).Cast(Of Inf_Amazon.IImage).ToList
 
         End Get
 
@@ -399,6 +399,8 @@ End Class
 Public MustInherit Class AbsApi
     Implements IApi
     Public MustOverride ReadOnly Property Action As String Implements IApi.Action
+    ''' <summary>请求数据: the object posted as data=JSON with the Action.</summary>
+    Public Property Data As Sy.Data.JsonObject
 
 
 End Class

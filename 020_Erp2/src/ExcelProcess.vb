@@ -9,8 +9,8 @@ Public Class ExcelProcess
     Public Property SaveFilePath As String
     ''' <summary>
     ''' Column names come from each field's Name, so two fields with the same Name make Columns.Add
-    ''' throw. Every cell is that field's trimmed value for the product. An empty product array
-    ''' returns Nothing.
+    ''' throw. Every cell is that field's trimmed value for the product (empty for Nothing). An
+    ''' empty product array returns Nothing.
     ''' </summary>
     Public Function GetDataTable(models() As Inf_Collecting.INF_Detail_Property) As System.Data.DataTable
         Dim dt As New System.Data.DataTable
@@ -25,7 +25,7 @@ Public Class ExcelProcess
             Dim model = models(j)
             Dim li As New List(Of String)
             For l As Integer = 0 To Cols.Length - 1
-                li.Add(Cols(l).GetValue(model).Trim)
+                li.Add(If(Cols(l).GetValue(model), "").Trim)
             Next
             dt.Rows.Add(li.ToArray)
         Next
@@ -196,12 +196,12 @@ Public Class ExcelProcess
     End Sub
 
     ''' <summary>
-    ''' Builds the table from the stored products with Cols and writes it to SaveFilePath.
+    ''' Builds the table from the stored products with Cols and writes it to SaveFilePath; False
+    ''' when nothing was written.
     ''' </summary>
     Public Function ExportToExcel() As Boolean
         Dim dt As DataTable = GetDataTable(ps)
-        DataTableToExcel(dt)
-        Return True
+        Return DataTableToExcel(dt)
     End Function
 
     ''' <summary>

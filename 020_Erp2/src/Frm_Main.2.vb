@@ -562,7 +562,6 @@ Finish:
         Return tmpstr
     End Function
 
-    Private WithEvents Threads As Collection
     Private Sub Button5_Click(sender As Button, e As EventArgs)
         ' Disabled during the switch and re-enabled at the end; the caption decides whether
         ' threads are started or stopped.

@@ -255,6 +255,15 @@ Partial Public Class Frm_Main
     ''' <summary> 过滤器(索引指向ComboBox1的项) </summary>
     Private ReadOnly Filter() As Integer
 
+    ''' <summary> 界面日志,写入Txt_Log(可在任意线程调用) </summary>
+    Public UILog As Global.Mod_GlobalVariables.LogSub = AddressOf AppendLog
+
+    ''' <summary> 图片下载日志,写入Txt_Log2 </summary>
+    Public Log2 As Global.Mod_GlobalVariables.LogSub = AddressOf AppendLog2
+
+    ''' <summary> 调试日志,DebugTrace输出到这里;未设置时不输出 </summary>
+    Public Shared DebugLog As Global.Mod_GlobalVariables.LogSub
+
     ''' <summary> 是否初始化了UI,因为传递参数时,可能会触发Lst_Task控件的SelectChange事件,那个时候UI都还没完成初始化,所以可能会有异常,所以需要把把相关代码放到这个after后面 </summary>
     Private InitUIed As Boolean
 
@@ -286,6 +295,6 @@ Partial Public Class Frm_Main
     ''' <summary>
     ''' 全局的采集线程
     ''' </summary>
-    Private Property Threads As Collection
+    Private Property Threads As New Collection
 
 End Class

@@ -83,8 +83,8 @@ Public Class JsObject
                 .nation_short = jsonStore("nation_short"),
                 .nation = jsonStore("nation"),
                 .marketplace = jsonStore("marketplace"),
-                .SellerID = jsonStore("seller_id"),
-                .MwsAuthToken = jsonStore("mws_auth_token"),
+                .seller_id = jsonStore("seller_id"),
+                .mws_auth_token = jsonStore("mws_auth_token"),
                 .aws_access_key = jsonStore("aws_access_key"),
                 .secret_key = jsonStore("secret_key")}
             p.Shop = shop
@@ -114,8 +114,8 @@ Public Class JsObject
                 .nation_short = jsonStore("nation_short"),
                 .nation = jsonStore("nation"),
                 .marketplace = jsonStore("marketplace"),
-                .SellerID = jsonStore("seller_id"),
-                .MwsAuthToken = jsonStore("mws_auth_token"),
+                .seller_id = jsonStore("seller_id"),
+                .mws_auth_token = jsonStore("mws_auth_token"),
                 .aws_access_key = jsonStore("aws_access_key"),
                 .secret_key = jsonStore("secret_key")}
 

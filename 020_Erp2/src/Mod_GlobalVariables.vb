@@ -17,7 +17,7 @@ Public Module Mod_GlobalVariables
     ''' Computed once, when the module first initializes, as a Config folder under the application
     ''' path.
     ''' </summary>
-    Public ConfigPath As String = IO.Path.Combine(Sy.Environment.AppPath, "Config")
+    Public ConfigPath As String = System.IO.Path.Combine(Sy.Environment.AppPath, "Config")
     Public MaxValue As Long = 10
     Public Property TimeIntervalMin As Long = 60
     Public Property Config_Interval As Integer = 0

@@ -5,8 +5,8 @@
 ''' targets, with display descriptions.
 ''' </summary>
 Module Mod_OutPut
-    Public Sub SaveFileBySQL(FileName As String, SQL As String)
-        Dim items As IEnumerator(Of String) = GetStrBySql(SQL)
+    Public Sub SaveFileBySQL(FileName As String, SQL As String, ParamArray args As Object())
+        Dim items As IEnumerator(Of String) = GetStrBySql(SQL, args)
         While items.MoveNext
             ' WriteAllText with append set to True adds each chunk to the end of the file, so an
             ' existing file is extended rather than replaced.
@@ -14,8 +14,8 @@ Module Mod_OutPut
         End While
     End Sub
 
-    Public Sub GetStrBySql(sb As System.Text.StringBuilder, SQL As String)
-        Dim items As IEnumerator(Of String) = GetStrBySql(SQL)
+    Public Sub GetStrBySql(sb As System.Text.StringBuilder, SQL As String, ParamArray args As Object())
+        Dim items As IEnumerator(Of String) = GetStrBySql(SQL, args)
         While items.MoveNext
             sb.AppendLine(items.Current)
         End While
@@ -25,10 +25,10 @@ Module Mod_OutPut
     ''' Yields the accumulated text after every 501 rows (the counter must exceed 500), then one
     ''' final chunk for any leftover rows; no rows yields nothing.
     ''' </summary>
-    Private Iterator Function GetStrBySql(StrSQL As String) As IEnumerator(Of String)
+    Private Iterator Function GetStrBySql(StrSQL As String, args As Object()) As IEnumerator(Of String)
         Dim sb As New System.Text.StringBuilder
 
-        Dim rs As SQLite.SQLiteDataReader = DB.Execute(StrSQL)
+        Dim rs As SQLite.SQLiteDataReader = DB.Execute(StrSQL, args)
         Dim icou As Integer = 0
         While rs.Read
             For i As Integer = 0 To rs.FieldCount - 1

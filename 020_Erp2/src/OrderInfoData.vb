@@ -83,7 +83,7 @@ Public Class OrderInfoData
         Get
             ' A missing list gives -1 and an empty list gives 0, so callers can tell "no product
             ' data" from "no products".
-            If IsNull(Products) Then Return -1
+            If Products Is Nothing Then Return -1
             Return Products.Count
         End Get
     End Property

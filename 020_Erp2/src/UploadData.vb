@@ -1,6 +1,5 @@
 Imports Inf_Amazon
 Imports Inf_Collecting
-Imports Sy
 Imports Sy.Data
 Imports Sy.Execution
 Imports Sy.Net.Http
@@ -50,6 +49,7 @@ Public Class UploadProductData
         ' Reads UpSetting directly, so the settings object must not be Nothing even though later
         ' lines use the null-conditional form.
         ImageType = UpSetting.NeedUploadImage
+        NeedUploadImage = ImageType = Erp2.ImageType.Base64Data
         IsRepetition = CheckTitle.IsRepetition
         Tid = CheckTitle.Tid
         Me.Products = Inf.Products
@@ -179,11 +179,6 @@ Public Class Response
 
 End Class
 
-
-Public Class LazyLoader
-    Inherits SingletonObject(Of LazyLoader)
-
-End Class
 
 Public Class ShopData_Response
     Inherits JsonObject

@@ -17,7 +17,7 @@ Namespace My
         
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()>  _
         Protected Overrides Sub OnCreateMainForm()
-            Me.MainForm = Global.Frm_Main
+            Me.MainForm = Global.Erp2.Frm_Main
         End Sub
     End Class
 End Namespace

@@ -20,6 +20,9 @@ Public NotInheritable Class SingletonOtherObject(Of T As New)
     End Property
 End Class
 
+''' <summary>A function from a source value to a result.</summary>
+Public Delegate Function SourceFunc(Of TIn, TOut)(source As TIn) As TOut
+
 ''' <summary>
 ''' Description texts on enum members, with an optional key ("CnName", "En", ...).
 ''' </summary>

@@ -31,6 +31,11 @@ Namespace Sy.Data
             Return JsonConvert.SerializeObject(obj, Settings)
         End Function
 
+        ''' <summary>The same JSON as ToJson(obj).</summary>
+        Public Shared Function Serialize(obj As Object) As String
+            Return ToJson(obj)
+        End Function
+
         Public Shared Function Deserialize(Of T)(json As String) As T
             Return JsonConvert.DeserializeObject(Of T)(json, Settings)
         End Function

@@ -6,6 +6,9 @@ Namespace Sy
         ''' <summary>Cookies sent with every page request; Nothing sends none.</summary>
         Public Property Cookie As Net.CookieContainer
 
+        ''' <summary>The proxy provider account the user confirmed; Nothing when none is set.</summary>
+        Public Property Proxy As Net.ProxyService
+
         Private Const UserAgent = "Mozilla/5.0 (Windows NT 10.0; WOW64) AppleWebKit/537.36 (KHTML, like Gecko) Chrome/70.0.3538.25 Safari/537.36"
         Private Const Accept = "text/html,application/xhtml+xml,application/xml;q=0.9,image/webp,image/apng,*/*;q=0.8"
 
@@ -19,6 +22,36 @@ Namespace Sy
                     Return Net.Mod_HTTP.Get(url, userAgent:=UserAgent, accept:=Accept, cookies:=Cookie, encoding:=encoding)
                 End If
                 Return Net.Mod_HTTP.Post(url, post.GetBytes, userAgent:=UserAgent, contentType:=post.ContentType, accept:=Accept, cookies:=Cookie, encoding:=encoding)
+            Catch ex As Exception
+                Return ""
+            End Try
+        End Function
+
+        ''' <summary>
+        ''' The page at url as GetHtml fetches it, but on a direct connection: no proxy, not even the
+        ''' system's; empty when the request fails.
+        ''' </summary>
+        Public Function GetHtmlWithoutProxy(url As String, Optional post As Net.Data.PostDataBuilder = Nothing, Optional encoding As Encoding = Nothing) As String
+            Try
+                Dim direct As Action(Of System.Net.HttpWebRequest) = Sub(r) r.Proxy = Nothing
+                If post Is Nothing Then
+                    Return Net.Mod_HTTP.Get(url, userAgent:=UserAgent, accept:=Accept, cookies:=Cookie, encoding:=encoding, setRequest:=direct)
+                End If
+                Return Net.Mod_HTTP.Post(url, post.GetBytes, userAgent:=UserAgent, contentType:=post.ContentType, accept:=Accept, cookies:=Cookie, encoding:=encoding, setRequest:=direct)
+            Catch ex As Exception
+                Return ""
+            End Try
+        End Function
+
+        Private Const MobileUserAgent = "Mozilla/5.0 (iPhone; CPU iPhone OS 12_0 like Mac OS X) AppleWebKit/605.1.15 (KHTML, like Gecko) Version/12.0 Mobile/15E148 Safari/604.1"
+
+        ''' <summary>The page at url as a phone's browser asks for it (mobile user agent); empty when the request fails.</summary>
+        Public Function GetHtmlMobile(url As String, Optional post As Net.Data.PostDataBuilder = Nothing, Optional encoding As Encoding = Nothing) As String
+            Try
+                If post Is Nothing Then
+                    Return Net.Mod_HTTP.Get(url, userAgent:=MobileUserAgent, accept:=Accept, cookies:=Cookie, encoding:=encoding)
+                End If
+                Return Net.Mod_HTTP.Post(url, post.GetBytes, userAgent:=MobileUserAgent, contentType:=post.ContentType, accept:=Accept, cookies:=Cookie, encoding:=encoding)
             Catch ex As Exception
                 Return ""
             End Try

@@ -16,5 +16,10 @@ Namespace Sy
             Dim value As Double
             Return Double.TryParse(text, value)
         End Function
+
+        ''' <summary>True when o is Nothing.</summary>
+        Public Shared Function IsNothing(o As Object) As Boolean
+            Return o Is Nothing
+        End Function
     End Class
 End Namespace

@@ -102,6 +102,39 @@ Namespace Sy.Net
             Return Post(url, If(encoding, Encoding.UTF8).GetBytes(If(data, "")), referer, host, userAgent, contentType, accept, isAjax, allowAutoRedirect, cookies, encoding, setRequest, proxy, readResponse, timeout)
         End Function
 
+        ''' <summary>Posts text, encoded as UTF-8, with these cookies.</summary>
+        Public Function Post(url As String, data As String, cookies As System.Net.CookieContainer) As String
+            Return Request("POST", url, Encoding.UTF8.GetBytes(If(data, "")), cookies:=cookies)
+        End Function
+
+        ''' <summary>
+        ''' The page at url: posted with the body of post (sent with its content type unless contentType
+        ''' is given), or fetched with GET when post is Nothing. A failed request throws.
+        ''' </summary>
+        Public Function GetHtml(url As String, post As Data.PostDataBuilder, Optional referer As String = Nothing, Optional host As String = Nothing,
+                                Optional userAgent As String = Nothing, Optional contentType As String = Nothing,
+                                Optional accept As String = Nothing, Optional isAjax As Boolean = False,
+                                Optional allowAutoRedirect As Boolean = True, Optional cookies As System.Net.CookieContainer = Nothing,
+                                Optional encoding As Encoding = Nothing, Optional setRequest As Action(Of HttpWebRequest) = Nothing,
+                                Optional proxy As IWebProxy = Nothing, Optional readResponse As Func(Of HttpWebResponse, Stream, String) = Nothing,
+                                Optional timeout As Integer = 0) As String
+            If post Is Nothing Then
+                Return Request("GET", url, Nothing, referer, host, userAgent, contentType, accept, isAjax, allowAutoRedirect, cookies, encoding, setRequest, proxy, readResponse, timeout)
+            End If
+            Return Request("POST", url, post.GetBytes, referer, host, userAgent, If(contentType, post.ContentType), accept, isAjax, allowAutoRedirect, cookies, encoding, setRequest, proxy, readResponse, timeout)
+        End Function
+
+        ''' <summary>GetHtml, made up to tries times while it fails; "" when every try fails.</summary>
+        Public Function TryGetHtml(url As String, post As Data.PostDataBuilder, Optional referer As String = Nothing, Optional host As String = Nothing,
+                                   Optional userAgent As String = Nothing, Optional contentType As String = Nothing,
+                                   Optional accept As String = Nothing, Optional isAjax As Boolean = False,
+                                   Optional allowAutoRedirect As Boolean = True, Optional cookies As System.Net.CookieContainer = Nothing,
+                                   Optional encoding As Encoding = Nothing, Optional setRequest As Action(Of HttpWebRequest) = Nothing,
+                                   Optional proxy As IWebProxy = Nothing, Optional readResponse As Func(Of HttpWebResponse, Stream, String) = Nothing,
+                                   Optional timeout As Integer = 0, Optional tries As Integer = 1) As String
+            Return [Try](Function() GetHtml(url, post, referer, host, userAgent, contentType, accept, isAjax, allowAutoRedirect, cookies, encoding, setRequest, proxy, readResponse, timeout), tries)
+        End Function
+
         ''' <summary>Runs func up to tries times, until check (when given) accepts its result.</summary>
         Public Function [Try](func As Func(Of String), Optional tries As Integer = 3, Optional check As Func(Of String, Boolean) = Nothing) As String
             Dim result As String = Nothing

@@ -145,6 +145,9 @@ Namespace Sy
         Public Function Replace(oldValue As System.String, newValue As System.String) As [String]
             Return Value.Replace(oldValue, newValue)
         End Function
+        Public Function Insert(startIndex As Integer, s As System.String) As [String]
+            Return Value.Insert(startIndex, s)
+        End Function
         Public Function RegReplace(pattern As System.String, replacement As System.String) As [String]
             Return Regex.Replace(Value, pattern, replacement)
         End Function
