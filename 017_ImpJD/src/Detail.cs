@@ -573,9 +573,10 @@ namespace Imp_JD
                 if (categoryTemp.Contains(cateGeShi))
                 {
                     // Breadcrumb segments are joined with ">" into CategoryDetail, and Category
-                    // ends as the last segment. CategoryDetail is appended to, so calling Deal
-                    // twice repeats the path.
+                    // ends as the last segment. CategoryDetail starts afresh, so a page read
+                    // again gives the path once.
                     Sy.String[] categoryList = categoryTemp.Split(cateGeShi);
+                    CategoryDetail = "";
                     foreach (var item in categoryList)
                     {
                         var geshi1 = "<a href=";

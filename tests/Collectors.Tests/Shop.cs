@@ -29,6 +29,8 @@ namespace Collectors.Tests
         public readonly string Root;
         /// <summary>The path and query of each request, in order.</summary>
         public readonly List<string> Requests = new List<string>();
+        /// <summary>The body of each request that has one (a POST), in order.</summary>
+        public readonly List<string> Bodies = new List<string>();
 
         /// <param name="pages">path → file name under Pages/</param>
         public ShopSite(string host, params (string path, string file)[] pages)
@@ -61,6 +63,9 @@ namespace Collectors.Tests
                 HttpListenerContext ctx;
                 try { ctx = Listener.GetContext(); } catch (Exception) { return; }
                 lock (Requests) Requests.Add(ctx.Request.Url.PathAndQuery);
+                if (ctx.Request.HasEntityBody)
+                    using (var reader = new StreamReader(ctx.Request.InputStream))
+                        lock (Bodies) Bodies.Add(reader.ReadToEnd());
                 string file;
                 if (Pages.TryGetValue(ctx.Request.Url.AbsolutePath, out file))
                 {
@@ -126,6 +131,36 @@ namespace Collectors.Tests
                 if (!Platforms.Instance.GetPlatformItems().Cast<PlatformRegInfo>().Any(r => r.Collecte.Platform == collecte.Platform))
                     Platforms.Instance.Reg(adapter, collecte);
             }
+        }
+
+        /// <summary>
+        /// The list stage of the program's collect routine for a task: its adapter clears the
+        /// task's products and collects its list pages. Returns the progress values reported.
+        /// </summary>
+        public static List<string> CollectListPages(Model_Task task, List<string> log)
+        {
+            var progress = new List<string>();
+            task.Adapter.Clear();
+            Assert.True(task.Adapter.DealListPage((p, isState) => progress.Add(p), log.Add, null));
+            return progress;
+        }
+
+        /// <summary>
+        /// The detail stage of the program's collect routine (for a task not being resumed): the
+        /// collect times of the task's products are emptied, then each product is dealt.
+        /// </summary>
+        public static void CollectDetails(Model_Task task)
+        {
+            task.Adapter.EdtCollectTime();
+            foreach (var product in OpenProducts<INF_Detail_Function>(task))
+                task.Adapter.Deal(product);
+        }
+
+        /// <summary>The task's products the program then collects: those without a collect time.</summary>
+        public static List<T> OpenProducts<T>(Model_Task task)
+        {
+            var open = new SqlCondition { Where = new WhereCondition("Task", task).Add("CollectTime", null) };
+            return task.Adapter.GetProductsByCondition(open).Cast<T>().ToList();
         }
     }
 }

@@ -266,14 +266,15 @@ namespace Imp_Flipkart
             if (html.Contains(starter))
             {
                 var DescriptionKv = Page.Split(starter, StringSplitOptions.None).ToList();
+                Sketch = "";
                 foreach (var item in DescriptionKv)
                 {
                     if (item.Contains(removestarter))
                     {
                         string text = item.Before(removestarter);
                         text = text.Replace("</span><span>", ":").Replace("</span>", "");
-                        // Sketch is appended to, not reset, so calling Deal again on the same
-                        // object repeats the entries.
+                        // The highlights are joined with "|"; Sketch starts afresh above, so a
+                        // page read again gives them once.
                         if (!string.IsNullOrEmpty(Sketch))
                         {
                             Sketch += "|";
@@ -435,6 +436,7 @@ namespace Imp_Flipkart
                 var items = "item";
                 if (CatgoryHtml.Contains(items))
                 {
+                    CategoryDetail = "";
                     var CatgoryHtmlValue = CatgoryHtml.Split(items, StringSplitOptions.None);
                     foreach (var CatgoryItem in CatgoryHtmlValue)
                     {

@@ -38,10 +38,11 @@ namespace Imp_Globalsources
                 else
                 {
                     string key = "?";
+                    if (!task.IsUrl.Contains(key)) task.IsUrl += key;
                     if (task.IsUrl.Contains(key)) {
                         var _index = task.IsUrl.IndexOf(key);
-                        // Without prodNo, the parameter is inserted just after "?". A URL with
-                        // neither "&prodNo=" nor "?" is fetched unchanged on every page.
+                        // Without prodNo, the parameter is inserted just after "?", which a URL
+                        // without a query gets first.
                         task.IsUrl = task.IsUrl.Insert(_index + 1, string.Format("{0}{1}{2}", prodNo, 80 * i, end));
                     }
                 }

@@ -567,13 +567,14 @@ namespace Imp_Lightinthebox
                     if (ProductCategory.Contains(item_start))
                     {
                         Sy.String[] item_list = ProductCategory.Split(item_start);
+                        CategoryDetail = "";
                         foreach (Sy.String item in item_list)
                         {
                             string name_start = "\"name\":\"", name_end = "\"";
                             if (item.ContainsAll(name_start, name_end))
                             {
-                                // CategoryDetail is not cleared first, so parsing the same record
-                                // twice appends the path again.
+                                // CategoryDetail starts afresh above, so parsing the same record
+                                // twice gives the path once.
                                 if (CategoryDetail != null && CategoryDetail.Length > 0)
                                 {
                                     CategoryDetail += ">";
