@@ -17,20 +17,21 @@ Public Class Detail
 
         ''' <summary>
         ''' Page is only handed to Nop; DomPage is the text that gets parsed. With a String
-        ''' argument, Deal(DomPage, Nothing) resolves to the public Deal(Page As String, UILog)
+        ''' argument, Deal(DomPage) resolves to the public Deal(Page As String, UILog)
         ''' overload.
         ''' </summary>
         Public Sub Deal(Page As String, DomPage As String, Optional UILog As Action(Of String) = Nothing) Implements INF_Detail_Function.Deal
             If IsNothing(UILog) Then
             End If
             Nop(Page, UILog)
-            Deal(DomPage, Nothing)
+            Deal(DomPage)
         End Sub
 
         Public Sub DealDom(Page As String, Optional UILog As Action(Of String) = Nothing) Implements INF_Detail_Function.DealDom
             Nop(Page, UILog)
         End Sub
 
+    <SQLEnumKey(SQLKey.Task)>
     Public Property Task As Model_Task Implements INF_Detail_Property.Task
 #Region "Defind"
     Public Sub New()
@@ -67,7 +68,7 @@ Public Class Detail
 
     Private _CollectTime As String
 
-    Public Property CollectTime As String
+    Public Property CollectTime As String Implements INF_Detail_Property.CollectTime
         Get
             Return _CollectTime
         End Get
@@ -80,7 +81,7 @@ Public Class Detail
     End Property
 
     <UIAdapter(Title:="URL", Width:=120)>
-    Public Property Url As String Implements INF_Detail_Property.DetailUrl
+    Public Property Url As String Implements INF_Detail_Property.Url
 
 
     Public Property Name As String Implements INF_Detail_Property.Name
@@ -99,7 +100,7 @@ Public Class Detail
 #End Region
 
     <UIAdapter(Title:="属性", Width:=200)>
-    Public ReadOnly Property AttributesJson As String
+    Public ReadOnly Property AttributesJson As String Implements INF_Detail_Property.AttributesJson
         Get
             Return JsonObject.ToJson(Attributes)
         End Get
@@ -252,7 +253,7 @@ Public Class Detail
             ' This is reset to Nothing on every attempt before ConvertUrl fills it.
             Dim strPageUrl As String = Nothing
             Task.GetCollecte.ConvertUrl(Url, strPageUrl)
-            DescriptionAfter = GetHtml(strPageUrl, Nothing, Nothing)
+            DescriptionAfter = Global_Fun.GetHtml(strPageUrl, Nothing, Nothing)
             jk += 1
         Loop Until jk >= 5 OrElse Not DescriptionAfter.Contains(ReE)
         ' Only URLs containing ".ebay." are parsed. For any other URL, the fetched page is
@@ -337,7 +338,7 @@ Public Class Detail
                     Attributes = New List(Of Inf_Collecting.Attribute)
                     For Each menu In ItemVariations_Object.itmVarModel.menuModels
                         Dim values = New List(Of String)
-                        If menu.hasPictures And PageImages.Count > 0 Then
+                        If menu.hasPictures AndAlso PageImages?.Count > 0 Then
                             ' When several menus have pictures, the last one seen decides
                             ' which trait the variation images follow.
                             ItemVariations_Title_Reg = menu.name
@@ -459,7 +460,7 @@ Public Class Detail
             If str_desc_div.ContainsAll(url_Reg, url_Reg_End) Then
                 ' The first src=" value inside desc_div is taken as the description URL.
                 Dim descUrl As Sy.String = str_desc_div.Mid(url_Reg, url_Reg_End)
-                Dim str_page_Desc As Sy.String = GetHtml(descUrl, Nothing, Nothing)
+                Dim str_page_Desc As Sy.String = Global_Fun.GetHtml(descUrl, Nothing, Nothing)
                 Dim Ebay_Desc As String = "<!-- Summary Starts Here -->"
                 Dim Ebay_Desc_End As String = "<!-- Summary Ends Here -->"
                 Dim Ebay_Desc_line_Regbr As String = "line-height: 115%;"">"
@@ -571,15 +572,15 @@ Public Class Detail
                 End If
             Next
             If strp.Count() > 0 Then
-                For Each Str In strp
+                For Each kv In strp
                     ' Line feeds and tabs are dropped from values. Repeated labels are merged,
                     ' so "Color: Red" and "Color: Blue" become "Red,Blue".
-                    Dim val As String = Str.Value.Replace(vbLf, "").Replace(vbTab, "")
+                    Dim val As String = kv.Value.Replace(vbLf, "").Replace(vbTab, "")
 
-                    If (Descs.ContainsKey(Str.Key)) Then
-                        Descs(Str.Key) += $",{val}"
+                    If (Descs.ContainsKey(kv.Key)) Then
+                        Descs(kv.Key) += $",{val}"
                     Else
-                        Descs.Add(Str.Key, val)
+                        Descs.Add(kv.Key, val)
                     End If
                 Next
 
@@ -751,8 +752,8 @@ Public Class Detail
         End If
         System.Diagnostics.Debug.Print(Sold)
         ' The greedy match runs from the first digit to the last digit. "1,234 sold" gives
-        ' "1,234", which becomes 1234.
-        Dim reg As New Regex("[0-9].*[0-9]")
+        ' "1,234", which becomes 1234; "7 sold" gives 7.
+        Dim reg As New Regex("[0-9](.*[0-9])?")
         Dim m As Match = reg.Match(Sold)
         If m.Groups(0).Value.Length > 0 Then
             Dim Sold__Number As Double = CDbl(m.Groups(0).Value.Replace(",", ""))
@@ -990,6 +991,7 @@ Public Class Detail
 
     Private mUploadResult As UploadResult = Nothing
 
+    <SQLEnumKey(SQLKey.UploadResult)>
     Public Property UploadResult As UploadResult Implements INF_Detail_Property.UploadResult
         Get
             Return mUploadResult
@@ -1008,7 +1010,7 @@ Public Class Detail
 #Region "Color"
 
     <Sy.UI.Common.Color(True)>
-    Public Function GetColor() As System.Drawing.Color Implements INF_Detail_Property.GetColor
+    Public Function GetColor() As System.Drawing.Color
         Return SingletonOtherObject(Of Cls_DefaultProperty).Instance.GetColor(Me)
     End Function
 

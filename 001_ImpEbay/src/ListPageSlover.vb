@@ -221,8 +221,8 @@ Public Class ListPageSlover
     End Sub
 
     ''' <summary>
-    ''' Returns NotFound when the phrase is absent. If the phrase is present but no closing
-    ''' quote follows, the raw remainder is returned as is.
+    ''' Returns NotFound when the phrase is absent. The title is the text of the tag that
+    ''' carries the phrase; if no tag text follows, the raw remainder is returned as is.
     ''' </summary>
     Private Shared Function GetHK_Title_Ebay(ByVal str As String) As String
         Dim result = NotFound
@@ -231,8 +231,8 @@ Public Class ListPageSlover
             ' so text after a repeated marker is not seen. The same holds for every Split(x,
             ' marker)(1) in this class.
             result = Split(str, "title=""按一下圖片以檢視")(1)
-            If result.Contains("""") Then
-                Return Encode.RemoveEscape_HTML(Split(result, """")(0).Trim())
+            If result.Contains(">") AndAlso result.Contains("<") Then
+                Return Encode.RemoveEscape_HTML(Split(Split(result, ">")(1), "<")(0).Trim())
             End If
         End If
         Return result
@@ -439,8 +439,8 @@ Public Class ListPageSlover
         ElseIf html.ContainsAll(KeyList, KeyItem) Then
             'https://www.ebay.com.au/itm/TARLTON-Womens-Long-Line-Culotte-Pant-Black-Size-10-/202015725013
             Dim KeySub = html.After(KeyList)
-            ' Element 0 is the page text before the first item marker and is skipped.
-            Dim arr = html.Split(KeyItem, StringSplitOptions.None)
+            ' Element 0 is the list text before the first item marker and is skipped.
+            Dim arr = KeySub.Split(KeyItem, StringSplitOptions.None)
             For Cnt = 1 To arr.Length - 1
                 Dim arrItem = arr(Cnt)
                 Dim strKey_URL1 As String = "href="""

@@ -18,7 +18,7 @@ Public Class Detail
 
     Inherits SqlObject(Of Detail)
 
-    Implements IMaxSaleValue, INF_Detail_Property, INF_Detail_Function
+    Implements IMaxSaleValue, INF_Detail_Property, INF_Detail_Function, INF_HasTask
 
     Public Sub New()
 
@@ -90,7 +90,7 @@ Public Class Detail
     End Property
 
     <UIAdapter(Title:="URL")>
-    Public Property DetailUrl As String Implements INF_Detail_Property.DetailUrl
+    Public Property DetailUrl As String
     Public Property ProductId As String
 
     Private _PID As String = Nothing
@@ -147,13 +147,14 @@ Public Class Detail
 
     End Property
 
+    <SQLEnumKey(SQLKey.Task)>
     Public Property Task As Inf_Collecting.Model_Task Implements INF_Detail_Property.Task, INF_HasTask.Task
     '''<AliExpress 名称
     Public Property Name As String Implements INF_Detail_Property.Name
     Public Property ExportSize As String Implements INF_Detail_Property.ExportSize
 
     <UIAdapter(Title:="属性", Width:=95)>
-    Public ReadOnly Property AttributesJson As String
+    Public ReadOnly Property AttributesJson As String Implements INF_Detail_Property.AttributesJson
         Get
             Return Sy.Data.JsonObject.ToJson(Attributes)
         End Get
@@ -268,7 +269,7 @@ Public Class Detail
     ''' </summary>
     ''' <param name="Page"></param>
     ''' <param name="UILog"></param>
-    Public Sub DealDom(Page As String, Optional UILog As Action(Of String) = Nothing)
+    Public Sub DealDom(Page As String, Optional UILog As Action(Of String) = Nothing) Implements INF_Detail_Function.DealDom
         Nop(Page, UILog)
 
     End Sub
@@ -282,7 +283,7 @@ Public Class Detail
     Public Sub Deal(Page As String, DomPage As String, Optional UILog As Action(Of String) = Nothing) Implements INF_Detail_Function.Deal
         Nop(Page, UILog)
         ' Only DomPage is parsed; Page is not used.
-        Deal(DomPage, Nothing)
+        Deal(DomPage)
 
     End Sub
 
@@ -928,7 +929,7 @@ Public Class Detail
     ''' </summary>
     ''' <returns></returns>
     <Sy.UI.Common.Color(True)>
-    Public Function GetColor() As Color Implements INF_Detail_Property.GetColor
+    Public Function GetColor() As Color
         Return SingletonOtherObject(Of Cls_DefaultProperty).Instance.GetColor(Me)
     End Function
 

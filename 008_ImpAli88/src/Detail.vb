@@ -74,6 +74,7 @@ Public Class Detail
         End Set
     End Property
     Private mDetailUrl As String
+    <Sy.Data.SQLEnumKey(SQLKey.Task)>
     Public Property Task As Model_Task Implements INF_Detail_Property.Task
     Public Property Name As String Implements INF_Detail_Property.Name
 
@@ -103,7 +104,7 @@ Public Class Detail
     Public Property Price As List(Of String)
 
     <Sy.UI.Common.UIAdapter(title:="属性", width:=95)>
-    Public ReadOnly Property AttributesJson As String
+    Public ReadOnly Property AttributesJson As String Implements INF_Detail_Property.AttributesJson
         Get
             Return Sy.Data.JsonObject.ToJson(Me.Attributes)
         End Get
@@ -164,7 +165,7 @@ Public Class Detail
     ''' This depends on Url, which switches to the desktop form as soon as PID is set. It is
     ''' only reliable before parsing has assigned PID.
     ''' </summary>
-    Public ReadOnly Property IsMobile As Boolean Implements INF_Detail_Property.IsMobile
+    Public ReadOnly Property IsMobile As Boolean
         Get
             Return Me.Url.Contains("m.1688")
         End Get
@@ -1047,12 +1048,12 @@ Public Class Detail
     ''' </summary>
     ''' <remarks></remarks>
     Property Unit As UnitEnum Implements INF_Detail_Property.Unit
-    ReadOnly Property Unit_Str As String
+    ReadOnly Property Unit_Str As String Implements INF_Detail_Property.Unit_Str
         Get
             Return Me.Unit.ToString
         End Get
     End Property
-    ReadOnly Property Unit_Symbol As String
+    ReadOnly Property Unit_Symbol As String Implements INF_Detail_Property.Unit_Symbol
         Get
             Return Me.Unit.GetDescription
         End Get
@@ -1065,6 +1066,7 @@ Public Class Detail
     ''' As with CollectTime, the single-column write happens only once the object is Inited.
     ''' Before that, the value only sits in the field.
     ''' </summary>
+    <Sy.Data.SQLEnumKey(SQLKey.UploadResult)>
     Public Property UploadResult As UploadResult Implements INF_Detail_Property.UploadResult
         Get
             Return mUploadResult
@@ -1072,7 +1074,7 @@ Public Class Detail
         Set(value As UploadResult)
             mUploadResult = value
             If Me.Inited Then
-                Me.Edt(Detail_Key.UploadResult)
+                Me.Edt(SQLKey.UploadResult)
             End If
         End Set
     End Property
@@ -1086,7 +1088,7 @@ Public Class Detail
 
 
     <Sy.UI.Common.Color(True)>
-    Function GetColor() As Color Implements INF_Detail_Property.GetColor
+    Function GetColor() As Color
         Return Cls_DefaultProperty.Instance.GetColor(Me)
     End Function
 #End Region

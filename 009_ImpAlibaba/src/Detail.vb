@@ -10,7 +10,7 @@ Public Class Detail
 
     Private _CollectTime As String
 
-    Public Property CollectTime As String
+    Public Property CollectTime As String Implements INF_Detail_Property.CollectTime
         Get
             Return _CollectTime
         End Get
@@ -47,6 +47,7 @@ Public Class Detail
     ''' <summary>
     ''' 详情所属的采集器任务
     ''' </summary>
+    <Sy.Data.SQLEnumKey(SQLKey.Task)>
     Public Property Task As Inf_Collecting.Model_Task Implements INF_Detail_Property.Task
 
     Public Property Name As String Implements INF_Detail_Property.Name
@@ -74,7 +75,7 @@ Public Class Detail
 
 
     <UIAdapter(Title:="属性", Width:=95)>
-    Public ReadOnly Property AttributesJson As String
+    Public ReadOnly Property AttributesJson As String Implements INF_Detail_Property.AttributesJson
         Get
             Return Sy.Data.JsonObject.ToJson(Attributes)
         End Get
@@ -738,20 +739,20 @@ Public Class Detail
     ''' </summary>
     Public Property ExportColor As String Implements INF_Detail_Property.ExportColor
 
-    ReadOnly Property Colors As String() Implements INF_Detail_Function.Colors
+    ReadOnly Property Colors As String() Implements INF_Detail_Property.Colors
         Get
             Return AttributeHelper.Instance.GetColorInAtts(Attributes)
         End Get
     End Property
 
-    ReadOnly Property Sizes As String() Implements INF_Detail_Function.Sizes
+    ReadOnly Property Sizes As String() Implements INF_Detail_Property.Sizes
         Get
             Return AttributeHelper.Instance.GetSizeInAtts(Attributes)
         End Get
     End Property
 
 
-    Public ReadOnly Property PID As String Implements INF_Detail_Function.PID
+    Public ReadOnly Property PID As String Implements INF_Detail_Property.PID
         Get
             ' This takes the first run of 10 to 13 digits after a "/" in Url, without the slash.
             ' For example, .../1600123456789.html gives "1600123456789", and a longer run yields
@@ -763,20 +764,20 @@ Public Class Detail
     End Property
 
 
-    Public ReadOnly Property CnPlatform As String Implements INF_Detail_Function.CnPlatform
+    Public ReadOnly Property CnPlatform As String Implements INF_Detail_Property.CnPlatform
         Get
             Return Task.AdtPlatform().GetDescription
         End Get
     End Property
 
-    Public ReadOnly Property EnPlatform As String Implements INF_Detail_Function.EnPlatform
+    Public ReadOnly Property EnPlatform As String Implements INF_Detail_Property.EnPlatform
         Get
             Return Task.AdtPlatform.ToString
         End Get
     End Property
 
 
-    Public ReadOnly Property TaskName As String Implements INF_Detail_Function.TaskName
+    Public ReadOnly Property TaskName As String Implements INF_Detail_Property.TaskName
         Get
             Return Task.Name
         End Get
@@ -788,14 +789,14 @@ Public Class Detail
 #End Region
 
 
-    Function CloneByColor() As INF_Detail_Property() Implements INF_Detail_Function.CloneByColor
+    Function CloneByColor() As INF_Detail_Property() Implements INF_Detail_Property.CloneByColor
         Return AttributeHelper.Instance.CloneByOneAtt(Me, Colors,
                                        Sub(o, v)
                                            o.ExportColor = v
                                        End Sub)
     End Function
 
-    Function CloneBySize() As INF_Detail_Property() Implements INF_Detail_Function.CloneBySize
+    Function CloneBySize() As INF_Detail_Property() Implements INF_Detail_Property.CloneBySize
         Return AttributeHelper.Instance.CloneByOneAtt(Me, Sizes,
                                         Sub(o, a)
                                             o.ExportSize = a
@@ -810,85 +811,85 @@ Public Class Detail
         Return MyBase.MemberwiseClone()
     End Function
 
-    Public ReadOnly Property PageImageJson As String Implements INF_Detail_Function.PageImageJson
+    Public ReadOnly Property PageImageJson As String Implements INF_Detail_Property.PageImageJson
         Get
             Return Cls_DefaultProperty.Instance.Image_Json(Me)
         End Get
     End Property
 
-    Public ReadOnly Property PageImagesVerticalLine As String Implements INF_Detail_Function.PageImagesVerticalLine
+    Public ReadOnly Property PageImagesVerticalLine As String Implements INF_Detail_Property.PageImagesVerticalLine
         Get
             Return Cls_DefaultProperty.Instance.ImagesVerticalLine(Me)
         End Get
     End Property
 
-    Public ReadOnly Property PageImagesComma As String Implements INF_Detail_Function.PageImagesComma
+    Public ReadOnly Property PageImagesComma As String Implements INF_Detail_Property.PageImagesComma
         Get
             Return Cls_DefaultProperty.Instance.ImagesComma(Me)
         End Get
     End Property
 
-    Public ReadOnly Property PageImagesSemicolon As String Implements INF_Detail_Function.PageImagesSemicolon
+    Public ReadOnly Property PageImagesSemicolon As String Implements INF_Detail_Property.PageImagesSemicolon
         Get
             Return Cls_DefaultProperty.Instance.ImagesSemicolon(Me)
         End Get
     End Property
 
-    Public ReadOnly Property Description As String Implements INF_Detail_Function.Description
+    Public ReadOnly Property Description As String Implements INF_Detail_Property.Description
         Get
             Return Cls_DefaultProperty.Instance.Description_Html(Me, True)
         End Get
     End Property
 
-    Public ReadOnly Property DescriptionNoBrand As String Implements INF_Detail_Function.DescriptionNoBrand
+    Public ReadOnly Property DescriptionNoBrand As String Implements INF_Detail_Property.DescriptionNoBrand
         Get
             Return Cls_DefaultProperty.Instance.Description_Html(Me, False)
         End Get
     End Property
 
-    Public ReadOnly Property AllImages As List(Of String) Implements INF_Detail_Function.AllImages
+    Public ReadOnly Property AllImages As List(Of String) Implements INF_Detail_Property.AllImages
         Get
             Return Cls_DefaultProperty.Instance.AllImage(Me)
         End Get
     End Property
 
-    Public ReadOnly Property AllImagesWithInfo As List(Of ImageInfo) Implements INF_Detail_Function.AllImagesWithInfo
+    Public ReadOnly Property AllImagesWithInfo As List(Of ImageInfo) Implements INF_Detail_Property.AllImagesWithInfo
         Get
             Return Cls_DefaultProperty.Instance.AllImagesWithInfo(Me)
         End Get
     End Property
 
-    Public ReadOnly Property Sketch_Html As String Implements INF_Detail_Function.Sketch_Html
+    Public ReadOnly Property Sketch_Html As String Implements INF_Detail_Property.Sketch_Html
         Get
             Return Cls_DefaultProperty.Instance.Sketch_Html(Me)
         End Get
     End Property
 
-    Public ReadOnly Property AllImageJson As String Implements INF_Detail_Function.AllImageJson
+    Public ReadOnly Property AllImageJson As String Implements INF_Detail_Property.AllImageJson
         Get
             Return Cls_DefaultProperty.Instance.AllImage_Json(Me)
         End Get
     End Property
 
 
-    Public ReadOnly Property Description_Kv_Json As String Implements INF_Detail_Function.Description_Kv_Json
+    Public ReadOnly Property Description_Kv_Json As String Implements INF_Detail_Property.Description_Kv_Json
         Get
             Return Cls_DefaultProperty.Instance.Description_Json(Me)
         End Get
     End Property
 
     ''' <summary>该属性可能会序列化至JSON而需要的数据</summary>
-    Public Property Products As List(Of VariantAttr) Implements INF_Detail_Function.Products
+    Public Property Products As List(Of VariantAttr) Implements INF_Detail_Property.Products
 
-    Public Function GetImageName(URL As String) As String Implements INF_Detail_Function.GetImageName
+    Public Function GetImageName(URL As String) As String Implements INF_Detail_Property.GetImageName
         Return Cls_DefaultProperty.Instance.GetImageName(Me, URL)
     End Function
 
-    Public Function GetImageSavePath(URL As ImageInfo, p As Boolean, t As Boolean, i As Boolean, m As Boolean) As String Implements INF_Detail_Function.GetImageSavePath
+    Public Function GetImageSavePath(URL As ImageInfo, p As Boolean, t As Boolean, i As Boolean, m As Boolean) As String Implements INF_Detail_Property.GetImageSavePath
         Return Cls_DefaultProperty.Instance.GetImageSavePath(Me, URL, p, t, i, m)
     End Function
 
-    Public ReadOnly Property PriceValue As String Implements INF_Detail_Function.PriceValue
+    Public ReadOnly Property PriceValue As String Implements INF_Detail_Property.PriceValue
         Get
             Return Cls_DefaultProperty.Instance.PriceValue(Me)
         End Get
@@ -896,13 +897,13 @@ Public Class Detail
 
     Public Property Unit As UnitEnum Implements INF_Detail_Property.Unit
 
-    Public ReadOnly Property Unit_Str As String Implements INF_Detail_Function.Unit_Str
+    Public ReadOnly Property Unit_Str As String Implements INF_Detail_Property.Unit_Str
         Get
             Return Me.Unit.ToString
         End Get
     End Property
 
-    Public ReadOnly Property Unit_Symbol As String Implements INF_Detail_Function.Unit_Symbol
+    Public ReadOnly Property Unit_Symbol As String Implements INF_Detail_Property.Unit_Symbol
         Get
             Return Me.Unit.GetDescription
         End Get
@@ -916,6 +917,7 @@ Public Class Detail
     Public Property CategoryDetail As String Implements INF_Detail_Property.CategoryDetail
 
     ''' <summary>上传结果</summary>
+    <Sy.Data.SQLEnumKey(SQLKey.UploadResult)>
     Public Property UploadResult() As UploadResult Implements INF_Detail_Property.UploadResult
         Get
             Return mUploadResult
@@ -924,7 +926,7 @@ Public Class Detail
             mUploadResult = Value
             If MyBase.Inited Then
                 ' As with CollectTime, the edit is recorded only once MyBase.Inited is true. A new
-                ' object starts as NotUpload.
+                ' object starts as Nop.
                 Edt(2)
             End If
         End Set
@@ -933,7 +935,7 @@ Public Class Detail
     Private mUploadResult As UploadResult = UploadResult.Nop
 
     <Color(True)>
-    Public Function GetColor() As System.Drawing.Color Implements INF_Detail_Function.GetColor
+    Public Function GetColor() As System.Drawing.Color
         Return Cls_DefaultProperty.Instance.GetColor(Me)
     End Function
 

@@ -356,7 +356,7 @@ Public Class ListPageSlover : Inherits SingletonObject(Of ListPageSlover) : Impl
         If html.Contains("sstitle") Then
             tempstr = Split(html, "sstitle")(1)
             If tempstr.Contains("num") Then
-                tempstr = Split(html, "num")(1)
+                tempstr = Split(tempstr, "num")(1)
                 If tempstr.Contains("title=""") Then
                     tempstr = Split(tempstr, "title=""")(1)
                     If tempstr.Contains("""") Then
@@ -368,7 +368,7 @@ Public Class ListPageSlover : Inherits SingletonObject(Of ListPageSlover) : Impl
             '<i class="ui2-icon-skip tin-icon"></i>
             tempstr = Split(html, "stitle")(1)
             If tempstr.Contains("ui2-icon-skip") Then
-                tempstr = Split(html, "ui2-icon-skip")(1)
+                tempstr = Split(tempstr, "ui2-icon-skip")(1)
                 If tempstr.Contains("</i>") Then
                     tempstr = Split(tempstr, "</i>")(1)
                     If tempstr.Contains("</div>") Then

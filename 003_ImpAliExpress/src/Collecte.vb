@@ -1,0 +1,117 @@
+Imports Inf_Collecting
+Imports Inf_AliExpress
+Imports Sy.Data
+
+''' <summary>
+''' 速卖通平台入口: list pages go through ListPageSlover (010's Api parses them), detail pages
+''' through Detail itself.
+''' </summary>
+Public Class Collecte
+    Inherits SingletonObject(Of Collecte)
+    Implements INF_Collecte
+
+    Public ReadOnly Property ListPageSlover As INF_ListPageSlover Implements INF_Collecte.ListPageSlover
+        Get
+            Return SingletonOtherObject(Of ListPageSlover).Instance
+        End Get
+    End Property
+
+    Public ReadOnly Property DetailSlover As INF_DetailSlover Implements INF_Collecte.DetailSlover
+        Get
+            Return SingletonOtherObject(Of DetailSlover).Instance
+        End Get
+    End Property
+
+    Public ReadOnly Property PidName As String Implements INF_Collecte.PidName
+        Get
+            Return "ProductId"
+        End Get
+    End Property
+
+    Public ReadOnly Property PidAbbreviation As String Implements INF_Collecte.PidAbbreviation
+        Get
+            Return "ProductId"
+        End Get
+    End Property
+
+    Public ReadOnly Property Platform As Platform Implements INF_Collecte.Platform
+        Get
+            Return Inf_Collecting.Platform.AliExpress
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The products, and the proxy settings Detail and ListPageSlover read.
+    ''' </summary>
+    Public ReadOnly Property CreateSQL As String Implements INF_Collecte.CreateSQL
+        Get
+            Return CreateSQLBuilder(Of Detail, Config).CreateSQL()
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Expects an already lowercased URL; every site of aliexpress.com passes.
+    ''' </summary>
+    Public Function CheckFormURL(LowerUrl As String) As Boolean Implements INF_Collecte.CheckFormURL
+        Return LowerUrl.Contains(".aliexpress.")
+    End Function
+
+    ''' <summary>
+    ''' An "/item/" path is a product page (https://www.aliexpress.com/item/{ProductId}.html);
+    ''' every other URL is a list page.
+    ''' </summary>
+    Public Function GetPageTypeFormUrl(LowerUrl As String) As PageType Implements INF_Collecte.GetPageTypeFormUrl
+        If LowerUrl.Contains("/item/") Then
+            Return PageType.Detail
+        Else
+            Return PageType.List
+        End If
+    End Function
+
+    Public Function GetSupportedTaskMode() As Sy.Enum.Item() Implements INF_Collecte.GetSupportedTaskMode
+        Return Sy.Enum.GetItems(Of TaskMode)()
+    End Function
+
+    Public Function GetPageTypeTaskMode(item As Sy.Enum.Item) As PageType Implements INF_Collecte.GetPageTypeTaskMode
+        Select Case DirectCast(item, Sy.Enum.Item(Of TaskMode)).Enum
+            Case TaskMode.List
+                Return PageType.List
+            Case TaskMode.Detail
+                Return PageType.Detail
+            Case Else
+                Throw New NotSupportedException("本平台不支持的任务模式")
+        End Select
+    End Function
+
+    Public Function GetAllCountry() As Sy.Enum.Item() Implements INF_Collecte.GetAllCountry
+        Return Sy.Enum.GetItems(Of Country)()
+    End Function
+
+    Public Function GetDomainFromCountry(item As Sy.Enum.Item) As String Implements INF_Collecte.GetDomainFromCountry
+        Dim c = DirectCast(item, Sy.Enum.Item(Of Country))
+        Return "https://" & c.Enum.ToString.Replace("_", ".") & "/"
+    End Function
+
+    ''' <summary>
+    ''' A line of the ID file: a ProductId, or a product page URL of the site.
+    ''' </summary>
+    Public Function ImportDetail(task As Model_Task, str As String, uILog As Mod_GlobalVariables.LogSub) As Boolean Implements INF_Collecte.ImportDetail
+        If Not str.ToLower.Contains("http") Then
+            str = String.Format("https://www.aliexpress.com/item/{0}.html", str.Trim)
+        ElseIf Not CheckFormURL(str.ToLower) OrElse GetPageTypeFormUrl(str.ToLower) <> PageType.Detail Then
+            uILog("平台校验不通过" & str)
+            Return False
+        End If
+        ' The constructor stores the product itself.
+        Dim model As New Detail(task, str)
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' No conversion is done: the URL is copied through unchanged and False is returned.
+    ''' </summary>
+    Public Function ConvertUrl(targetUrl As Sy.String, ByRef tempURL As String) As Boolean Implements INF_Collecte.ConvertUrl
+        tempURL = targetUrl
+        Return False
+    End Function
+End Class

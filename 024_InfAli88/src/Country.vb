@@ -1,0 +1,6 @@
+''' <summary>
+''' The sites; each name is the host with "_" for ".".
+''' </summary>
+Public Enum Country
+    www_1688_com
+End Enum

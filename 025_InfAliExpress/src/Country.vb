@@ -1,0 +1,6 @@
+''' <summary>
+''' The sites; each name is the host with "_" for ".".
+''' </summary>
+Public Enum Country
+    www_aliexpress_com
+End Enum

@@ -1,0 +1,7 @@
+''' <summary>
+''' 任务模式: list pages, or detail pages imported from a file of product URLs.
+''' </summary>
+Public Enum TaskMode
+    List
+    Detail
+End Enum
