@@ -25,7 +25,7 @@ Partial Public Class Frm_Main
     ''' through Invoke before touching controls. Image rows hold an array of url, folder and file
     ''' path, which Download consumes one checked row at a time.
     ''' </summary>
-    Private Sub GTD_AddTask_Btn_Click(sender As Object, e As EventArgs)
+    Private Sub GTD_AddTask_Btn_Click(sender As Object, e As EventArgs) Handles GTD_AddTask_Btn.Click
         ' Read before any checks, so the value reflects the extension panel: 0 when it is
         ' disabled, at least 1 when enabled.
         Dim ExtendTaskPageCount As Integer = NUD_ExtTask_PageCount.Value
@@ -175,18 +175,18 @@ Finish:
         InitUIed = True
     End Sub
 
-    Private Sub AddTask_Mode_Country_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub AddTask_Mode_Country_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Cmb_Country.SelectedIndexChanged
         Dim cb As ComboBox = DirectCast(sender, ComboBox)
         ' Tag holds the delegate stored by AddTask_Mode_SelectedIndexChanged for the current
         ' platform; it turns the chosen country into the URL text.
         AddTask_Mode_0_url.Text = DirectCast(cb.Tag, GetUrlDel)(cb.SelectedItem)
     End Sub
 
-    Private Sub GTD_AddTask_Comment_CheckedChanged(sender As CheckBox, e As EventArgs)
+    Private Sub GTD_AddTask_Comment_CheckedChanged(sender As CheckBox, e As EventArgs) Handles Chk_ExtensionTask.CheckedChanged
         GTD_ExtTask.Enabled = sender.Checked
     End Sub
 
-    Private Sub AddTask_Mode_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub AddTask_Mode_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Cmb_TaskMode.SelectedIndexChanged
         Dim cb As ComboBox = DirectCast(sender, ComboBox)
         Dim itm = DirectCast(cb.SelectedItem, Sy.Enum.Item)
 
@@ -271,11 +271,41 @@ Finish:
         Txt_IDPath.Text = ""
     End Sub
 
-    Private Sub Frm_Main_FormClosed(sender As Object, e As FormClosedEventArgs)
+    ''' <summary>
+    ''' 启动: OEM信息, 日志, 注册各平台(InitUI的平台列表和建表都要用), 数据库(各平台的表和任务表),
+    ''' 物流, 阴影, 采集例程(Model_Task.Start调用), 无代理, 最后InitUI.
+    ''' </summary>
+    Private Sub Frm_Main_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        SetOEMInfo(Me)
+        DebugLog = AddressOf H6_Txt_Log.AppendLogOnThread
+        Trace.Listeners.Add(DebugTrace.Instance)
+
+        Platforms.Instance.Reg(New Adapter(Of Imp_Amazon.Detail), Imp_Amazon.Collecte.Instance)
+        Platforms.Instance.Reg(New Adapter(Of Imp_Alibaba.Detail), Imp_Alibaba.Collecte.Instance)
+        Platforms.Instance.Reg(New Adapter(Of Imp_Ali88.Detail), Imp_Ali88.Collecte.Instance)
+        Platforms.Instance.Reg(New Adapter(Of Imp_AliExpress.Detail), Imp_AliExpress.Collecte.Instance)
+        Platforms.Instance.Reg(New Adapter(Of Imp_Ebay.Detail), Imp_Ebay.Collecte.Instance)
+        Platforms.Instance.Reg(New Adapter(Of Imp_JD.Detail), Imp_JD.Collecte.Instance)
+        Platforms.Instance.Reg(New Adapter(Of Imp_Globalsources.Detail), Imp_Globalsources.Collecte.Instance)
+        Platforms.Instance.Reg(New Adapter(Of Imp_Lightinthebox.Detail), Imp_Lightinthebox.Collecte.Instance)
+        Platforms.Instance.Reg(New Adapter(Of Imp_Flipkart.Detail), Imp_Flipkart.Collecte.Instance)
+        Platforms.Instance.Reg(New Adapter(Of Imp_Jumia.Detail), Imp_Jumia.Collecte.Instance)
+
+        DB = New Sy.Data.SQLite(Function() Platforms.Instance.CreateSQL & SqlObject(Of Model_Task).GetCreateSQL, Path.Combine(ConfigPath, "Erp2.Dat"))
+        Abs_SQL.Default = DB
+        Logistics.Mod_Logistics.Init()
+        ShadowForm = RegisterShadowForm()
+        Dim Pauser As New ButtonPauseHandler(Nothing) With {.Button = But_Operation, .ResumeSuffix = "抓取", .Owner = Me}
+        Model_Task.Collector = Sub(Task, ListItem) Call New CollectTaskContext(Nothing) With {.ListItem = ListItem, .Pauser = Pauser}.Collect()
+        Global_Fun.Proxy = New Sy.Net.ProxyService(Mod_Proxy.ProxyType.None.GetDescription, Nothing, Nothing)
+        InitUI()
+    End Sub
+
+    Private Sub Frm_Main_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
         DB = Nothing
     End Sub
 
-    Private Sub GTD_AddTask_Comment__EnabledChanged(sender As Panel, e As EventArgs)
+    Private Sub GTD_AddTask_Comment__EnabledChanged(sender As Panel, e As EventArgs) Handles GTD_ExtTask.EnabledChanged
         If sender.Enabled Then
             ' When enabled, Value is set to 2 first, and raising Minimum to 1 then leaves it at 2.
             ' When disabled, Minimum drops to 0 before Value becomes 0, since a value below the
@@ -288,13 +318,13 @@ Finish:
         End If
     End Sub
 
-    Private Sub Lst_Task_ItemChecked(sender As Object, e As ItemCheckedEventArgs)
+    Private Sub Lst_Task_ItemChecked(sender As Object, e As ItemCheckedEventArgs) Handles Lst_Task.ItemChecked
         ' Delete and the operation button need at least one checked task.
         But_Del.Enabled = Lst_Task.CheckedItems.Count <> 0
         But_Operation.Enabled = Lst_Task.CheckedItems.Count <> 0
     End Sub
 
-    Private Sub Button2_Click(sender As Object, e As EventArgs)
+    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         If OpenFileDialog.ShowDialog = vbOK Then
             Txt_IDPath.Text = OpenFileDialog.FileName
         End If
@@ -302,7 +332,7 @@ Finish:
         End If
     End Sub
 
-    Private Sub Button6_Click(sender As Object, e As EventArgs)
+    Private Sub Button6_Click(sender As Object, e As EventArgs) Handles But_Del.Click
         If MsgBox("确定删除选中任务吗?", vbYesNo, "提示") = vbNo Then Return
         Dim Selected As New List(Of Model_Task)
         ' The task objects are gathered first and deleted in one call; the list is then rebuilt
@@ -315,7 +345,7 @@ Finish:
         LoadTaskView()
     End Sub
 
-    Private Sub Lst_Task_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub Lst_Task_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Lst_Task.SelectedIndexChanged
 
         If Lst_Task.SelectedItems.Count <> 0 Then
             But_ShowTaskData.Enabled = True
@@ -335,7 +365,7 @@ Finish:
             But_ShowTaskData.Enabled = False
         End If
     End Sub
-    Private Sub But_Stop_Click(sender As Object, e As EventArgs)
+    Private Sub But_Stop_Click(sender As Object, e As EventArgs) Handles But_Stop.Click
         If Lst_Task.SelectedItems.Count > 0 Then
             Dim SelTask = DirectCast(Lst_Task.SelectedItems(0).Tag, Model_Task)
             ' Only the task state changes here; the rebuilt list then displays it.
@@ -353,7 +383,7 @@ Finish:
         End If
     End Sub
 
-    Private Sub Button1_Click(sender As Button, e As EventArgs)
+    Private Sub Button1_Click(sender As Button, e As EventArgs) Handles But_Operation.Click
         ' The caption is both label and state: start, pause (while running) and resume share this
         ' suffix, so changing any caption text changes the behaviour.
         Const ResumeSuffix = "抓取"
@@ -438,7 +468,7 @@ Finish:
                    Item.SubItems(Col).Text = Str
                End Sub)
     End Sub
-    Private Sub But_Show_Click(sender As Object, e As EventArgs)
+    Private Sub But_Show_Click(sender As Object, e As EventArgs) Handles But_ShowTaskData.Click
         ' Opens a modal data view for the Model_Task of the selected row.
         Sy.UI.Common.ListViewHelper.SelectedItemExecuter(Lst_Task,
                                                 Sub(item)
@@ -446,7 +476,7 @@ Finish:
                                                     DataView.ShowDialog(Me, item.Tag, Frm_DataView.ShowType.Normal)
                                                 End Sub, 1)
     End Sub
-    Private Sub ComboBox4_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub ComboBox4_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox4.SelectedIndexChanged
         ListViewP.Items.Clear()
         Dim task = DirectCast(ComboBox4.SelectedItem, Model_Task)
         ' task is Nothing when no entry is selected; this check keeps it from being used.
@@ -483,14 +513,14 @@ Finish:
         End If
     End Sub
 
-    Private Sub CheckBox4_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CheckBox4_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox4.CheckedChanged
         ' sender is late-bound; its Checked value is copied to every image row.
         For i = 0 To ListViewP.Items.Count - 1
             ListViewP.Items(i).Checked = sender.Checked
         Next
     End Sub
 
-    Private Sub Button9_Click(sender As Object, e As EventArgs)
+    Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Click
         ' Each call starts one asynchronous download of the first checked row, so the value is how
         ' many downloads begin now; 3 with 5 rows checked starts 3 and leaves 2 checked.
         Dim Times = Me.NumericUpDown2.Value
@@ -562,7 +592,7 @@ Finish:
         Return tmpstr
     End Function
 
-    Private Sub Button5_Click(sender As Button, e As EventArgs)
+    Private Sub Button5_Click(sender As Button, e As EventArgs) Handles Button5.Click
         ' Disabled during the switch and re-enabled at the end; the caption decides whether
         ' threads are started or stopped.
         sender.Enabled = False
@@ -603,7 +633,7 @@ Finish:
         sender.Enabled = True
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs)
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         ReViewClear()
     End Sub
     Private Sub ReViewClear()
@@ -620,14 +650,14 @@ Finish:
         Next
     End Sub
 
-    Private Sub CheckBox2_CheckedChanged(sender As CheckBox, e As EventArgs)
+    Private Sub CheckBox2_CheckedChanged(sender As CheckBox, e As EventArgs) Handles CheckBox2.CheckedChanged
         For in1 = 0 To Ltv_SortTask.Items.Count - 1
             ' Checks or unchecks every keyword row to match the box.
             Ltv_SortTask.Items(in1).Checked = sender.Checked
         Next
     End Sub
 
-    Private Sub Button4_Click(sender As Object, e As EventArgs)
+    Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
         If MsgBox("确定删除选中任务吗?", vbYesNo, "提示") = vbNo Then Return
         Dim cou = Ltv_SortTask.CheckedItems.Count - 1
         ' Walks backwards because each removal shrinks CheckedItems; walking forwards would skip
@@ -638,12 +668,12 @@ Finish:
         Button4.Enabled = False
     End Sub
 
-    Private Sub ListViewProgress1_ItemChecked(sender As Object, e As ItemCheckedEventArgs)
+    Private Sub ListViewProgress1_ItemChecked(sender As Object, e As ItemCheckedEventArgs) Handles Ltv_SortTask.ItemChecked
         ' Delete is available only with checked keyword rows.
         Button4.Enabled = Ltv_SortTask.CheckedItems.Count <> 0
     End Sub
 
-    Private Sub Button3_Click(sender As Object, e As EventArgs)
+    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
         If Not OpenFileDialog1.ShowDialog = vbOK Then Return
         ' Only lines containing "keywords=" are imported; the whole line becomes the Tag URL.
         Dim sLines() As String = File.ReadAllText(OpenFileDialog1.FileName).Split({vbNewLine}, StringSplitOptions.None)
@@ -659,14 +689,14 @@ Finish:
         Next
     End Sub
 
-    Private Sub Btn_Test_Click(sender As Object, e As EventArgs)
+    Private Sub Btn_Test_Click(sender As Object, e As EventArgs) Handles Btn_Test.Click
         Frm_Logistics.Show()
     End Sub
 
-    Private Sub Button7_Click(sender As Object, e As EventArgs)
+    Private Sub Button7_Click(sender As Object, e As EventArgs) Handles Btn_TestYp.Click
     End Sub
 
-    Private Sub Head_4_Sort_Click(sender As Object, e As EventArgs)
+    Private Sub Head_4_Sort_Click(sender As Object, e As EventArgs) Handles Head_4_Sort.Click
         ' Reuses the task loader to fill the second list view.
         LoadTaskView(Lst_Task_listen)
     End Sub

@@ -11,7 +11,7 @@ Partial Public Class Frm_Main
     ''' its ut delegate through Sy.Threading.ThreadExecutor; the pause caption restores the controls
     ''' and aborts that executor.
     ''' </summary>
-    Private Sub BtnListenerStart_Click(sender As Object, e As EventArgs)
+    Private Sub BtnListenerStart_Click(sender As Object, e As EventArgs) Handles BtnListenerStart.Click
         Dim btn As Button = CType(sender, Button)
         Dim ctx As de = Nothing
         ' Both branches flip the caption, so its text is the only record of whether a run is
@@ -52,7 +52,7 @@ Partial Public Class Frm_Main
     ''' Opens the data view for the first selected monitor task in Sale mode; with nothing selected
     ''' it only shows a prompt.
     ''' </summary>
-    Private Sub Button7_Click_1(sender As Object, e As EventArgs)
+    Private Sub Button7_Click_1(sender As Object, e As EventArgs) Handles Button7.Click
         If Lst_Task_listen.SelectedItems.Count > 0 Then
             Dim frm As New Frm_DataView()
             frm.ShowDialog(Me, CType(Lst_Task_listen.SelectedItems(0).Tag, Model_Task), Frm_DataView.ShowType.Sale)
@@ -61,19 +61,19 @@ Partial Public Class Frm_Main
         End If
     End Sub
 
-    Private Sub NumThreshold_ValueChanged(sender As Object, e As EventArgs)
+    Private Sub NumThreshold_ValueChanged(sender As Object, e As EventArgs) Handles NumThreshold.ValueChanged
         Dim num As NumericUpDown = CType(sender, NumericUpDown)
         ' CLng rounds the Decimal to the nearest whole number, with halves going to the even
         ' value, before it is stored globally.
         Mod_GlobalVariables.MaxValue = CLng(num.Value)
     End Sub
 
-    Private Sub NumTimeInterval_ValueChanged(sender As Object, e As EventArgs)
+    Private Sub NumTimeInterval_ValueChanged(sender As Object, e As EventArgs) Handles NumTimeInterval.ValueChanged
         Dim num As NumericUpDown = CType(sender, NumericUpDown)
         Mod_GlobalVariables.TimeIntervalMin = CLng(num.Value)
     End Sub
 
-    Private Sub CheckBox3_CheckedChanged(sender As CheckBox, e As EventArgs)
+    Private Sub CheckBox3_CheckedChanged(sender As CheckBox, e As EventArgs) Handles CheckBox3.CheckedChanged
         Gpb_5_AutoCodeConfig.Enabled = sender.Checked
     End Sub
 
@@ -81,7 +81,7 @@ Partial Public Class Frm_Main
     ''' The platform box is reset to "UU" on every visibility change, but the stored credentials are
     ''' loaded only when the group becomes visible.
     ''' </summary>
-    Private Sub GroupBox16_VisibleChanged(sender As GroupBox, e As EventArgs)
+    Private Sub GroupBox16_VisibleChanged(sender As GroupBox, e As EventArgs) Handles Gpb_5_AutoCodeConfig.VisibleChanged
         H5_Cmb_CodingPlatform.Text = "UU"
         If sender.Visible Then
             H5_Txt_U.Text = SingletonSqlObject(Of Config_CodingPlatform).Instance.UserName
@@ -93,7 +93,7 @@ Partial Public Class Frm_Main
     ''' Writes both text boxes into the coding-platform config singleton and persists it with a
     ''' single Save call.
     ''' </summary>
-    Private Sub Button6_Click_1(sender As Object, e As EventArgs)
+    Private Sub Button6_Click_1(sender As Object, e As EventArgs) Handles Button6.Click
         SingletonSqlObject(Of Config_CodingPlatform).Instance.UserName = H5_Txt_U.Text
         SingletonSqlObject(Of Config_CodingPlatform).Instance.Password = H5_Txt_P.Text
         SingletonSqlObject(Of Config_CodingPlatform).Instance.Save(Nothing)
@@ -103,7 +103,7 @@ Partial Public Class Frm_Main
     ''' A checked box installs a new, empty global cookie container, and an unchecked box sets it to
     ''' Nothing, so later requests send no cookies.
     ''' </summary>
-    Private Sub IsCookie_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub IsCookie_CheckedChanged(sender As Object, e As EventArgs) Handles isCookie.CheckedChanged
         Dim useCookie As Boolean = isCookie.Checked
         Txt_Cookie.Enabled = useCookie
         ' Button8 is enabled only while cookies are in use, which keeps Global_Fun.Cookie
@@ -120,7 +120,7 @@ Partial Public Class Frm_Main
     ''' Imports the same cookie text for six marketplace domains; an empty box replaces the
     ''' container, which drops every cookie imported earlier.
     ''' </summary>
-    Private Sub Button8_Click(sender As Object, e As EventArgs)
+    Private Sub Button8_Click(sender As Object, e As EventArgs) Handles Button8.Click
         Dim cookieText As String = Txt_Cookie.Text
         If cookieText.Length > 0 Then
             ' If one import throws, the domains already imported keep their cookies and the rest
@@ -140,7 +140,7 @@ Partial Public Class Frm_Main
         End If
     End Sub
 
-    Private Sub Tmr_Proxy_Tick(sender As Object, e As EventArgs)
+    Private Sub Tmr_Proxy_Tick(sender As Object, e As EventArgs) Handles Tmr_Proxy.Tick
         Lab_Proxy.Text = String.Format("[Proxy：{0} 余额：{1}]", Global_Fun.Proxy.ToString(), Global_Fun.Proxy.Balance)
     End Sub
 
@@ -148,7 +148,7 @@ Partial Public Class Frm_Main
     ''' Does nothing until InitUIed is True; afterwards, proxy type value 0 unlocks the two text
     ''' boxes, and any other type first asks for confirmation.
     ''' </summary>
-    Private Sub ComboBox3_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub ComboBox3_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Cmb_Proxy.SelectedIndexChanged
         If InitUIed Then
             Dim ctx As New dh()
             ctx.vf = Me
@@ -195,7 +195,7 @@ Partial Public Class Frm_Main
     ''' Runs only for the radio that became checked, because the one being unchecked raises
     ''' CheckedChanged too and would otherwise apply settings twice.
     ''' </summary>
-    Private Sub RadioButton2_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub RadioButton2_CheckedChanged(sender As Object, e As EventArgs) Handles Rdb_5_Fast.CheckedChanged, Rdb_5_Slow.CheckedChanged, Rdb_5_Browser.CheckedChanged
         Dim rdb As RadioButton = CType(sender, RadioButton)
         If rdb.Checked Then
             Dim fast As Boolean = Rdb_5_Fast.Checked
@@ -220,7 +220,7 @@ Partial Public Class Frm_Main
     ''' Builds the collector window only on first use and reuses it afterwards; unchecking asks it
     ''' to close with CloseByUser(False).
     ''' </summary>
-    Private Sub Rdb_5_Browser_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub Rdb_5_Browser_CheckedChanged(sender As Object, e As EventArgs) Handles Rdb_5_Browser.CheckedChanged
         Dim rdb As RadioButton = CType(sender, RadioButton)
         If rdb.Checked Then
             If Mod_GlobalVariables.Global_Frm_Collecter Is Nothing Then Mod_GlobalVariables.Global_Frm_Collecter = New Frm_Collecter()
@@ -230,14 +230,14 @@ Partial Public Class Frm_Main
         End If
     End Sub
 
-    Private Sub Nud_5_Interval_ValueChanged(sender As Object, e As EventArgs)
+    Private Sub Nud_5_Interval_ValueChanged(sender As Object, e As EventArgs) Handles Nud_5_Interval.ValueChanged
         Dim num As NumericUpDown = CType(sender, NumericUpDown)
         ' The value is in seconds, since ProductWorker.Process sleeps Config_Interval * 1000
         ' milliseconds between items.
         Mod_GlobalVariables.Config_Interval = CInt(num.Value)
     End Sub
 
-    Private Sub Nud_5_ThreadCount_ValueChanged(sender As Object, e As EventArgs)
+    Private Sub Nud_5_ThreadCount_ValueChanged(sender As Object, e As EventArgs) Handles Nud_5_ThreadCount.ValueChanged
         Dim num As NumericUpDown = CType(sender, NumericUpDown)
         Mod_GlobalVariables.Config_ThreadCount = CInt(num.Value)
     End Sub
@@ -246,7 +246,7 @@ Partial Public Class Frm_Main
     ''' The global upload client is set to a new Erp_ServerV1 when checked and to Nothing otherwise;
     ''' ProductWorker uploads only while it is non-Nothing.
     ''' </summary>
-    Private Sub Chk_5_AutoUploadConfig_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub Chk_5_AutoUploadConfig_CheckedChanged(sender As Object, e As EventArgs) Handles H6_Chk_AutoUpload.CheckedChanged
         Dim chk As CheckBox = CType(sender, CheckBox)
         If chk.Checked Then
             Mod_GlobalVariables.Global_PrirezoCommunication = New Erp_ServerV1(Nothing, Nothing, Nothing, Nothing)
@@ -266,7 +266,7 @@ Partial Public Class Frm_Main
     ''' One handler reads all four checkboxes and saves them together, so any of them can trigger it
     ''' and the stored config always matches every box.
     ''' </summary>
-    Private Sub H6_Chk_TaskName_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub H6_Chk_TaskName_CheckedChanged(sender As Object, e As EventArgs) Handles H6_Chk_Platform.CheckedChanged, H6_Chk_TaskName.CheckedChanged, H6_Chk_ID.CheckedChanged, H6_Chk_Main.CheckedChanged
         If InitUIed Then
             SingletonSqlObject(Of Config_PicPath).Instance.Platform = H6_Chk_Platform.Checked
             SingletonSqlObject(Of Config_PicPath).Instance.TaskName = H6_Chk_TaskName.Checked
@@ -276,7 +276,7 @@ Partial Public Class Frm_Main
         End If
     End Sub
 
-    Private Sub H6_AliExpress_List_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub H6_AliExpress_List_CheckedChanged(sender As Object, e As EventArgs) Handles H6_AliExpress_List.CheckedChanged, H6_AliExpress_Detial.CheckedChanged
         If InitUIed Then
             ' Both AliExpress flags are written before a single Save, so either checkbox keeps the
             ' pair in step.
@@ -286,7 +286,7 @@ Partial Public Class Frm_Main
         End If
     End Sub
 
-    Private Sub CheckBox5_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CheckBox5_CheckedChanged(sender As Object, e As EventArgs) Handles H6_Amazon.CheckedChanged
         If InitUIed Then
             SingletonSqlObject(Of Imp_Amazon.Config).Instance.ListPrice = H6_Amazon.Checked
             DirectCast(SingletonSqlObject(Of Imp_Amazon.Config).Instance, ConfigObject(Of Imp_Amazon.Config)).Save(Nothing)
@@ -297,7 +297,7 @@ Partial Public Class Frm_Main
     ''' Refills the mode list from the selected platform's collector and selects the first entry;
     ''' with an empty list, setting index 0 throws ArgumentOutOfRangeException.
     ''' </summary>
-    Private Sub Cmb_TaskPlatform_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub Cmb_TaskPlatform_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Cmb_TaskPlatform.SelectedIndexChanged
         Dim info As PlatformRegInfo = CType(Cmb_TaskPlatform.SelectedItem, PlatformRegInfo)
         Cmb_TaskMode.Items.Clear()
         Cmb_TaskMode.Items.AddRange(info.Collecte.GetSupportedTaskMode())
