@@ -6,8 +6,4 @@ Public Enum CollectMode
     Browser
     Slow
     Fast
-    ''' <summary>
-    ''' 停止: collecting was asked to pause.
-    ''' </summary>
-    [Stop]
 End Enum

@@ -295,7 +295,7 @@ Finish:
         Abs_SQL.Default = DB
         Logistics.Mod_Logistics.Init()
         ShadowForm = RegisterShadowForm()
-        Dim Pauser As New ButtonPauseHandler(Nothing) With {.Button = But_Operation, .ResumeSuffix = "抓取", .Owner = Me}
+        Pauser = New ButtonPauseHandler(Nothing) With {.Button = But_Operation, .ResumeSuffix = "抓取", .Owner = Me}
         Model_Task.Collector = Sub(Task, ListItem) Call New CollectTaskContext(Nothing) With {.ListItem = ListItem, .Pauser = Pauser}.Collect()
         Global_Fun.Proxy = New Sy.Net.ProxyService(Mod_Proxy.ProxyType.None.GetDescription, Nothing, Nothing)
         InitUI()
@@ -434,9 +434,9 @@ Finish:
                 SyMulThread.SetMaxThreads(Config_ThreadCount)
                 SyMulThread.Start()
             Case "暂停" & ResumeSuffix
-                ' Actions match the buttons by position: 暂停 switches the collect mode to Stop, and
-                ' 终止 leaves web mode through ExitWebCollectMode(True).
-                Sy.UI.Form.MsgBox.Show("请选择暂停方式", New String() {"暂停", "终止"}, "操作", Me, New Action() {Sub() CurCollectMode = CollectMode.Stop, Sub() ExitWebCollectMode(True)})
+                ' Actions match the buttons by position: 暂停 pauses the runner (the caption becomes
+                ' the resume text), and 终止 aborts it and resets the window.
+                Sy.UI.Form.MsgBox.Show("请选择暂停方式", New String() {"暂停", "终止"}, "操作", Me, New Action() {AddressOf Pauser.Pause, AddressOf Pauser.StopTask})
             Case "继续" & ResumeSuffix
                 ' Resume restarts the runner built in the start branch.
                 SyMulThread.Start()

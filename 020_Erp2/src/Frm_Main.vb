@@ -274,6 +274,9 @@ Partial Public Class Frm_Main
     ''' <summary> 多线程 </summary>
     Private SyMulThread As Sy.Threading.MultiThread
 
+    ''' <summary> 暂停/终止采集(操作按钮) </summary>
+    Private Pauser As ButtonPauseHandler
+
 #End Region
 
     ''' <summary>
