@@ -47,8 +47,8 @@ namespace Imp_AliExpress
                 return null;
             }
 
-            // Keeps the text after the first "data:" up to the first "},", then puts back the
-            // closing brace that split removed.
+            // Keeps the text after the first "data:" up to the last "}," (Before cuts at the last
+            // occurrence, so nested objects stay whole), then puts back the closing brace.
             string jsonHtml = (string)subHtml.Split(new string[] { KeyJson }, StringSplitOptions.None)[1].Before(KeyJsonEnd) + "}";
 
             // Returns null on bad JSON instead of throwing, so the check below catches it.
