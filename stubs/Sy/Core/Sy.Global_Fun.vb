@@ -17,14 +17,7 @@ Namespace Sy
         ''' the server names; empty when the request fails.
         ''' </summary>
         Public Function GetHtml(url As String, Optional post As Net.Data.PostDataBuilder = Nothing, Optional encoding As Encoding = Nothing) As String
-            Try
-                If post Is Nothing Then
-                    Return Net.Mod_HTTP.Get(url, userAgent:=UserAgent, accept:=Accept, cookies:=Cookie, encoding:=encoding)
-                End If
-                Return Net.Mod_HTTP.Post(url, post.GetBytes, userAgent:=UserAgent, contentType:=post.ContentType, accept:=Accept, cookies:=Cookie, encoding:=encoding)
-            Catch ex As Exception
-                Return ""
-            End Try
+            Return Fetch(url, post, encoding, UserAgent, Nothing)
         End Function
 
         ''' <summary>
@@ -32,26 +25,22 @@ Namespace Sy
         ''' system's; empty when the request fails.
         ''' </summary>
         Public Function GetHtmlWithoutProxy(url As String, Optional post As Net.Data.PostDataBuilder = Nothing, Optional encoding As Encoding = Nothing) As String
-            Try
-                Dim direct As Action(Of System.Net.HttpWebRequest) = Sub(r) r.Proxy = Nothing
-                If post Is Nothing Then
-                    Return Net.Mod_HTTP.Get(url, userAgent:=UserAgent, accept:=Accept, cookies:=Cookie, encoding:=encoding, setRequest:=direct)
-                End If
-                Return Net.Mod_HTTP.Post(url, post.GetBytes, userAgent:=UserAgent, contentType:=post.ContentType, accept:=Accept, cookies:=Cookie, encoding:=encoding, setRequest:=direct)
-            Catch ex As Exception
-                Return ""
-            End Try
+            Return Fetch(url, post, encoding, UserAgent, Sub(r) r.Proxy = Nothing)
         End Function
 
         Private Const MobileUserAgent = "Mozilla/5.0 (iPhone; CPU iPhone OS 12_0 like Mac OS X) AppleWebKit/605.1.15 (KHTML, like Gecko) Version/12.0 Mobile/15E148 Safari/604.1"
 
         ''' <summary>The page at url as a phone's browser asks for it (mobile user agent); empty when the request fails.</summary>
         Public Function GetHtmlMobile(url As String, Optional post As Net.Data.PostDataBuilder = Nothing, Optional encoding As Encoding = Nothing) As String
+            Return Fetch(url, post, encoding, MobileUserAgent, Nothing)
+        End Function
+
+        Private Function Fetch(url As String, post As Net.Data.PostDataBuilder, encoding As Encoding, agent As String, setRequest As Action(Of System.Net.HttpWebRequest)) As String
             Try
                 If post Is Nothing Then
-                    Return Net.Mod_HTTP.Get(url, userAgent:=MobileUserAgent, accept:=Accept, cookies:=Cookie, encoding:=encoding)
+                    Return Net.Mod_HTTP.Get(url, userAgent:=agent, accept:=Accept, cookies:=Cookie, encoding:=encoding, setRequest:=setRequest)
                 End If
-                Return Net.Mod_HTTP.Post(url, post.GetBytes, userAgent:=MobileUserAgent, contentType:=post.ContentType, accept:=Accept, cookies:=Cookie, encoding:=encoding)
+                Return Net.Mod_HTTP.Post(url, post.GetBytes, userAgent:=agent, contentType:=post.ContentType, accept:=Accept, cookies:=Cookie, encoding:=encoding, setRequest:=setRequest)
             Catch ex As Exception
                 Return ""
             End Try
