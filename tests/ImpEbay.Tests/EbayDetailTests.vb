@@ -1,7 +1,11 @@
 ''' <summary>Detail pages of other layouts, as the detail solver reads a page already fetched.</summary>
 Public Class EbayDetailTests
-    Private Shared Function Read(page As String) As Detail
+    ''' <summary>Registered before any test's database is made, so the database has eBay's tables.</summary>
+    Shared Sub New()
         Shop.Register(New Imp_Collecting.Adapter(Of Detail), Collecte.Instance)
+    End Sub
+
+    Private Shared Function Read(page As String) As Detail
         Dim task As New Model_Task("Items", TaskState.NoStart, "https://www.ebay.com/", 0, 0, True, 0, False, False)
         task.Add()
         Return DirectCast(DetailSlover.Instance.GetDetailFromHtml(task, "https://www.ebay.com/itm/123456789012", "", page), Detail)
