@@ -6,7 +6,10 @@ Namespace Sy
         ''' <summary>Cookies sent with every page request; Nothing sends none.</summary>
         Public Property Cookie As Net.CookieContainer
 
-        ''' <summary>The proxy provider account the user confirmed; Nothing when none is set.</summary>
+        ''' <summary>
+        ''' The proxy provider account the user confirmed; GetHtml and GetHtmlMobile go through the
+        ''' proxy it was handed, and go as without a provider while it holds none or is Nothing.
+        ''' </summary>
         Public Property Proxy As Net.ProxyService
 
         Private Const UserAgent = "Mozilla/5.0 (Windows NT 10.0; WOW64) AppleWebKit/537.36 (KHTML, like Gecko) Chrome/70.0.3538.25 Safari/537.36"
@@ -17,7 +20,7 @@ Namespace Sy
         ''' the server names; empty when the request fails.
         ''' </summary>
         Public Function GetHtml(url As String, Optional post As Net.Data.PostDataBuilder = Nothing, Optional encoding As Encoding = Nothing) As String
-            Return Fetch(url, post, encoding, UserAgent, Nothing)
+            Return Fetch(url, post, encoding, UserAgent, AddressOf ThroughProxy)
         End Function
 
         ''' <summary>
@@ -32,8 +35,13 @@ Namespace Sy
 
         ''' <summary>The page at url as a phone's browser asks for it (mobile user agent); empty when the request fails.</summary>
         Public Function GetHtmlMobile(url As String, Optional post As Net.Data.PostDataBuilder = Nothing, Optional encoding As Encoding = Nothing) As String
-            Return Fetch(url, post, encoding, MobileUserAgent, Nothing)
+            Return Fetch(url, post, encoding, MobileUserAgent, AddressOf ThroughProxy)
         End Function
+
+        ''' <summary>Sends the request through the address Proxy holds, also to this machine; leaves it as it is without one.</summary>
+        Private Sub ThroughProxy(request As System.Net.HttpWebRequest)
+            If Proxy?.Address IsNot Nothing Then request.Proxy = Proxy
+        End Sub
 
         Private Function Fetch(url As String, post As Net.Data.PostDataBuilder, encoding As Encoding, agent As String, setRequest As Action(Of System.Net.HttpWebRequest)) As String
             Try
