@@ -192,8 +192,8 @@ Partial Public Class Erp_ServerV1
                         Return True
                     Else
                         Log?.Invoke("产品跳过:图片上传失败")
-                        ' The uploaders return False only after five failed attempts on one image,
-                        ' so this path means an image was rejected repeatedly.
+                        ' The uploaders return False after five failed attempts on one image, or
+                        ' on an UnVersion reply, so this path means an image was not taken.
                         Inf.UploadResult = UploadResult.Image
                         Return True
                     End If
@@ -730,7 +730,7 @@ Partial Public Class Erp_ServerV1
         ''' <summary>
         ''' For each image not yet mapped, it finds the local file through Config_PicPath,
         ''' optionally rescales it to JPEG, posts it as base64 with up to five attempts, and records
-        ''' the returned Content. It returns False only when five attempts fail on one image.
+        ''' the returned Content. It returns False when five attempts fail on one image, or on UnVersion.
         ''' </summary>
         Private Function UploadImagesBase64(TaskName As String, ImgType As ImgType, Source As List(Of ImageInfo), Uri_Product As Uri) As Boolean
             ' UpSetting is never Nothing here, because the base64 uploader is chosen only when
@@ -823,10 +823,11 @@ Partial Public Class Erp_ServerV1
                                 Throw New Exception("用户空间不足,请删除无用资源或者升级配置")
                             End If
                         Loop Until rsp.SuccessImg(Prirezo) Or chtml >= 5
-                        ' Reached only after five tries without ImgOK. Example: failures on
-                        ' attempts one to four and ImgOK on the fifth end the loop through
-                        ' SuccessImg, so this test is false and the image is recorded.
-                        If chtml >= 5 AndAlso rsp.SuccessImg(Prirezo) = False Then
+                        ' Reached after five tries without ImgOK, or at once on UnVersion; the
+                        ' image is then not recorded. Example: failures on attempts one to four
+                        ' and ImgOK on the fifth end the loop through SuccessImg, so this test is
+                        ' false and the image is recorded.
+                        If rsp.SuccessImg(Prirezo) = False Then
                             Log("上传图片数据失败:" & rsp(Prirezo).GetDescription)
                             Return False
                         End If
@@ -870,7 +871,7 @@ Partial Public Class Erp_ServerV1
                             Throw New Exception("用户空间不足,请删除无用资源或者升级配置")
                         End If
                     Loop Until rsp.SuccessImg(Prirezo) Or chtml >= 5
-                    If chtml >= 5 AndAlso rsp.SuccessImg(Prirezo) = False Then
+                    If rsp.SuccessImg(Prirezo) = False Then
                         Log.Invoke($"上传图片URL失败:{rsp(Prirezo).GetDescription}")
                         Return False
                     End If

@@ -83,7 +83,7 @@ Public Class ErpServerV1Tests
         Erp_ServerV1.Log = Sub(m) Logged.Add(m)
     End Sub
 
-    Private Shared Function Lamp() As TestProduct
+    Friend Shared Function Lamp() As TestProduct
         Dim a = "http://shop.test/a.jpg", b = "http://shop.test/b.jpg"
         Return New TestProduct With {
             .Name = "Lamp", .PID = "p1", .TaskName = "T1", .EnPlatform = "Test", .PriceValue = "12",
@@ -164,6 +164,21 @@ Public Class ErpServerV1Tests
             Assert.Equal(UploadResult.Image, product.UploadResult)
             Assert.Equal(5, page.Actions.Count(Function(a) a = "imageurl"))
             Assert.DoesNotContain("product", page.Actions)
+        End Using
+    End Sub
+
+    ''' <summary>An image refused for the version is not taken as uploaded: no product is posted, and the batch stops.</summary>
+    <Fact>
+    Public Sub Upload_StopsAtAnImageRefusedForTheVersion()
+        Using page As New UploadPage(Server(imageState:="UnVersion"))
+            Dim erp As New Erp_ServerV1(page.Uri, "tester", Nothing, New Frm_UploadParameter.Settings)
+            Dim product = Lamp()
+
+            Assert.True(erp.Upload(product))
+            Assert.False(erp.Upload(Lamp()))
+
+            Assert.Equal(UploadResult.Image, product.UploadResult)
+            Assert.Equal({"check", "imageurl"}, page.Actions)
         End Using
     End Sub
 
