@@ -23,7 +23,8 @@ Public Class Frm_ErpWeb
     End Sub
 
     Private Sub InitializeComponent()
-        Web = New WebBrowser With {.Dock = DockStyle.Fill}
+        ' The page's script drives the program through JsObject (window.external).
+        Web = New WebBrowser With {.Dock = DockStyle.Fill, .ObjectForScripting = JsObject.instance}
         Txt_Log = New Sy.UI.Control.TextBox With {.Dock = DockStyle.Bottom, .Height = 90, .Multiline = True, .ReadOnly = True, .ScrollBars = ScrollBars.Vertical}
         Btn_Help = New Button With {.Dock = DockStyle.Top, .Text = "帮助", .Height = 26}
         Controls.Add(Web)
