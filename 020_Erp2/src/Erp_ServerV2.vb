@@ -402,6 +402,39 @@ Public MustInherit Class AbsApi
     ''' <summary>请求数据: the object posted as data=JSON with the Action.</summary>
     Public Property Data As Sy.Data.JsonObject
 
+    ''' <summary>The code of the last reply (Success once sent and read); Analysis for an unreadable one.</summary>
+    Public Property State As StateCode
+
+    ''' <summary>What State means: the description of its code.</summary>
+    Public ReadOnly Property Message As String
+        Get
+            For Each codes In {GetType(StateCode), GetType(TranslateResult), GetType(ServerProductResult)}
+                If [Enum].IsDefined(codes, CInt(State)) Then Return CType([Enum].ToObject(codes, State), [Enum]).GetDescription
+            Next
+            Return StateCode.Unknow.GetDescription
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Posts Data to Action through Erp_ServerV2.PostData and reads the reply. On Success its Data is
+    ''' read into the request's Response member, where the request has one (Analysis when it cannot
+    ''' be); otherwise Response is Nothing. True when State is Success; else Message tells why.
+    ''' </summary>
+    Public Function Send() As Boolean
+        Dim rsp = Response.Analysis(Erp_ServerV2.Instance.PostData(Action, Data))
+        State = rsp.Result
+        Dim result = Me.GetType.GetProperty("Response")
+        Dim value As Object = Nothing
+        If State = StateCode.Success AndAlso result IsNot Nothing Then
+            Try
+                value = Sy.Data.JsonObject.Deserialize(rsp.Data, result.PropertyType)
+            Catch ex As Exception
+            End Try
+            If value Is Nothing Then State = StateCode.Analysis
+        End If
+        result?.SetValue(Me, value)
+        Return State = StateCode.Success
+    End Function
 
 End Class
 ''' <summary>

@@ -35,6 +35,8 @@ Public Class GetOrderInfo
     ''' </summary>
     Public Sub New(iD As String, type As OrderTypes)
         _Data = New GetOrderData(iD, type)
+        ' What AbsApi.Send posts.
+        MyBase.Data = _Data
     End Sub
 
 End Class
