@@ -553,8 +553,7 @@ Finish:
             System.IO.Directory.CreateDirectory(dir)
         End If
 
-        AddHandler Client.DownloadProgressChanged, Sub(downloadSender, args)
-                                                   End Sub
+        AddHandler Client.DownloadProgressChanged, AddressOf New DownloadProgressContext With {.FileName = FileName, .State = New DownloadContext With {.Item = Item, .Client = Client, .Form = Me}}.OnProgressChanged
 
         ' The download runs in the background; this method returns before the file is written.
         Client.DownloadFileAsync(New Uri(url), FileName)
@@ -694,6 +693,11 @@ Finish:
     End Sub
 
     Private Sub Button7_Click(sender As Object, e As EventArgs) Handles Btn_TestYp.Click
+    End Sub
+
+    Private Sub Head_2_DownPic_Click(sender As Object, e As EventArgs) Handles Head_2_DownPic.Click
+        ComboBox4.Items.Clear()
+        ComboBox4.Items.AddRange(Model_Task.LoadWhere(2, TaskScope.UnClear).ToArray)
     End Sub
 
     Private Sub Head_4_Sort_Click(sender As Object, e As EventArgs) Handles Head_4_Sort.Click

@@ -13,10 +13,8 @@ Public Class StartUpTests
         Dim stored As New Model_Task("lamps", TaskState.NoStart, "https://www.amazon.com/s?k=lamp", 1, 5, True, 0, False, False)
         stored.Add()
 
-        Dim main As New Frm_Main
+        Dim main = MainWindow.Start()
         Try
-            main.Show()
-
             ' All ten platforms, the first one chosen; choosing each fills its own task modes.
             Dim platforms = main.Cmb_TaskPlatform.Items.Cast(Of PlatformRegInfo).ToList
             Assert.Equal([Enum].GetValues(GetType(Platform)).Cast(Of Platform).Where(Function(p) p <> Platform.Unknow), platforms.Select(Function(p) p.Collecte.Platform))
