@@ -605,12 +605,12 @@ Finish:
             Button4.Enabled = False
             Dim Name As String = Txt_Store.Text
             Dim inum As Decimal = threadsNum.Value
+            Dim Handler = New QueryButtonContext(Nothing) With {.Button = sender, .Form = Me}
 
             ' Starts one thread per unit of threadsNum, stored under its number, which also serves
             ' as its name and start argument.
             For tempi As Decimal = 1 To inum
-                Dim NewThread = New Threading.Thread(Sub(arg As Object)
-                                                     End Sub)
+                Dim NewThread = New Threading.Thread(AddressOf New QueryThreadContext(Nothing) With {.Handler = Handler}.Run)
                 Threads.Add(NewThread, tempi)
                 NewThread.Name = tempi
                 NewThread.Start(NewThread.Name)
@@ -638,7 +638,7 @@ Finish:
     Private Sub ReViewClear()
         ' Each non-empty line becomes one keyword row keyed by its text, so lines already in the
         ' list are skipped.
-        Dim Lines() As String = TextBox3.Text.Split({vbNewLine}, StringSplitOptions.None)
+        Dim Lines() As String = TextBox3.Text.Split({vbNewLine, vbLf}, StringSplitOptions.None)
         For in1 = 0 To UBound(Lines)
             If Lines(in1).Length = 0 OrElse Ltv_SortTask.Items.ContainsKey(Lines(in1)) Then Continue For
             Dim Item = Ltv_SortTask.Items.Add(Lines(in1), Lines(in1))

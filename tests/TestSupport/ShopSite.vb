@@ -8,7 +8,7 @@ Imports Sy.Data
 ''' <summary>
 ''' Serves held pages (files under Pages/ beside the tests) from an HttpListener on 127.0.0.1 in
 ''' place of a shop's site: requests for http(s)://host/... are sent here, path and query kept. A
-''' path without a page gets 404.
+''' page is found by path and query, else by path alone; a path without a page gets 404.
 ''' </summary>
 Public NotInheritable Class ShopSite
     Implements IDisposable
@@ -54,7 +54,7 @@ Public NotInheritable Class ShopSite
                 Requests.Add(ctx.Request.Url.PathAndQuery)
             End SyncLock
             Dim file As String = Nothing
-            If Pages.TryGetValue(ctx.Request.Url.AbsolutePath, file) Then
+            If Pages.TryGetValue(ctx.Request.Url.PathAndQuery, file) OrElse Pages.TryGetValue(ctx.Request.Url.AbsolutePath, file) Then
                 Dim body = IO.File.ReadAllBytes(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Pages", file))
                 ctx.Response.ContentType = "text/html; charset=utf-8"
                 ctx.Response.ContentLength64 = body.Length
