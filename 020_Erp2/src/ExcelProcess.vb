@@ -107,7 +107,7 @@ Public Class ExcelProcess
     ''' <summary>
     ''' Starts from the autosized width in characters and widens it to the byte length, in the
     ''' system default encoding, of the longest data cell; the header row is not measured. Example:
-    ''' autosize 2560 units gives 10, and a 30-byte cell gives 30 * 300 = 9000 units. Anything over
+    ''' autosize 2560 units gives 10, and a 30-byte cell gives 30 * 256 = 7680 units. Anything over
     ''' 255 is capped at 255 * 256.
     ''' </summary>
     Private Sub SetColumWidth(sheet As ISheet)
@@ -138,7 +138,7 @@ Public Class ExcelProcess
             If columnWidth > 255 Then
                 sheet.SetColumnWidth(i, 255 * 256)
             Else
-                sheet.SetColumnWidth(i, columnWidth * 300)
+                sheet.SetColumnWidth(i, columnWidth * 256)
             End If
         Next
 
