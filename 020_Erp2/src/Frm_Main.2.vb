@@ -553,8 +553,7 @@ Finish:
             System.IO.Directory.CreateDirectory(dir)
         End If
 
-        AddHandler Client.DownloadProgressChanged, Sub(downloadSender, args)
-                                                   End Sub
+        AddHandler Client.DownloadProgressChanged, AddressOf New DownloadProgressContext With {.FileName = FileName, .State = New DownloadContext With {.Item = Item, .Client = Client, .Form = Me}}.OnProgressChanged
 
         ' The download runs in the background; this method returns before the file is written.
         Client.DownloadFileAsync(New Uri(url), FileName)
@@ -606,12 +605,12 @@ Finish:
             Button4.Enabled = False
             Dim Name As String = Txt_Store.Text
             Dim inum As Decimal = threadsNum.Value
+            Dim Handler = New QueryButtonContext(Nothing) With {.Button = sender, .Form = Me}
 
             ' Starts one thread per unit of threadsNum, stored under its number, which also serves
             ' as its name and start argument.
             For tempi As Decimal = 1 To inum
-                Dim NewThread = New Threading.Thread(Sub(arg As Object)
-                                                     End Sub)
+                Dim NewThread = New Threading.Thread(AddressOf New QueryThreadContext(Nothing) With {.Handler = Handler}.Run)
                 Threads.Add(NewThread, tempi)
                 NewThread.Name = tempi
                 NewThread.Start(NewThread.Name)
@@ -639,7 +638,7 @@ Finish:
     Private Sub ReViewClear()
         ' Each non-empty line becomes one keyword row keyed by its text, so lines already in the
         ' list are skipped.
-        Dim Lines() As String = TextBox3.Text.Split({vbNewLine}, StringSplitOptions.None)
+        Dim Lines() As String = TextBox3.Text.Split({vbNewLine, vbLf}, StringSplitOptions.None)
         For in1 = 0 To UBound(Lines)
             If Lines(in1).Length = 0 OrElse Ltv_SortTask.Items.ContainsKey(Lines(in1)) Then Continue For
             Dim Item = Ltv_SortTask.Items.Add(Lines(in1), Lines(in1))
@@ -694,6 +693,11 @@ Finish:
     End Sub
 
     Private Sub Button7_Click(sender As Object, e As EventArgs) Handles Btn_TestYp.Click
+    End Sub
+
+    Private Sub Head_2_DownPic_Click(sender As Object, e As EventArgs) Handles Head_2_DownPic.Click
+        ComboBox4.Items.Clear()
+        ComboBox4.Items.AddRange(Model_Task.LoadWhere(2, TaskScope.UnClear).ToArray)
     End Sub
 
     Private Sub Head_4_Sort_Click(sender As Object, e As EventArgs) Handles Head_4_Sort.Click
