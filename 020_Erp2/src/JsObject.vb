@@ -123,7 +123,7 @@ Public Class JsObject
             ' values.
             Dim jsonXml = CType(JsonData(xml), Object())
 
-            Dim r As String = True
+            Dim r As String = String.Empty
             For Each n In jsonXml
                 Dim vals As New Dictionary(Of String, String)
                 For Each m As KeyValuePair(Of String, Object) In n
