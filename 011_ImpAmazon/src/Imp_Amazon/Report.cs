@@ -66,8 +66,8 @@ namespace Imp_Amazon
             get
             {
                 if(result == INF_Mws.Result.同步完成) return StateColor.Green;
-                // States past completion or negative show white, completion shows green and
-                // anything still running shows black.
+                // States past completion or negative show red, completion shows green and
+                // anything still running shows yellow.
                 if(result > INF_Mws.Result.同步完成 || result < 0) return StateColor.Red;
                 return StateColor.Yellow;
             }
