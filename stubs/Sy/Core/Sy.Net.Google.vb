@@ -1,16 +1,17 @@
-' Stand-in for the in-house framework Sy: machine translation through Google's public translate endpoint.
+' Stand-in for the in-house framework Sy: machine translation through a translate service, at the
+' address of the user setting Sy.Net.Google.TranslateSettings.Server (by default this machine's
+' stand-in, stubs/TranslateServer).
+Imports System.Configuration
 Imports Newtonsoft.Json.Linq
 
 Namespace Sy.Net.Google
-    ''' <summary>Translates text into English, the source language being detected by the service.</summary>
+    ''' <summary>Translates text into a language, the source language being detected by the service.</summary>
     Public Class Translate
-        Private Const Server As String = "https://translate.googleapis.com/translate_a/single?client=gtx&sl=auto&tl=en&dt=t&q="
-
-        ''' <summary>The English translation of text; empty when the service gives no answer.</summary>
-        Public Function Deal(text As String) As String
+        ''' <summary>The translation of text into lang (English unless given); empty when the service gives no answer.</summary>
+        Public Function Deal(text As String, Optional lang As String = "en") As String
             If String.IsNullOrEmpty(text) Then Return ""
             Try
-                Dim answer = Mod_HTTP.Get(Server & Uri.EscapeDataString(text), encoding:=System.Text.Encoding.UTF8)
+                Dim answer = Mod_HTTP.Get($"{TranslateSettings.Default.Server}translate_a/single?client=gtx&sl=auto&tl={Uri.EscapeDataString(lang)}&dt=t&q={Uri.EscapeDataString(text)}", encoding:=System.Text.Encoding.UTF8)
                 ' The answer is [[["translated","source",...],...],...]: one entry per sentence.
                 Dim sentences = TryCast(JArray.Parse(answer).FirstOrDefault, JArray)
                 If sentences Is Nothing Then Return ""
@@ -21,5 +22,21 @@ Namespace Sy.Net.Google
                 Return ""
             End Try
         End Function
+    End Class
+
+    ''' <summary>The address of the translate service, a user setting; by default this machine's stand-in.</summary>
+    Public NotInheritable Class TranslateSettings
+        Inherits ApplicationSettingsBase
+        Public Shared ReadOnly Property [Default] As TranslateSettings = CType(Synchronized(New TranslateSettings), TranslateSettings)
+
+        <UserScopedSetting, DefaultSettingValue("http://127.0.0.1:10196/")>
+        Public Property Server As String
+            Get
+                Return CStr(Me("Server"))
+            End Get
+            Set(value As String)
+                Me("Server") = value
+            End Set
+        End Property
     End Class
 End Namespace
