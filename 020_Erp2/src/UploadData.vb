@@ -351,8 +351,9 @@ Public Class TranslateProductData
     Public Overrides Function [ToString]() As String
         Return Me.Name
     End Function
+    ''' <summary>A copy of its own, lists included.</summary>
     Public Function Clone() As TranslateProductData
-        Return Me
+        Return Deserialize(Of TranslateProductData)(ToJson)
     End Function
 End Class
 Public Class TranslateProductData_Request
