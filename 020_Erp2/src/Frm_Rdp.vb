@@ -1,6 +1,9 @@
+' Stand-in for a remote desktop client: a remote desktop session to a machine the page names needs
+' a host program (an RDP client) that cannot be had here, so this plain window, titled with the
+' address and showing nothing, stands in for it.
 ''' <summary>
-''' 远程桌面: a remote desktop session to a machine the page names. A placeholder until its job
-''' comes: an empty window titled with the address.
+''' 远程桌面: a remote desktop session to a machine the page names; here an empty window titled with
+''' the address.
 ''' </summary>
 Public Class Frm_Rdp
     Inherits Form
