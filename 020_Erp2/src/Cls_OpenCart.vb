@@ -130,8 +130,8 @@ Partial Public Class Cls_OpenCart
 
     ''' <summary>
     ''' Logs in, creates the product's image folder and uploads its images, then posts the product
-    ''' form. Only the name, price, categories and image paths come from the product; the other
-    ''' fields are fixed values.
+    ''' form. Only the name, description, price, categories and image paths come from the product;
+    ''' the other fields are fixed values.
     ''' </summary>
     Public Function Upload(obj As Object) As Result
         If Login() = False Then Return Result.LoginFail
@@ -148,7 +148,7 @@ Partial Public Class Cls_OpenCart
         Dim url = $"{Uri.ToString}index.php?route=catalog/product/add&user_token={user_token}"
         Dim Builder = Sy.Net.Data.Factory.Get_PostDataBuilder(System.Text.Encoding.UTF8)
         Builder.Add("product_description[1][name]", detail.Name)
-        Builder.Add("product_description[1][description]", "<p>INF_Upload.Title<p>")
+        Builder.Add("product_description[1][description]", detail.Description)
         Builder.Add("product_description[1][meta_title]", detail.Name)
         Builder.Add("product_description[1][meta_description]", detail.Name)
         Builder.Add("product_description[1][meta_keyword]", detail.Name)
@@ -224,7 +224,7 @@ Partial Public Class Cls_OpenCart
                 errReson = html.SplitEx(keyAlert, 1).Mid("</i>", "<", vbLf)
             End If
             Log($"提交商品数据失败：{errReson}")
-            Return Result.Success
+            Return Result.UploadProductFail
         Else
             Log($"提交商品[{detail.Name}]成功")
             Return Result.Success
@@ -252,6 +252,8 @@ Partial Public Class Cls_OpenCart
         FileOpenFail
         <EnumExtension.Description("错误或指定类型的安全错误而拒绝访问")>
         FileAccessErr
+        <EnumExtension.Description("提交商品数据失败")>
+        UploadProductFail
     End Enum
 
 End Class
