@@ -16,5 +16,14 @@ namespace Logistics
         {
             DicLogistics.Add(platform, logistics);
         }
+
+        /// <summary>
+        /// The carrier registered under platform; null when none is.
+        /// </summary>
+        public ILogistics Get(Platforms platform)
+        {
+            ILogistics logistics;
+            return DicLogistics.TryGetValue(platform, out logistics) ? logistics : null;
+        }
     }
 }
