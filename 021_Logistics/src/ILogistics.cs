@@ -9,7 +9,8 @@ namespace Logistics
     public interface ILogistics
     {
         /// <summary>
-        /// 下单: returns the carrier's order code, or an empty string when the carrier refuses.
+        /// 下单: returns the carrier's order code, or an empty string when the carrier refuses (its
+        /// reason then goes to the parameter's Log).
         /// </summary>
         string Send(SendParameter sendParameter);
         /// <summary>

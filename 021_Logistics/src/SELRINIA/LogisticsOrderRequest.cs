@@ -29,8 +29,7 @@ namespace Logistics.SELRINIA
             //1=自配订单；2=对接物流商；3:二程
             addOrderRequestInfoArray.shipperAddressType = 2;
             addOrderRequestInfoArray.recipientName = iOrderInfo.receiver_name;
-            // The recipient state field is filled with the destination nation.
-            addOrderRequestInfoArray.recipientState = iOrderInfo.receive_nation;
+            addOrderRequestInfoArray.recipientState = iOrderInfo.receiver_province;
             addOrderRequestInfoArray.recipientCity = iOrderInfo.receiver_city;
             addOrderRequestInfoArray.recipientAddress = iOrderInfo.receiver_address;
             addOrderRequestInfoArray.recipientZipCode = iOrderInfo.receiver_zip;
@@ -65,14 +64,13 @@ namespace Logistics.SELRINIA
             var wsmetod = new addOrderRequest(wsheader, addOrderRequestInfoArray);
 
             // A new client is created for each call and never closed or disposed here.
-            ShipRate httpUrlClient = new ShipRateClient();
+            ShipRate httpUrlClient = new ShipRateClient("SELRINIA");
             addOrderResponse addOrderResponse = httpUrlClient.addOrder(wsmetod);
-            // An order counts as failed only when the carrier reports "N"; in that case callers
-            // get an empty string instead of an order code, so they must treat empty as failure.
-            // Any other status, including a missing one, falls through and returns whatever order
-            // code came back.
-            if (addOrderResponse.orderActionStatus=="N")
+            // An order counts as booked only when the carrier reports "Y"; otherwise callers get an
+            // empty string instead of an order code, and the carrier's reason goes to the log.
+            if (addOrderResponse.orderActionStatus!="Y")
             {
+                Log?.Invoke(addOrderResponse.note);
                 return string.Empty;
             }
 
@@ -99,7 +97,7 @@ namespace Logistics.SELRINIA
             wsheader.token = "";
             var wsmetod = new getOrdersRequest(wsheader, getOrdersRequestInfoArray);
 
-            ShipRate httpUrlClient = new ShipRateClient();
+            ShipRate httpUrlClient = new ShipRateClient("SELRINIA");
             getOrdersResponse getOrdersResponse = httpUrlClient.getOrders(wsmetod);
 
             string actionStatus = getOrdersResponse.message;
