@@ -24,7 +24,7 @@ Public Class LogisticsReport
     Sub Analysis()
         ' Must run after data is filled, for example after JSON loading; calling it again
         ' re-parses data and replaces the previous result through the shared singleton parser.
-        INF_Report = SingletonOtherObject(Of Imp_Amazon.TarckReport).Instance.Analysis(Me.data)
+        INF_Report = SingletonOtherObject(Of Logistics.TarckReport).Instance.Analysis(Me.data)
     End Sub
 
     <UIAdapter(True, Title:="标题", Sort:=0, Width:=280)>
