@@ -84,9 +84,13 @@ Public Module Program
                 Return
             End Try
             Try
-                Dim form As Specialized.NameValueCollection
+                ' The form is read without System.Web: under Mono its HttpUtility puts ASP.NET's configuration
+                ' in place of the process's own, and the tests run this stand-in beside the program's WCF clients.
+                Dim form As New Specialized.NameValueCollection
                 Using reader As New StreamReader(ctx.Request.InputStream, Encoding.UTF8)
-                    form = Web.HttpUtility.ParseQueryString(reader.ReadToEnd())
+                    For Each pair In reader.ReadToEnd().Split("&"c).Select(Function(p) p.Split({"="c}, 2))
+                        If pair(0) <> "" Then form.Add(WebUtility.UrlDecode(pair(0)), WebUtility.UrlDecode(If(pair.Length > 1, pair(1), "")))
+                    Next
                 End Using
                 Dim data = BackOffice.Parse(form("data"))
                 Dim where = ctx.Request.Url.AbsolutePath
