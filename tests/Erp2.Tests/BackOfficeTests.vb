@@ -8,7 +8,7 @@ Imports Inf_Collecting
 ''' and session, through reflection) and what an open back-office page leaves (Global_Frm_ErpWeb.Url).
 ''' </summary>
 Public Class BackOfficeTests
-    Private Shared Sub SignIn(address As String, session As String)
+    Friend Shared Sub SignIn(address As String, session As String)
         Dim user = GetType(Res_Login.Mod_UserInfo)
         user.GetField("_LoginAddress", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, address)
         user.GetField("_LoginSession", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, session)
