@@ -9,7 +9,8 @@ namespace Logistics.FENNEVEX
     /// <summary>
     /// The FENNEVEX carrier, registered under Platforms.Y7F. It books and tracks on the ShipRate
     /// SOAP contract (addOrder, getOrders) at its own endpoint, the client endpoint named
-    /// "FENNEVEX" in the program's config; the goods are described by its control's ExtParameter.
+    /// "FENNEVEX" in the program's config; the goods are described by its control's ExtParameter
+    /// (English name and box count: the contract has no field for the boxes' weight and size).
     /// </summary>
     public class LogisticsOrderRequest : SingletonObject<LogisticsOrderRequest>, ILogistics
     {
@@ -38,10 +39,6 @@ namespace Logistics.FENNEVEX
                 goodsDescription = ext.nameEn,
                 goodsQuantity = ext.boxCount.ToString(invariant),
                 goodsDeclareWorth = order.order_total.ToString(invariant),
-                goodsWeight = ext.boxWeight.ToString(invariant),
-                goodsLength = ext.boxLength.ToString(invariant),
-                goodsWidth = ext.boxWidth.ToString(invariant),
-                goodsHeight = ext.boxHeight.ToString(invariant),
                 // One detail per product: the English name from the control, the product's own
                 // quantity and unit price.
                 goodsDetails = sendParameter.orderProducts.Select(p => new goodsDetailsArray

@@ -12,9 +12,8 @@
 '   <addOrder><HeaderRequest>userId, appKey, token</HeaderRequest><addOrderRequestInfo>shipperName,
 '     shipperEmail, shipperAddress, shipperZipCode, shippingMethod, shipperAddressType, recipientName,
 '     recipientState, recipientCity, recipientAddress, recipientZipCode, recipientPhone, recipientEmail,
-'     goodsDescription, goodsQuantity, goodsDeclareWorth, [goodsWeight, goodsLength, goodsWidth,
-'     goodsHeight], goodsDetails* {detailDescription, detailQuantity, detailWorth, detailCustomLabel,
-'     detailDescriptionCN}</addOrderRequestInfo></addOrder>
+'     goodsDescription, goodsQuantity, goodsDeclareWorth, goodsDetails* {detailDescription,
+'     detailQuantity, detailWorth, detailCustomLabel, detailDescriptionCN}</addOrderRequestInfo></addOrder>
 '   <getOrders><HeaderRequest/><getOrdersRequestInfo>customerOrderNo, orderCode</getOrdersRequestInfo></getOrders>
 ' Answer:  200, text/xml; charset=utf-8, the answer element in the ShipRate namespace, children unqualified:
 '   <addOrderResponse>orderCode, customerOrderNo, operatingTime, orderActionStatus, exceptionCode, note,

@@ -1493,19 +1493,6 @@ namespace Logistics.SELRINIALogisticsReference {
         [System.Xml.Serialization.XmlElementAttribute(Form=System.Xml.Schema.XmlSchemaForm.Unqualified)]
         public string goodsDeclareWorth;
         
-        // The box weight (KG) and size (CM) that FENNEVEX sends from its control.
-        [System.Xml.Serialization.XmlElementAttribute(Form=System.Xml.Schema.XmlSchemaForm.Unqualified)]
-        public string goodsWeight;
-        
-        [System.Xml.Serialization.XmlElementAttribute(Form=System.Xml.Schema.XmlSchemaForm.Unqualified)]
-        public string goodsLength;
-        
-        [System.Xml.Serialization.XmlElementAttribute(Form=System.Xml.Schema.XmlSchemaForm.Unqualified)]
-        public string goodsWidth;
-        
-        [System.Xml.Serialization.XmlElementAttribute(Form=System.Xml.Schema.XmlSchemaForm.Unqualified)]
-        public string goodsHeight;
-        
         [System.Xml.Serialization.XmlElementAttribute("goodsDetails", Form=System.Xml.Schema.XmlSchemaForm.Unqualified)]
         public goodsDetailsArray[] goodsDetails;
     }
