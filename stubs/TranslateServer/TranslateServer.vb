@@ -47,7 +47,12 @@ Public Module Program
 
     Private Sub Answer(Context As HttpListenerContext)
         Dim RawUrl = Context.Request.RawUrl
-        Dim Query = Web.HttpUtility.ParseQueryString(If(RawUrl.Contains("?"), RawUrl.Substring(RawUrl.IndexOf("?"c) + 1), ""), Encoding.UTF8)
+        ' The query is read without System.Web: under Mono its HttpUtility puts ASP.NET's configuration
+        ' in place of the process's own, and the tests run this stand-in beside the program's WCF clients.
+        Dim Query As New Specialized.NameValueCollection
+        For Each Pair In If(RawUrl.Contains("?"), RawUrl.Substring(RawUrl.IndexOf("?"c) + 1), "").Split("&"c).Select(Function(p) p.Split({"="c}, 2))
+            If Pair(0) <> "" Then Query.Add(WebUtility.UrlDecode(Pair(0)), WebUtility.UrlDecode(If(Pair.Length > 1, Pair(1), "")))
+        Next
         Dim Lang = Query("tl"), Text = Query("q")
         Dim Body As Byte() = {}
         If String.IsNullOrEmpty(Lang) OrElse Text Is Nothing Then

@@ -42,7 +42,7 @@ Public Class OpenCartTests
         SyncLock Requests
             Requests.Add((route, ctx.Request.QueryString("user_token"), body))
         End SyncLock
-        Dim form = Web.HttpUtility.ParseQueryString(body)
+        Dim form = ReadForm(body)
         Dim page As String
         Select Case route
             Case "common/login"
@@ -59,6 +59,18 @@ Public Class OpenCartTests
     End Sub
 
     ''' <summary>A collected lamp with two pictures, stored where the collector saves them.</summary>
+    ''' <summary>
+    ''' A posted form, read without System.Web: under Mono its HttpUtility puts ASP.NET's configuration
+    ''' in place of the process's own, which holds the carriers' endpoints the logistics tests use.
+    ''' </summary>
+    Private Shared Function ReadForm(body As String) As Specialized.NameValueCollection
+        Dim form As New Specialized.NameValueCollection
+        For Each pair In body.Split("&"c).Select(Function(p) p.Split({"="c}, 2))
+            If pair(0) <> "" Then form.Add(WebUtility.UrlDecode(pair(0)), WebUtility.UrlDecode(If(pair.Length > 1, pair(1), "")))
+        Next
+        Return form
+    End Function
+
     Private Function Lamp() As TestProduct
         Dim a = "http://shop.test/a.jpg", b = "http://shop.test/b.jpg"
         Dim product As New TestProduct With {
@@ -89,7 +101,7 @@ Public Class OpenCartTests
         For Each image In product.PageImages
             Assert.Contains($"filename=""{product.GetImageName(image)}""{vbCrLf}Content-Type: application/octet-stream{vbCrLf}{vbCrLf}picture {image}", Requests(2).Body)
         Next
-        Dim form = Web.HttpUtility.ParseQueryString(Requests(3).Body)
+        Dim form = ReadForm(Requests(3).Body)
         Assert.Equal(("Lamp", "<p>A bright lamp</p>"), (form("product_description[1][name]"), form("product_description[1][description]")))
         Assert.Equal({"3", "5"}, form.GetValues("product_category[]"))
         Assert.Equal(names(0), form("image"))
