@@ -2,6 +2,7 @@ Imports System.Net
 Imports System.Reflection
 Imports Inf_Amazon
 Imports Inf_Collecting
+Imports TestSupport
 
 ''' <summary>
 ''' The back office, behind the sign-in: each test sets what a sign-in leaves (Mod_UserInfo's address
@@ -22,10 +23,7 @@ Public Class BackOfficeTests
     <Fact>
     Public Sub AutoUpload_TheProductComesBackThroughV2()
         Dim folder = IO.Path.Combine(IO.Path.GetTempPath, $"ErpServer_{Guid.NewGuid:N}")
-        Dim free As New Sockets.TcpListener(IPAddress.Loopback, 0)
-        free.Start()
-        Dim port = DirectCast(free.LocalEndpoint, IPEndPoint).Port
-        free.Stop()
+        Dim port = ShopSite.FreePort()
         Dim server = ErpServer.Program.Start(folder, port)
         Try
             Global_Frm_ErpWeb.Url = New Uri($"http://127.0.0.1:{port}/admin/index.html?s=1")

@@ -1,5 +1,6 @@
 Imports System.Net
 Imports Inf_Collecting
+Imports TestSupport
 
 ''' <summary>
 ''' The ERP server's upload page (upload.html?u=...&amp;action=...) on 127.0.0.1: it keeps each
@@ -14,10 +15,7 @@ Friend Class UploadPage
 
     Public Sub New(reply As Func(Of String, String, String))
         Me.Reply = reply
-        Dim free As New Sockets.TcpListener(IPAddress.Loopback, 0)
-        free.Start()
-        Dim port = DirectCast(free.LocalEndpoint, IPEndPoint).Port
-        free.Stop()
+        Dim port = ShopSite.FreePort()
         Uri = New Uri($"http://127.0.0.1:{port}/api/product/upload.html")
         Listener.Prefixes.Add($"http://127.0.0.1:{port}/")
         Listener.Start()

@@ -1,6 +1,7 @@
 Imports System.Net
 Imports System.Runtime.ExceptionServices
 Imports System.Windows.Forms
+Imports TestSupport
 
 ''' <summary>
 ''' 物流下单 behind the sign-in: the back-office page's JsObject.ShowLogistics opens Frm_Logistics
@@ -27,10 +28,7 @@ Public Class LogisticsTests
         For Each f In {("orders", Orders), ("senders", Senders), ("logistics", Accounts)}
             IO.File.WriteAllText(IO.Path.Combine(folder, f.Item1 & ".json"), f.Item2.Replace("'", """"))
         Next
-        Dim free As New Sockets.TcpListener(IPAddress.Loopback, 0)
-        free.Start()
-        Dim port = DirectCast(free.LocalEndpoint, IPEndPoint).Port
-        free.Stop()
+        Dim port = ShopSite.FreePort()
         Dim office = ErpServer.Program.Start(folder, port)
         Dim carriers = CarrierServer.Program.Start(New Logistics.SELRINIALogisticsReference.ShipRateClient("SELRINIA").Endpoint.Address.Uri.Port)
         Dim before = Global_Frm_Main, main As New Frm_Main, form As New Frm_Logistics, failure As ExceptionDispatchInfo = Nothing

@@ -5,6 +5,7 @@ Imports System.Windows.Forms
 Imports System.Xml.Linq
 Imports Inf_Amazon
 Imports Newtonsoft.Json.Linq
+Imports TestSupport
 
 ''' <summary>
 ''' The Amazon jobs of the back-office page, behind the sign-in, opened through JsObject as the page's
@@ -27,7 +28,7 @@ Public Class MwsTests
         TestDatabase.Use()
         ErpData = Folder()
         MwsData = Folder()
-        Dim erpPort = FreePort(), mwsPort = FreePort()
+        Dim erpPort = ShopSite.FreePort(), mwsPort = ShopSite.FreePort()
         ErpListener = ErpServer.Program.Start(ErpData, erpPort)
         MwsListener = MwsServer.Program.Start(MwsData, mwsPort)
         UsHost = Imp_MarketPlace.Hosts(US)
@@ -77,13 +78,6 @@ Public Class MwsTests
     Private Shared Function Folder() As String
         Folder = Path.Combine(Path.GetTempPath, $"Mws_{Guid.NewGuid:N}")
         Directory.CreateDirectory(Folder)
-    End Function
-
-    Private Shared Function FreePort() As Integer
-        Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
-        probe.Start()
-        FreePort = DirectCast(probe.LocalEndpoint, IPEndPoint).Port
-        probe.Stop()
     End Function
 
     ''' <summary>

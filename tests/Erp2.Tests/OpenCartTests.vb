@@ -1,5 +1,6 @@
 Imports System.Net
 Imports Inf_Collecting
+Imports TestSupport
 
 ''' <summary>
 ''' Cls_OpenCart.Upload of a collected product to a shop whose admin the test plays on 127.0.0.1:
@@ -17,10 +18,7 @@ Public Class OpenCartTests
 
     Public Sub New()
         TestDatabase.Use()
-        Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
-        probe.Start()
-        Shop = New Uri($"http://127.0.0.1:{CType(probe.LocalEndpoint, IPEndPoint).Port}/")
-        probe.Stop()
+        Shop = New Uri($"http://127.0.0.1:{ShopSite.FreePort()}/")
         Admin.Prefixes.Add(Shop.ToString)
         Admin.Start()
         Admin.BeginGetContext(AddressOf Serve, Nothing)

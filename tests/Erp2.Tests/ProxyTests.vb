@@ -1,6 +1,7 @@
 Imports System.Net
 Imports System.Reflection
 Imports Inf_Collecting
+Imports TestSupport
 
 ''' <summary>
 ''' Mod_Proxy.ProxyType as the main window uses it: the proxy combo lists the types by their
@@ -30,21 +31,14 @@ Public Class ProxyTests
         Main.Txt_Neek.Text = "neek-1"
         Choice = New Frm_Main.dh With {.vf = Main, .vd = Main.Cmb_Proxy, .ve = Mod_Proxy.ProxyType.JiGuang}
 
-        Dim port = FreePort()
+        Dim port = ShopSite.FreePort()
         Provider = New ProxyProvider.Provider(port, "neek-1:key-1:10")
         Sy.Net.ProxySettings.Default("极光代理") = $"http://127.0.0.1:{port}/"
-        ShopUrl = $"http://127.0.0.1:{FreePort()}/"
+        ShopUrl = $"http://127.0.0.1:{ShopSite.FreePort()}/"
         Shop.Prefixes.Add(ShopUrl)
         Shop.Start()
         Shop.BeginGetContext(AddressOf Serve, Nothing)
     End Sub
-
-    Private Shared Function FreePort() As Integer
-        Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
-        probe.Start()
-        FreePort = CType(probe.LocalEndpoint, IPEndPoint).Port
-        probe.Stop()
-    End Function
 
     ''' <summary>A list page in a layout the Alibaba collector knows and takes nothing from.</summary>
     Private Sub Serve(ar As IAsyncResult)

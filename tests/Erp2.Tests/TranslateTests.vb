@@ -1,5 +1,6 @@
 Imports System.Net
 Imports Newtonsoft.Json.Linq
+Imports TestSupport
 
 ''' <summary>
 ''' Product translation behind the sign-in (as in BackOfficeTests): the window JsObject.Translate and
@@ -17,10 +18,10 @@ Public Class TranslateTests
     Public Sub New()
         IO.Directory.CreateDirectory(Folder)
         IO.File.WriteAllText(Products, "[{""ID"":1,""Name"":""台灯"",""Description"":""<p>明亮</p>"",""keywords"":[""灯"",""台灯""],""BulletPoint"":[""节能""]}]")
-        Dim port = FreePort()
+        Dim port = ShopSite.FreePort()
         Office = ErpServer.Program.Start(Folder, port)
         BackOfficeTests.SignIn($"http://127.0.0.1:{port}/", "s1")
-        port = FreePort()
+        port = ShopSite.FreePort()
         Translator = TranslateServer.Program.Start(port)
         Sy.Net.Google.TranslateSettings.Default.Server = $"http://127.0.0.1:{port}/"
         ' As the main window's start leaves it: the windows of earlier tests keep showing it.
@@ -32,13 +33,6 @@ Public Class TranslateTests
             Return IO.Path.Combine(Folder, "products.json")
         End Get
     End Property
-
-    Private Shared Function FreePort() As Integer
-        Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
-        probe.Start()
-        FreePort = CType(probe.LocalEndpoint, IPEndPoint).Port
-        probe.Stop()
-    End Function
 
     Private Shared Function Cells(row As Windows.Forms.ListViewItem) As String()
         Return row.SubItems.Cast(Of Windows.Forms.ListViewItem.ListViewSubItem).Select(Function(c) c.Text).ToArray

@@ -24,11 +24,7 @@ Public NotInheritable Class ShopSite
     Public Sub New(host As String, ParamArray pages As Tuple(Of String, String)())
         Me.Host = host
         Me.Pages = pages.ToDictionary(Function(p) p.Item1, Function(p) p.Item2)
-        Dim probe As New TcpListener(IPAddress.Loopback, 0)
-        probe.Start()
-        Dim port = DirectCast(probe.LocalEndpoint, IPEndPoint).Port
-        probe.Stop()
-        Root = $"http://127.0.0.1:{port}/"
+        Root = $"http://127.0.0.1:{FreePort()}/"
         Listener.Prefixes.Add(Root)
         Listener.Start()
         Dim worker As New Thread(AddressOf Serve) With {.IsBackground = True}
@@ -41,6 +37,14 @@ Public NotInheritable Class ShopSite
             Sites(host) = Me
         End SyncLock
     End Sub
+
+    ''' <summary>A port of 127.0.0.1 that no listener holds now.</summary>
+    Public Shared Function FreePort() As Integer
+        Dim probe As New TcpListener(IPAddress.Loopback, 0)
+        probe.Start()
+        FreePort = DirectCast(probe.LocalEndpoint, IPEndPoint).Port
+        probe.Stop()
+    End Function
 
     Private Sub Serve()
         While Listener.IsListening
