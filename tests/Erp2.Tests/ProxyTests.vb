@@ -20,10 +20,13 @@ Public Class ProxyTests
     Private ReadOnly ShopUrl As String
     ''' <summary>The Via header of each request the shop got; "" where it had none.</summary>
     Private ReadOnly Via As New List(Of String)
+    ''' <summary>The provider an earlier window's start-up set, which the windows' proxy timers show.</summary>
+    Private ReadOnly Before As Sy.Net.ProxyService = Sy.Global_Fun.Proxy
 
     Public Sub New()
         TestDatabase.Use()
         Main = New Frm_Main
+        Main.Tmr_Proxy.Stop() ' the tests read the label through its handler
         ' As InitUI fills it.
         Main.Cmb_Proxy.Items.AddRange(Sy.Enum.GetItems(Of Mod_Proxy.ProxyType)(Nothing))
         Main.Cmb_Proxy.SelectedIndex = 2
@@ -113,7 +116,7 @@ Public Class ProxyTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Sy.Global_Fun.Proxy = Nothing
+        Sy.Global_Fun.Proxy = Before
         Shop.Close()
         Provider.Dispose()
         Main.Dispose()
