@@ -161,7 +161,7 @@ Partial Public Class Cls_OpenCart
         Builder.Add("isbn", "")
         Builder.Add("mpn", "")
         Builder.Add("location", "")
-        Builder.Add("price", detail.Price)
+        Builder.Add("price", detail.PriceValue)
         Builder.Add("tax_class_id", "")
         Builder.Add("quantity", 1)
         Builder.Add("minimum", 1)

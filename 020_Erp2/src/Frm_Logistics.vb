@@ -136,8 +136,9 @@ Public Class Frm_Logistics
             old.Dispose()
         Next
         If ui Is Nothing Then Return
-        ui.Dock = DockStyle.Fill
         Pnl_Parameter.Controls.Add(ui)
+        Pnl_Parameter.Height = ui.Height ' as the control scaled itself for the font
+        ui.Dock = DockStyle.Fill
     End Sub
 
     Private Sub Cmb_Logistics_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Cmb_Logistics.SelectedIndexChanged

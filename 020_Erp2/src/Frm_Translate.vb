@@ -57,6 +57,7 @@ Public Class Frm_Translate
         If lang IsNot Nothing AndAlso Not Cmb_Lang.Items.Contains(lang) Then Cmb_Lang.Items.Add(lang)
         Cmb_Lang.SelectedItem = If(lang, If(Cmb_Lang.SelectedItem, Langs(0)))
         Cmb_Lang.Enabled = lang Is Nothing
+        DialogResult = DialogResult.None ' Mono keeps the last close's result for a form shown again
         Fetch()
         Return ShowDialog() = DialogResult.OK
     End Function

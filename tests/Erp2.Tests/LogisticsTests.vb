@@ -97,6 +97,9 @@ Public Class LogisticsTests
                                Assert.Equal({"SELRINIA 账户", "FENNEVEX 账户", "DHL 账户"}, form.Cmb_Logistics.Items.Cast(Of Object).Select(Function(a) a.ToString))
                                form.Cmb_Sender.SelectedIndex = 0
                                form.Cmb_Logistics.SelectedIndex = account
+                               ' The carrier's control is shown whole: its last box lies inside the panel's visible area.
+                               Dim last = form.Pnl_Parameter.Controls(0).Controls.OfType(Of TextBox).OrderBy(Function(t) t.Top).Last
+                               Assert.True(form.Pnl_Parameter.RectangleToScreen(form.Pnl_Parameter.ClientRectangle).Contains(last.RectangleToScreen(last.ClientRectangle)))
                                Fill(form, boxes)
 
                                form.Btn_Send.PerformClick()

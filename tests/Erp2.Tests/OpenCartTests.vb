@@ -72,7 +72,7 @@ Public Class OpenCartTests
     Private Function Lamp() As TestProduct
         Dim a = "http://shop.test/a.jpg", b = "http://shop.test/b.jpg"
         Dim product As New TestProduct With {
-            .Name = "Lamp", .PID = "p1", .EnPlatform = "Test", .Description = "<p>A bright lamp</p>",
+            .Name = "Lamp", .PID = "p1", .PriceValue = "23.5", .EnPlatform = "Test", .Description = "<p>A bright lamp</p>",
             .PageImages = New List(Of String) From {a, b},
             .AllImagesWithInfo = New List(Of ImageInfo) From {New ImageInfo(a, True), New ImageInfo(b, False)}}
         Dim c = Sy.Data.SingletonSqlObject(Of Config_PicPath).Instance
@@ -101,6 +101,7 @@ Public Class OpenCartTests
         Next
         Dim form = ReadForm(Requests(3).Body)
         Assert.Equal(("Lamp", "<p>A bright lamp</p>"), (form("product_description[1][name]"), form("product_description[1][description]")))
+        Assert.Equal("23.5", form("price"))
         Assert.Equal({"3", "5"}, form.GetValues("product_category[]"))
         Assert.Equal(names(0), form("image"))
         Assert.Equal(names, {form("product_image[0][image]"), form("product_image[1][image]")})

@@ -81,6 +81,35 @@ Public Class TranslateTests
         Assert.Null(JArray.Parse(IO.File.ReadAllText(Products)).Single()("Translations"))
     End Sub
 
+    ''' <summary>
+    ''' JsObject.Translate, as the page calls it, opens the one shared window: True once its products
+    ''' are sent with 提交, False when it is opened again and closed without 提交.
+    ''' </summary>
+    <Fact>
+    Public Sub Translate_TellsThePageWhetherProductsWereSent()
+        Dim before = Global_Frm_Main, main As New Frm_Main
+        main.Tmr_Proxy.Enabled = False
+        Assert.NotEqual(IntPtr.Zero, main.Handle) ' JsObject opens its windows through the main window's Invoke
+        Global_Frm_Main = main
+        Dim pending = True, send = True
+        Try
+            Using MainWindow.Answer(Sub(window)
+                                        Dim form = TryCast(window, Frm_Translate)
+                                        If form Is Nothing OrElse Not form.Visible OrElse Not pending Then Return
+                                        pending = False
+                                        If send Then form.Btn_Submit.PerformClick() Else form.Close()
+                                    End Sub)
+                Assert.True(JsObject.instance.Translate("fr", "1"))
+                pending = True
+                send = False
+                Assert.False(JsObject.instance.Translate("fr", "9"))
+            End Using
+        Finally
+            Global_Frm_Main = before
+            main.Dispose()
+        End Try
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Sy.Net.Google.TranslateSettings.Default.Server = Setting
         Sy.Global_Fun.Proxy = Proxy
