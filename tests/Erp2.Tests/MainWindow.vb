@@ -34,6 +34,34 @@ Friend Module MainWindow
         Return timer
     End Function
 
+    ''' <summary>
+    ''' Runs open (a JsObject call that shows window T modally); once T is shown, drive works it and
+    ''' the window is closed. A failure in drive is thrown here.
+    ''' </summary>
+    Public Sub Opened(Of T As Form)(open As Action, drive As Action(Of T))
+        Dim failure As Exception = Nothing
+        Dim timer As New Timer With {.Interval = 50}
+        AddHandler timer.Tick, Sub()
+                                   Dim window = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(w) w.Visible)
+                                   If window Is Nothing Then Return
+                                   timer.Stop()
+                                   Try
+                                       drive(window)
+                                   Catch ex As Exception
+                                       failure = ex
+                                   Finally
+                                       window.Close()
+                                   End Try
+                               End Sub
+        timer.Start()
+        Try
+            open()
+        Finally
+            timer.Dispose()
+        End Try
+        If failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
+    End Sub
+
     ''' <summary>The controls in control, at any depth.</summary>
     Public Function Descendants(control As Control) As IEnumerable(Of Control)
         Return control.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(Descendants(c)))

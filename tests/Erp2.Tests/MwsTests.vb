@@ -80,34 +80,6 @@ Public Class MwsTests
         Directory.CreateDirectory(Folder)
     End Function
 
-    ''' <summary>
-    ''' Runs open (a JsObject call that shows window T modally); once T is shown, drive works it and
-    ''' the window is closed. A failure in drive is thrown here.
-    ''' </summary>
-    Private Shared Sub Opened(Of T As Form)(open As Action, drive As Action(Of T))
-        Dim failure As Exception = Nothing
-        Dim timer As New Windows.Forms.Timer With {.Interval = 50}
-        AddHandler timer.Tick, Sub()
-                                   Dim window = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(w) w.Visible)
-                                   If window Is Nothing Then Return
-                                   timer.Stop()
-                                   Try
-                                       drive(window)
-                                   Catch ex As Exception
-                                       failure = ex
-                                   Finally
-                                       window.Close()
-                                   End Try
-                               End Sub
-        timer.Start()
-        Try
-            open()
-        Finally
-            timer.Dispose()
-        End Try
-        If failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
-    End Sub
-
     ''' <summary>Clicks button and waits until its job (a background thread) has given it back.</summary>
     Private Shared Sub Run(button As Button)
         button.PerformClick()

@@ -91,19 +91,12 @@ Public Class TranslateTests
         main.Tmr_Proxy.Enabled = False
         Assert.NotEqual(IntPtr.Zero, main.Handle) ' JsObject opens its windows through the main window's Invoke
         Global_Frm_Main = main
-        Dim pending = True, send = True
+        Dim sent As Boolean
         Try
-            Using MainWindow.Answer(Sub(window)
-                                        Dim form = TryCast(window, Frm_Translate)
-                                        If form Is Nothing OrElse Not form.Visible OrElse Not pending Then Return
-                                        pending = False
-                                        If send Then form.Btn_Submit.PerformClick() Else form.Close()
-                                    End Sub)
-                Assert.True(JsObject.instance.Translate("fr", "1"))
-                pending = True
-                send = False
-                Assert.False(JsObject.instance.Translate("fr", "9"))
-            End Using
+            Opened(Of Frm_Translate)(Sub() sent = JsObject.instance.Translate("fr", "1"), Sub(form) form.Btn_Submit.PerformClick())
+            Assert.True(sent)
+            Opened(Of Frm_Translate)(Sub() sent = JsObject.instance.Translate("fr", "9"), Sub(form) Return) ' closed without 提交
+            Assert.False(sent)
         Finally
             Global_Frm_Main = before
             main.Dispose()
