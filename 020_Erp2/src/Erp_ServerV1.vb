@@ -776,6 +776,7 @@ Partial Public Class Erp_ServerV1
                             g.DrawImage(image, 0, 0, aftSizeWidth, aftSizeHeight)
                             '保存并释放
                             g.Dispose()
+                            image.Dispose()
                             Dim stream As New IO.MemoryStream
                             bitmap.Save(stream, Drawing.Imaging.ImageFormat.Jpeg)
                             bitmap.Dispose()

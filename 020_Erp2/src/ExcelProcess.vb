@@ -84,7 +84,8 @@ Public Class ExcelProcess
                 ' Freezes the first row so the header stays visible while scrolling.
                 sheet.CreateFreezePane(0, 1, 0, 1)
 
-                fs = IO.File.OpenWrite(SaveFilePath)
+                ' Create empties an existing file, so no bytes of an older, longer one remain.
+                fs = IO.File.Create(SaveFilePath)
 
                 ' The Using block closes the stream after the write; the Catch closes it if an
                 ' earlier step threw.

@@ -641,7 +641,7 @@ Finish:
         Dim Lines() As String = TextBox3.Text.Split({vbNewLine, vbLf}, StringSplitOptions.None)
         For in1 = 0 To UBound(Lines)
             If Lines(in1).Length = 0 OrElse Ltv_SortTask.Items.ContainsKey(Lines(in1)) Then Continue For
-            Dim Item = Ltv_SortTask.Items.Add(Lines(in1), Lines(in1))
+            Dim Item = Ltv_SortTask.Items.Add(Lines(in1), Lines(in1), -1)
             Item.SubItems.AddRange({"未开始", "0", "等待执行"})
             Item.Tag = "https://www.amazon." & ComboBox1.Text & "/s/?keywords=" & Lines(in1)
             ' Lets the window repaint while a long input is added.

@@ -202,12 +202,14 @@ Partial Public Class Frm_Main
             Gpb_5_ThreadCountConfig.Enabled = fast
             Gpb_5_IntervalConfig.Enabled = Rdb_5_Slow.Checked
             Gpb_5_BrowserIntervalConfig.Enabled = Rdb_5_Browser.Checked
-            ' Fast mode clears both intervals and sets 10 threads; every other mode uses 10-second
-            ' intervals and writes one thread straight into the global setting.
+            ' Fast mode clears both intervals and sets 10 threads, written into the global setting
+            ' too, since the box raises no change when it already shows 10; every other mode uses
+            ' 10-second intervals and writes one thread straight into the global setting.
             If fast Then
                 Nud_5_BrowserInterval.Value = 0
                 Nud_5_Interval.Value = 0
                 Nud_5_ThreadCount.Value = 10
+                Mod_GlobalVariables.Config_ThreadCount = CInt(Nud_5_ThreadCount.Value)
             Else
                 Nud_5_BrowserInterval.Value = 10
                 Nud_5_Interval.Value = 10

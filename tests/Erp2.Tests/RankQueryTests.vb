@@ -37,6 +37,10 @@ Public Class RankQueryTests
         Dim main = MainWindow.Start()
         Try
             Using site As New ShopSite("www.amazon.com", Page("cup", 1, "rank_other.html"), Page("cup", 2, "rank_shop.html"), Page("lamp", 1, "rank_shop.html"))
+                ' A keyword imported before: importing it again adds no second row.
+                MainWindow.Click(main.Head_3_Search)
+                main.TextBox3.Text = "cup"
+                main.Button1.PerformClick()
                 ' Two lines as the text box gives them (LF alone).
                 Start(main, "cup" & vbLf & "lamp", "Cup Store", 5)
                 Dim rows = Ended(main)

@@ -32,4 +32,19 @@ Public Class StartUpTests
             main.Close()
         End Try
     End Sub
+
+    ''' <summary>Tab 5's collect modes: slow runs one thread, fast again the thread count its box shows.</summary>
+    <Fact>
+    Public Sub CollectMode_FastAfterSlowRunsTheThreadCountAgain()
+        Dim main = MainWindow.Start()
+        Try
+            MainWindow.Click(main.Head_5_Verification)
+            main.Rdb_5_Slow.PerformClick()
+            Assert.Equal(1, Mod_GlobalVariables.Config_ThreadCount)
+            main.Rdb_5_Fast.PerformClick()
+            Assert.Equal((10D, 10), (main.Nud_5_ThreadCount.Value, Mod_GlobalVariables.Config_ThreadCount))
+        Finally
+            main.Close()
+        End Try
+    End Sub
 End Class
