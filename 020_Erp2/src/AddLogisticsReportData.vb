@@ -1,5 +1,5 @@
 Public Class AddLogisticsReportData
-    Inherits Sy.Data.JsonObject(Of AddMwsReportData)
+    Inherits Sy.Data.JsonObject(Of AddLogisticsReportData)
     Public pid As String
     Public data As String
 

@@ -140,9 +140,10 @@ Partial Public Class Cls_OpenCart
         CreatPicDir($"Pid_{detail.PID}")
 
         If detail.PageImages IsNot Nothing Then
-            ' The upload result is not checked, so the product form is posted whether or not the
-            ' images arrived.
+            ' A refused image upload ends here, so no product is posted with images that never
+            ' arrived.
             Dim res = UpLoadPic(detail, CType(detail, Inf_Collecting.INF_ExportProperty).AllImagesWithInfo)
+            If res <> Result.Success Then Return res
         End If
         Log("构建商品数据")
         Dim url = $"{Uri.ToString}index.php?route=catalog/product/add&user_token={user_token}"
@@ -194,9 +195,8 @@ Partial Public Class Cls_OpenCart
 
         If detail.PageImages IsNot Nothing Then
 
-            ' A main image is set only when there are at least two page images, and it is then the
-            ' first one.
-            If detail.PageImages.Count > 1 Then
+            ' A main image is set whenever there is a page image, and it is the first one.
+            If detail.PageImages.Count > 0 Then
                 Builder.Add("image", $"catalog/Pid_{detail.PID}/{detail.GetImageName(detail.PageImages(0))}")
             End If
 

@@ -1,5 +1,5 @@
 Public Class EdtLogisticsReportData
-    Inherits Sy.Data.JsonObject(Of EdtMwsReportData)
+    Inherits Sy.Data.JsonObject(Of EdtLogisticsReportData)
     Public id As Integer
     Public status As Integer
     Public data As String

@@ -47,9 +47,9 @@ Partial Public Class Erp_ServerV1
             Uri_Check = p.Uri
         Else
             ' uri is expected to carry no query of its own, because "?u=" is appended directly to
-            ' its text; the user name is escaped so spaces and similar characters survive in the
-            ' query.
-            Dim u = String.Format("{0}?u={1}", uri.ToString, System.Uri.EscapeUriString(user))
+            ' its text; the user name is escaped as a query value, so spaces, &, = and # survive in
+            ' the query.
+            Dim u = String.Format("{0}?u={1}", uri.ToString, System.Uri.EscapeDataString(user))
             Uri_Product = New Uri(String.Format("{0}&action=product", u))
             Uri_ImageBase64 = New Uri(String.Format("{0}&action=imagebase64", u))
             Uri_ImageUrl = New Uri(String.Format("{0}&action=imageurl", u))

@@ -113,7 +113,7 @@ Public Class ExcelProcess
     ''' </summary>
     Private Sub SetColumWidth(sheet As ISheet)
 
-        For i As Integer = 0 To CellColumns
+        For i As Integer = 0 To CellColumns - 1
             sheet.AutoSizeColumn(i)
             ' Column widths are in 1/256 of a character, so dividing by 256 gives characters,
             ' rounded when stored in an Integer.

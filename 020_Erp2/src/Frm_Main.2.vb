@@ -54,16 +54,16 @@ Partial Public Class Frm_Main
         If AddTask_Mode_0_PageStart.Value = 0 Then
             If Txt_IDPath.Text = "" Then
                 ' If no file was chosen yet, picking one only fills the path and exits, so the
-                ' user presses add again; cancelling the dialog falls through with an empty path.
+                ' user presses add again; cancelling the dialog exits too, adding no task.
                 If Not OpenFileDialog.ShowDialog = vbCancel Then
                     Txt_IDPath.Text = OpenFileDialog.FileName
-                    GoTo Finish
                 End If
+                GoTo Finish
             End If
 
             ' The combo indexes are shifted down by one: index 0 becomes -1, index 1 becomes 0 and
             ' index 2 becomes 1.
-            Dim NewTask = New Model_Task(Txt_TaskName.Text, TaskState.NoStart,
+            Dim NewTask = New Model_Task(myTaskName, TaskState.NoStart,
                               AddTask_Mode_0_url.Text, AddTask_Mode_0_PageStart.Value, AddTask_Mode_0_PageEnd.Value, Chk_Info.Checked, ExtendTaskPageCount, AddTask_Coment_isTop.SelectedIndex - 1, AddTask_Coment_isAll.SelectedIndex - 1)
             ' The task is stored before the file is read, so it stays in the list even when
             ' reading fails below.
@@ -98,7 +98,7 @@ Partial Public Class Frm_Main
         Else
             ' Page-mode tasks are created in the Stop state and are scraped only when later
             ' started from the list.
-            Dim NewTask = New Model_Task(Txt_TaskName.Text, TaskState.NoStart,
+            Dim NewTask = New Model_Task(myTaskName, TaskState.NoStart,
                                    AddTask_Mode_0_url.Text, AddTask_Mode_0_PageStart.Value, AddTask_Mode_0_PageEnd.Value, Chk_Info.Checked, ExtendTaskPageCount, AddTask_Coment_isTop.SelectedIndex - 1, AddTask_Coment_isAll.SelectedIndex - 1)
             NewTask.Add()
         End If

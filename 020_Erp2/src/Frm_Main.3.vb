@@ -544,13 +544,15 @@ Partial Public Class Frm_Main
             If Not Mod_GlobalVariables.Config_ThreadCount > 5 Then Page.Context.Owner.Pauser.Owner.UILog.Invoke(String.Format("[{0}] 采集完成 {1}", detail.Name, If(Mod_GlobalExtension.IsNothing(Mod_GlobalVariables.Global_PrirezoCommunication), "", "正在提交")))
             Mod_GlobalVariables.Global_PrirezoCommunication?.Upload(detail)
             ' The increment is locked on the task object because several workers of the same task
-            ' update Done concurrently.
+            ' update Done concurrently; each keeps the count its own increment made.
+            Dim done As Integer
             SyncLock Page.Context.ModelTask
                 Page.Done += 1
+                done = Page.Done
             End SyncLock
             ' Only the worker whose increment makes Done equal Total marks the task Completed;
             ' every other worker sleeps Config_Interval seconds afterwards.
-            If Page.Done = Page.Total Then
+            If done = Page.Total Then
                 Page.Context.ModelTask.State = TaskState.Complete
                 Page.Context.Owner.Pauser.Owner.UpdateView(Page.Context.Owner.ListItem, UITaskCol.State, Page.Context.ModelTask.UIState, True)
             Else

@@ -6,19 +6,21 @@
 ''' </summary>
 Module Mod_OutPut
     Public Sub SaveFileBySQL(FileName As String, SQL As String, ParamArray args As Object())
-        Dim items As IEnumerator(Of String) = GetStrBySql(SQL, args)
-        While items.MoveNext
-            ' WriteAllText with append set to True adds each chunk to the end of the file, so an
-            ' existing file is extended rather than replaced.
-            My.Computer.FileSystem.WriteAllText(FileName, items.Current, True, System.Text.Encoding.Default)
-        End While
+        Using items As IEnumerator(Of String) = GetStrBySql(SQL, args)
+            While items.MoveNext
+                ' WriteAllText with append set to True adds each chunk to the end of the file, so an
+                ' existing file is extended rather than replaced.
+                My.Computer.FileSystem.WriteAllText(FileName, items.Current, True, System.Text.Encoding.Default)
+            End While
+        End Using
     End Sub
 
     Public Sub GetStrBySql(sb As System.Text.StringBuilder, SQL As String, ParamArray args As Object())
-        Dim items As IEnumerator(Of String) = GetStrBySql(SQL, args)
-        While items.MoveNext
-            sb.AppendLine(items.Current)
-        End While
+        Using items As IEnumerator(Of String) = GetStrBySql(SQL, args)
+            While items.MoveNext
+                sb.AppendLine(items.Current)
+            End While
+        End Using
     End Sub
 
     ''' <summary>
@@ -29,40 +31,43 @@ Module Mod_OutPut
         Dim sb As New System.Text.StringBuilder
 
         Dim rs As SQLite.SQLiteDataReader = DB.Execute(StrSQL, args)
-        Dim icou As Integer = 0
-        While rs.Read
-            For i As Integer = 0 To rs.FieldCount - 1
-                ' Each field is quoted, inner quotes are doubled, and a comma follows every field,
-                ' including the last one in a row.
-                sb.Append("""" & rs(i).ToString.Replace("""", """""") & """,") '处理英寸双引号的问题
-                ' When column 10 holds a semicolon list, an extra field is inserted right after
-                ' it. For "a/x.jpg;b\y.jpg;" with column 3 = 12, the split gives three parts, the
-                ' loop takes the first two and writes Pic\12\x.jpg;Pic\12\y.jpg; so an entry
-                ' without a trailing semicolon is left out.
-                If i = 10 AndAlso rs(10).ToString.IndexOf(";") <> -1 Then
-                    Dim strss As String() = rs(10).ToString.Split(";")
-                    Dim strsbigImg As String = ""
-                    For j As Integer = 0 To UBound(strss) - 1
-                        Dim pii As String() = strss(j).Split({"/", "\"}, StringSplitOptions.None)
-                        strsbigImg &= "Pic\" & rs(3).ToString & "\" & pii(UBound(pii)) & ";"
-                    Next
-                    sb.Append("""" & strsbigImg & """,")
+        Try
+            Dim icou As Integer = 0
+            While rs.Read
+                For i As Integer = 0 To rs.FieldCount - 1
+                    ' Each field is quoted, inner quotes are doubled, and a comma follows every field,
+                    ' including the last one in a row.
+                    sb.Append("""" & rs(i).ToString.Replace("""", """""") & """,") '处理英寸双引号的问题
+                    ' When column 10 holds a semicolon list, an extra field is inserted right after
+                    ' it. For "a/x.jpg;b\y.jpg;" with column 3 = 12, the split gives three parts, the
+                    ' loop takes the first two and writes Pic\12\x.jpg;Pic\12\y.jpg; so an entry
+                    ' without a trailing semicolon is left out.
+                    If i = 10 AndAlso rs(10).ToString.IndexOf(";") <> -1 Then
+                        Dim strss As String() = rs(10).ToString.Split(";")
+                        Dim strsbigImg As String = ""
+                        For j As Integer = 0 To UBound(strss) - 1
+                            Dim pii As String() = strss(j).Split({"/", "\"}, StringSplitOptions.None)
+                            strsbigImg &= "Pic\" & rs(3).ToString & "\" & pii(UBound(pii)) & ";"
+                        Next
+                        sb.Append("""" & strsbigImg & """,")
+                    End If
+                Next
+                sb.AppendLine()
+                icou += 1
+                If icou > 500 Then
+                    Yield sb.ToString
+                    sb.Clear()
+                    icou = 0
                 End If
-            Next
-            sb.AppendLine()
-            icou += 1
-            If icou > 500 Then
+            End While
+            If icou <> 0 Then
                 Yield sb.ToString
-                sb.Clear()
-                icou = 0
             End If
-        End While
-        If icou <> 0 Then
-            Yield sb.ToString
-        End If
-        ' The reader is closed only when enumeration runs past the last chunk, which both callers
-        ' do.
-        rs.Close()
+        Finally
+            ' Closed when enumeration runs past the last chunk or stops early, on an error or when
+            ' the caller disposes the enumerator, as both callers do.
+            rs.Close()
+        End Try
 
     End Function
 
