@@ -84,7 +84,8 @@ Public Class ExcelProcess
                 ' Freezes the first row so the header stays visible while scrolling.
                 sheet.CreateFreezePane(0, 1, 0, 1)
 
-                fs = IO.File.OpenWrite(SaveFilePath)
+                ' Create empties an existing file, so no bytes of an older, longer one remain.
+                fs = IO.File.Create(SaveFilePath)
 
                 ' The Using block closes the stream after the write; the Catch closes it if an
                 ' earlier step threw.
@@ -112,7 +113,7 @@ Public Class ExcelProcess
     ''' </summary>
     Private Sub SetColumWidth(sheet As ISheet)
 
-        For i As Integer = 0 To CellColumns
+        For i As Integer = 0 To CellColumns - 1
             sheet.AutoSizeColumn(i)
             ' Column widths are in 1/256 of a character, so dividing by 256 gives characters,
             ' rounded when stored in an Integer.
