@@ -72,7 +72,7 @@ Public Class Frm_DataView
         ' One column per exportable text field (CanExportExcel), named after it.
         Dim fields = CanExportExcel.GetPropertyInfos.Where(Function(a) a.Tag.PropertyType Is GetType(String)).GroupBy(Function(a) a.Feild).Select(Function(g) g.First).
             Select(Function(a) New Cls_Field With {.Name = a.Feild, .NoApi = a.Feild, .IsApi = True, .Api = a.Tag}).ToArray
-        ' ExcelProcess writes over the file without shortening it, so an existing file is removed first.
+        ' An existing file is removed first.
         If IO.File.Exists(file) Then IO.File.Delete(file)
         Sy.UI.Form.MsgBox.Show(If(New ExcelProcess(ps, fields, file).ExportToExcel(), "导出完成", "导出失败"))
     End Sub
