@@ -162,7 +162,7 @@ Public Class ListPageSlover
                     ' protocol-relative "//host/..." link gets "https:" prefixed.
                     If arr(Cnt).Contains(strKey_URL1) = True And arr(Cnt).Contains(strKey_URL2) = True Then
                         link = arr(Cnt).Mid(strKey_URL1, strKey_URL2)
-                        If link.Contains("https:") = False Then
+                        If link.StartsWith("http") = False Then
                             link = "https:" & link
                         End If
                     End If
@@ -205,7 +205,7 @@ Public Class ListPageSlover
                     End If
                     If arr(Cnt).Contains(strKey_URL1) = True And arr(Cnt).Contains(strKey_URL2) = True Then
                         link = arr(Cnt).Mid(strKey_URL1, strKey_URL2)
-                        If link.Contains("https:") = False Then
+                        If link.StartsWith("http") = False Then
                             link = "https:" & link
                         End If
                     End If
@@ -599,7 +599,7 @@ Public Class ListPageSlover
                 If DetailItem.Contains("itemprop=""name") Then
                     Dim current = Split(DetailItem, "itemprop=""name")(1)
                     If current.Contains("href=""") Then
-                        current = Split(DetailItem, "href=""")(1)
+                        current = Split(current, "href=""")(1)
                         If current.Contains("""") Then
                             Dim link = Split(current, """")(0)
                             If price <> NotFound Then lst_info.Add(price)

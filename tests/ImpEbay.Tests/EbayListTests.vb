@@ -11,6 +11,9 @@ Public Class EbayListTests
         "<div class=""s-item__wrapper""><a href=""https://www.ebay.com.au/itm/999999999999"">Sponsored</a></div><ul class=""srp-list"">" &
         "<li class=""s-item__wrapper""><a href=""//www.ebay.com.au/itm/123456789013?a=1&amp;b=2"">i</a><h3 class=""s-item__title"">Lamp</h3><span class=""ITALIC"">AU $3.00</span></li></ul>",
         "https://www.ebay.com.au/itm/123456789013?a=1&b=2", "Lamp", "AU $3.00")>
+    <InlineData("https://www.ebay.com/bhp/name-bar-soap",
+        "<td class=""details""><a href=""https://i.ebayimg.com/s.jpg""><img></a><div itemprop=""name""><a href=""https://www.ebay.com/itm/123456789014"" title=""Soap"">Soap</a></div><span itemprop=""price"">$2.00</span></td>",
+        "https://www.ebay.com/itm/123456789014", "Soap", "$2.00")>
     Public Sub PageOfALayoutStoresItsItems(listUrl As String, html As String, url As String, name As String, price As String)
         Shop.Register(New Adapter(Of Detail), Collecte.Instance)
         Using db As New TestDatabase
