@@ -751,9 +751,9 @@ Public Class Detail
             Next
         End If
         System.Diagnostics.Debug.Print(Sold)
-        ' The greedy match runs from the first digit to the last digit. "1,234 sold" gives
-        ' "1,234", which becomes 1234; "7 sold" gives 7.
-        Dim reg As New Regex("[0-9](.*[0-9])?")
+        ' The match is the first number with its thousands commas. "1,234 sold" gives
+        ' "1,234", which becomes 1234; "7 sold" gives 7; "3 sold in last 24 hours" gives 3.
+        Dim reg As New Regex("[0-9][0-9,]*")
         Dim m As Match = reg.Match(Sold)
         If m.Groups(0).Value.Length > 0 Then
             Dim Sold__Number As Double = CDbl(m.Groups(0).Value.Replace(",", ""))

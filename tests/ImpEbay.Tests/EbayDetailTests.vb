@@ -19,6 +19,8 @@ Public Class EbayDetailTests
         "GBP 4.50,1,204 sold", 1204)>
     <InlineData("<label id=""prcIsum-lbl"">Price:</label><span id=""prcIsum"" content=""9"">EUR 9,00</span><a href=""https://offer.ebay.com/x"">Watchers</a><a href=""https://offer.ebay.com/y"">7 sold</a>",
         "EUR 9,00,7 sold", 7)>
+    <InlineData("<label id=""prcIsum-lbl"">Price:</label><span id=""prcIsum"" content=""9"">US $9.00</span><span class=""vi-qtyS-hot-red""><a href=""x"">3 sold in last 24 hours</a></span>",
+        "US $9.00,3 sold in last 24 hours", 3)>
     Public Sub PriceAndSoldOfEachLayout(page As String, price As String, sold As Integer)
         Using db As New TestDatabase
             Dim item = Read(page)
