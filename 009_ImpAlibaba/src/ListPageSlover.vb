@@ -245,10 +245,12 @@ Public Class ListPageSlover : Inherits SingletonObject(Of ListPageSlover) : Impl
         If Task.IsUrl.Contains("hebrew.alibaba") Then
             html = GetHtml(Task.IsUrl)
             If html.Contains("m-attribute-filter-horizontal") Then
-                Task.IsUrl = Split(html, "m-attribute-filter-horizontal")(1)
-                If Task.IsUrl.Contains("location.href='") Then
-                    ' Takes the second location.href after the filter block and unescapes it.
-                    Task.IsUrl = "https:" + Encode.RemoveEscape_Java(Split(Task.IsUrl, "location.href='")(2).Split(New String() {"'"}, StringSplitOptions.None)(0))
+                html = Split(html, "m-attribute-filter-horizontal")(1)
+                If html.Contains("location.href='") Then
+                    ' Takes the second location.href after the filter block, or its only one, and
+                    ' unescapes it. Without one, the task's address and page count stay.
+                    Dim hrefs = Split(html, "location.href='")
+                    Task.IsUrl = "https:" + Encode.RemoveEscape_Java(hrefs(Math.Min(2, hrefs.Length - 1)).Split(New String() {"'"}, StringSplitOptions.None)(0))
                     ' Keeps the part before "GALLERY" as the base, so pages can be built as
                     ' base + "GALLERY/" + i + ".html".
                     Task.IsUrl = Split(Task.IsUrl, "GALLERY")(0)

@@ -2,21 +2,26 @@ Imports Imp_Collecting
 
 Public Class AlibabaListTests
     ''' <summary>
-    ''' The Hebrew site: the first page gives the gallery address and the page count, the pages
-    ''' are then asked as GALLERY/n.html; a login prompt ends the run with False.
+    ''' The Hebrew site: the first page gives the gallery address (the second link of its filter
+    ''' block, or its only one) and the page count, the pages are then asked as GALLERY/n.html; a
+    ''' login prompt ends the run with False. A filter block without links leaves the task's
+    ''' gallery address and page count as they are.
     ''' </summary>
-    <Fact>
-    Public Sub HebrewGalleryPagesUntilALoginPrompt()
+    <Theory>
+    <InlineData("/g/widget.html", "alibaba_hebrew.html", 1)>
+    <InlineData("/g/one.html", "alibaba_hebrew_one.html", 1)>
+    <InlineData("/p_SIZE2--", "alibaba_hebrew_nolink.html", 2)>
+    Public Sub HebrewGalleryPagesUntilALoginPrompt(path As String, firstPage As String, pageEnd As Integer)
         Shop.Register(New Adapter(Of Detail), Collecte.Instance)
         Using db As New TestDatabase,
-              site As New ShopSite("hebrew.alibaba.com", Tuple.Create("/g/widget.html", "alibaba_hebrew.html"),
+              site As New ShopSite("hebrew.alibaba.com", Tuple.Create(path, firstPage),
                                    Tuple.Create("/p_SIZE2--GALLERY/1.html", "alibaba_list.html"), Tuple.Create("/p_SIZE2--GALLERY/2.html", "alibaba_login.html"))
-            Dim task As New Model_Task("He", TaskState.NoStart, "https://hebrew.alibaba.com/g/widget.html", 1, 1, True, 0, False, False)
+            Dim task As New Model_Task("He", TaskState.NoStart, "https://hebrew.alibaba.com" & path, 1, pageEnd, True, 0, False, False)
             task.Add()
             Dim progress As New List(Of String)
             Assert.False(task.Adapter.DealListPage(Sub(p, isState) progress.Add(p), Sub(m)
                                                                                        End Sub, Nothing))
-            Assert.Equal({"/g/widget.html", "/p_SIZE2--GALLERY/1.html", "/p_SIZE2--GALLERY/2.html"}, site.Requests)
+            Assert.Equal({path, "/p_SIZE2--GALLERY/1.html", "/p_SIZE2--GALLERY/2.html"}, site.Requests)
             Assert.Equal(2, task.PageEnd)
             Assert.Equal({"0", "50"}, progress)
             Assert.Equal(2, task.Adapter.GetProductsCount)
