@@ -180,10 +180,12 @@ namespace Imp_Amazon
                 Up.Log("上传价格：Successed;FeedSubmissionId:" + _PriceId);
             }
 
-            // GetProPic returns null when the product has no images, or when any child has none.
-            // The null envelope is still serialized and sent.
-            string PicXml = GetOtherXml(GetProPic(Up));
-            INF_Mws.Result PicResult = MWS.Upload(PicXml, "_POST_PRODUCT_IMAGE_DATA_", shop, out string _PicId);
+            // GetProPic returns null when the product has no images, or when any child has none;
+            // then no image feed is sent and the image step fails.
+            AmazonEnvelope ProPic = GetProPic(Up);
+            string _PicId = null;
+            INF_Mws.Result PicResult = ProPic == null ? INF_Mws.Result.UploadBasicProFaile
+                : MWS.Upload(GetOtherXml(ProPic), "_POST_PRODUCT_IMAGE_DATA_", shop, out _PicId);
             if (PicResult.Equals(INF_Mws.Result.UploadBasicProFaile))
             {
                 HtmlReport.Pics = new Session(_PicId, 0);
@@ -705,8 +707,8 @@ namespace Imp_Amazon
                 pd.ProductType.ClassificationData.ClothingType = ProductType;
             }
             #region 小家电
-            // Lighting runs after the generic theme and overrides it. LightBulbs children always
-            // get Wattage set from Values.
+            // Lighting runs after the generic theme and overrides it. LightBulbs children get
+            // Wattage set from Values.
             if (ProductData == "Lighting" && !string.IsNullOrEmpty((string)Attr))
             {
                 if (ProductType == "LightsAndFixtures")
@@ -716,9 +718,11 @@ namespace Imp_Amazon
                         pd.ProductType.VariationData.Color = AttrPro.Values;
                 }
                 if (ProductType == "LightBulbs")
+                {
                     pd.ProductType.VariationData.VariationTheme = "Wattage";
-                if (ParentTag == "child")
-                    pd.ProductType.VariationData.Wattage = AttrPro.Values;
+                    if (ParentTag == "child")
+                        pd.ProductType.VariationData.Wattage = AttrPro.Values;
+                }
             }
             #endregion
 
