@@ -24,9 +24,11 @@
 '   POST /  Action=SubmitFeed, Merchant, FeedType, ContentMD5Value; the feed as body with its
 '           Content-MD5. The feed is stored and checked at once: SubmitFeedResponse with its id.
 '   POST /  Action=GetFeedSubmissionList, Merchant, SubmittedFromDate, SubmittedToDate, MaxCount: the
-'           merchant's feeds of that time, each _DONE_ once checked.
+'           merchant's feeds of that time, each with the FeedProcessingStatus feeds.xml holds (_DONE_
+'           once checked; a status written there by hand, such as _IN_PROGRESS_, keeps it pending).
 '   POST /  Action=GetFeedSubmissionResult, Merchant, FeedSubmissionId: the processing report, an
-'           AmazonEnvelope with one Result (Error, code, description, SKU) for each message at fault.
+'           AmazonEnvelope with one Result (Error, code, description, SKU) for each message at fault,
+'           or one of MessageID 0 without AdditionalInfo (no SKU) for a fault of the whole feed.
 '   GET /Orders/2013-09-01  Action=ListOrders (SellerId, MarketplaceId.Id.1, CreatedAfter and
 '           CreatedBefore, or LastUpdatedAfter), ListOrderItems (AmazonOrderId), GetOrder
 '           (AmazonOrderId.Id.n): the seller's orders of orders.xml.
@@ -273,19 +275,19 @@ Friend Class Mws
         Dim fault = Sub(message As String, code As Integer, text As String, sku As String)
                         results.Add(New XElement("Result", New XElement("MessageID", message), New XElement("ResultCode", "Error"),
                                                  New XElement("ResultMessageCode", code), New XElement("ResultDescription", text),
-                                                 New XElement("AdditionalInfo", New XElement("SKU", sku))))
+                                                 If(sku Is Nothing, Nothing, New XElement("AdditionalInfo", New XElement("SKU", sku)))))
                     End Sub
         Dim messages As New List(Of XElement)
         Try
             Dim doc = XDocument.Parse(feed)
             If doc.Root.Element("Header")?.Element("MerchantIdentifier")?.Value <> merchant Then
-                fault("0", 5000, "The MerchantIdentifier of the feed is not the merchant who sent it.", "")
+                fault("0", 5000, "The MerchantIdentifier of the feed is not the merchant who sent it.", Nothing)
             Else
                 messages = doc.Root.Elements("Message").ToList
-                If messages.Count = 0 Then fault("0", 5000, "The feed holds no message.", "")
+                If messages.Count = 0 Then fault("0", 5000, "The feed holds no message.", Nothing)
             End If
         Catch ex As Xml.XmlException
-            fault("0", 5001, "The feed is not well-formed XML: " & ex.Message, "")
+            fault("0", 5001, "The feed is not well-formed XML: " & ex.Message, Nothing)
         End Try
         Dim skus = Known(merchant)
         Dim orders = Load("orders.xml", "Orders")

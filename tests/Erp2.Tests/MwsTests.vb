@@ -12,7 +12,8 @@ Imports TestSupport
 ''' script opens them: the back office is its stand-in (stubs/ErpServer) and MWS its stand-in
 ''' (stubs/MwsServer) on 127.0.0.1, the US marketplace pointed at it in the marketplace table and its
 ''' own certificate the only one trusted. Shops: 1 and 3 of seller S1 (3 with a wrong secret), 2 of
-''' seller S2; product 1 has a right UPC, product 2 a wrong one.
+''' seller S2; product 1 has a right UPC, product 2 a wrong one, product 3 two colours as children,
+''' product 4 no image.
 ''' </summary>
 Public Class MwsTests
     Implements IDisposable
@@ -47,7 +48,14 @@ Public Class MwsTests
             {"ID", id}, {"Name", "Desk Lamp"}, {"price", 12}, {"Currency", "USD"}, {"Skucode", $"LAMP-{id}"}, {"Quantity", 5},
             {"ProduceCodeType", CInt(CodeType.UPC)}, {"ProduceCode", code}, {"Description", "A lamp"}, {"Images", New JArray("1")}, {"Products", New JArray}}
         File.WriteAllText(Path.Combine(ErpData, "shops.json"), New JArray(shop(1, "S1", "secret-1"), shop(2, "S2", "secret-1"), shop(3, "S1", "wrong")).ToString)
-        File.WriteAllText(Path.Combine(ErpData, "products.json"), New JArray(product(1, "036000291452"), product(2, "036000291453")).ToString)
+        Dim child = Function(sku As String, colour As Integer, code As String) New JObject From {
+            {"Values", New JArray(colour)}, {"Price", 12}, {"Quantity", 2}, {"Skucode", sku}, {"ProduceCodeType", CInt(CodeType.UPC)}, {"ProduceCode", code}, {"Images", New JArray("1")}}
+        Dim colours = product(3, "")
+        colours("Attribute") = New JObject From {{"Color", New JArray("White", "Black")}}
+        colours("Products") = New JArray(child("LAMP-3-W", 0, "036000291469"), child("LAMP-3-B", 1, "036000291476"))
+        Dim imageless = product(4, "036000291469")
+        imageless("Images") = New JArray
+        File.WriteAllText(Path.Combine(ErpData, "products.json"), New JArray(product(1, "036000291452"), product(2, "036000291453"), colours, imageless).ToString)
         File.WriteAllText(Path.Combine(ErpData, "images.json"), "[{""ID"":1,""Path"":""/upload/images/1.jpg""}]")
         File.WriteAllText(Path.Combine(MwsData, "keys.txt"), "AK1=secret-1")
         Dim day = Function(d As Integer) Date.UtcNow.AddDays(d).ToString("yyyy-MM-ddTHH:mm:ssZ")
@@ -91,16 +99,16 @@ Public Class MwsTests
         Loop
     End Sub
 
-    ''' <summary>JsObject.Submit(ids) to shop number shop, then check on the window; Submit's result.</summary>
-    Private Shared Function Submit(ids As String, shop As Integer, Optional check As Action(Of Frm_Submit) = Nothing) As Boolean
+    ''' <summary>JsObject.Submit(ids) to shop number shop as category data/type, then check on the window; Submit's result.</summary>
+    Private Shared Function Submit(ids As String, shop As Integer, Optional check As Action(Of Frm_Submit) = Nothing, Optional data As String = "Home", Optional type As String = "Home") As Boolean
         Dim submitted As Boolean
         Opened(Of Frm_Submit)(Sub() submitted = JsObject.instance.Submit(ids),
                               Sub(f)
                                   f.Cmb_Shop.SelectedIndex = shop
                                   f.Txt_Brand.Text = "Lumo"
                                   f.Txt_Manufacturer.Text = "Lumo Ltd"
-                                  f.Txt_ProductData.Text = "Home"
-                                  f.Txt_ProductType.Text = "Home"
+                                  f.Txt_ProductData.Text = data
+                                  f.Txt_ProductType.Text = type
                                   Run(f.Btn_Submit)
                                   check?.Invoke(f)
                               End Sub)
@@ -142,6 +150,25 @@ Public Class MwsTests
     End Sub
 
     <Fact>
+    Public Sub Submit_LightingFixturesChildrenSendTheirColourWithoutWattage()
+        Assert.True(Submit("3", 0, data:="Lighting", type:="LightsAndFixtures"))
+
+        Dim children = File.ReadAllText(Path.Combine(MwsData, "feeds", "10002.xml"))
+        Assert.Contains("<Color>White</Color>", children)
+        Assert.Contains("<Color>Black</Color>", children)
+        Assert.DoesNotContain("<Wattage>", children)
+    End Sub
+
+    <Fact>
+    Public Sub Submit_AProductWithoutImagesSendsNoImageFeed()
+        Dim submitted = Submit("4", 0, Sub(f) Assert.Equal("上传图片失败", f.Lst_Products.Items(0).SubItems(2).Text))
+
+        Assert.False(submitted)
+        Assert.Equal({"_POST_PRODUCT_DATA_", "_POST_INVENTORY_AVAILABILITY_DATA_", "_POST_PRODUCT_PRICING_DATA_"}, FeedTypes())
+        Assert.Equal(CInt(INF_Mws.Result.OtherInfoPicFaile), CInt(JObject.Parse(CStr(Stored("reports").Single()("data")))("result")))
+    End Sub
+
+    <Fact>
     Public Sub ShowReport_BringsThePendingReportsToDoneAndDeletesThem()
         Assert.True(Submit("1,1", 0))
         Opened(Of Frm_TrackReport)(Sub() JsObject.instance.ShowReport(),
@@ -165,8 +192,33 @@ Public Class MwsTests
     End Sub
 
     <Fact>
-    Public Sub ShowReport_AFeedAtFaultFailsItsStage()
-        Assert.True(Submit("2", 0))
+    Public Sub ShowReport_AFeedStillPendingEndsTheUpdateAtItsStage()
+        Assert.True(Submit("1", 0))
+        Dim feeds = Path.Combine(MwsData, "feeds.xml")
+        Dim inventory = Sub(status As String)
+                            Dim list = XDocument.Load(feeds)
+                            list.Root.Elements.Single(Function(e) e.Element("FeedType").Value = "_POST_INVENTORY_AVAILABILITY_DATA_").Element("FeedProcessingStatus").Value = status
+                            list.Save(feeds)
+                        End Sub
+        inventory("_IN_PROGRESS_")
+        Opened(Of Frm_TrackReport)(Sub() JsObject.instance.ShowReport(),
+                                   Sub(f)
+                                       ' The product stage is done, the inventory stage waits for its feed (Run gives up after 60 s).
+                                       Run(f.Btn_Update)
+                                       Assert.Equal({("Amazon正在提交库存文件", "60", Color.Yellow)}, Rows(f))
+                                       Assert.Equal(7, CInt(Stored("reports").Single()("status")))
+                                       inventory("_DONE_")
+                                       Run(f.Btn_Update)
+                                       Assert.Equal({("同步完成", "100", Color.LimeGreen)}, Rows(f))
+                                   End Sub)
+    End Sub
+
+    ''' <summary>Product 2's UPC is at fault; a product type that is no XML name faults the whole feed, whose result has no SKU.</summary>
+    <Theory>
+    <InlineData("2", "Home", "The value '036000291453' is not a valid UPC.")>
+    <InlineData("1", "Table Lamp", "The feed is not well-formed XML")>
+    Public Sub ShowReport_AFeedAtFaultFailsItsStage(ids As String, type As String, fault As String)
+        Assert.True(Submit(ids, 0, type:=type))
         Opened(Of Frm_TrackReport)(Sub() JsObject.instance.ShowReport(),
                                    Sub(f)
                                        Run(f.Btn_Update)
@@ -175,7 +227,7 @@ Public Class MwsTests
                                        Assert.Equal(-2, CInt(Stored("reports").Single()("status")))
                                    End Sub)
         Dim processing = File.ReadAllText(Path.Combine(MwsData, "feeds", "10001.report.xml"))
-        Assert.Contains("The value '036000291453' is not a valid UPC.", processing)
+        Assert.Contains(fault, processing)
     End Sub
 
     <Fact>
