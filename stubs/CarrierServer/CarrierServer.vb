@@ -41,6 +41,8 @@ Public Module Program
     Public Const DefaultPort As Integer = 10198
     ''' <summary>The carriers served, each at /name.</summary>
     Public ReadOnly Carriers As String() = {"SELRINIA", "FENNEVEX"}
+    ''' <summary>The addOrderRequestInfo of each order booked at any endpoint, in order.</summary>
+    Public ReadOnly Booked As New List(Of XElement)
 
     Sub Main(args As String())
         Dim port = If(args.Length > 0, Integer.Parse(args(0)), DefaultPort)
@@ -133,6 +135,7 @@ Friend Class Carrier
         Dim order As New XElement(info)
         order.Add(New XElement("orderCode", code), New XElement("trackingNumber", tracking), New XElement("status", "已下单"), New XElement("operatingTime", time))
         Orders(code) = order
+        Booked.Add(info)
         reply.Add(New XElement("orderCode", code), New XElement("customerOrderNo", ""), New XElement("operatingTime", time),
                   New XElement("orderActionStatus", "Y"), New XElement("trackingNumber", tracking))
         Return reply

@@ -105,6 +105,8 @@ Public Class LogisticsTests
                                form.Btn_Send.PerformClick()
 
                                Assert.Equal($"下单成功,物流单号 {code}", form.Lbl_Message.Text)
+                               ' The carrier got the recipient's province as the state.
+                               Assert.Equal("CA", CStr(CarrierServer.Program.Booked.Last.Element("recipientState")))
                                Dim report = Stored(folder).Single
                                Assert.Equal(("7", 0), (report.guid, report.status))
                                Assert.Contains($"""OrderCode"":""{code}""", report.data)
