@@ -77,17 +77,18 @@ namespace Collectors.Tests
                 task.Add();
                 var log = new List<string>();
                 var lines = new[] { "nova-phone/p/itm1?pid=MOBA1&lid=L1", "https://www.flipkart.com/nova-max/p/itm2?pid=MOBB2&lid=L2",
-                                    "https://www.flipkart.com/search?q=nova", "https://www.amazon.in/p/1" };
+                                    "https://www.flipkart.com/search?q=nova", "https://www.amazon.in/p/1", "http://www.flipkart.com/nova-max/p/itm2?pid=MOBB3&lid=L3" };
 
-                Assert.Equal(new[] { true, true, false, false }, lines.Select(l => collecte.ImportDetail(task, l, log.Add)).ToArray());
+                Assert.Equal(new[] { true, true, false, false, true }, lines.Select(l => collecte.ImportDetail(task, l, log.Add)).ToArray());
                 Assert.Equal(2, log.Count);
-                Assert.Equal(new[] { "https://www.flipkart.com/nova-phone/p/itm1?pid=MOBA1&lid=L1", "https://www.flipkart.com/nova-max/p/itm2?pid=MOBB2&lid=L2" },
+                Assert.Equal(new[] { "https://www.flipkart.com/nova-phone/p/itm1?pid=MOBA1&lid=L1", "https://www.flipkart.com/nova-max/p/itm2?pid=MOBB2&lid=L2",
+                                     "http://www.flipkart.com/nova-max/p/itm2?pid=MOBB3&lid=L3" },
                              task.Adapter.GetProducts().Cast<Detail>().Select(d => d.DetailUrl));
 
                 // The imported products are collected, and collected again as a new run of the task does.
                 Shop.CollectDetails(task);
                 Shop.CollectDetails(task);
-                Assert.Equal(4, site.Requests.Count);
+                Assert.Equal(6, site.Requests.Count);
                 var phone = task.Adapter.GetProducts().Cast<Detail>().First();
                 Assert.Equal("Nova Phone 64 GB (Black)", phone.Name);
                 Assert.Equal("RAM:4 GB", phone.Sketch);

@@ -67,13 +67,13 @@ namespace Collectors.Tests
 
         /// <summary>
         /// An import file's line without "http" is a product number; a URL must be of the site. The
-        /// products are then collected as a list task's are.
+        /// products are then collected as a list task's are, a page with one image keeping it.
         /// </summary>
         [Fact]
         public void ImportedNumbersAndSiteUrlsAreCollected()
         {
             using (new TestDatabase())
-            using (var site = new ShopSite("www.lightinthebox.com", ("/en/p/_p123.html", "litb_detail.html"), ("/en/p/maxi-dress_p456.html", "litb_detail.html")))
+            using (var site = new ShopSite("www.lightinthebox.com", ("/en/p/_p123.html", "litb_detail.html"), ("/en/p/maxi-dress_p456.html", "litb_detail_one.html")))
             {
                 var task = new Model_Task("Ids", TaskState.NoStart, Collecte.GetDomainFromCountry(Collecte.GetAllCountry()[0]), 0, 0, true, 0, false, false);
                 task.Add();
@@ -91,6 +91,9 @@ namespace Collectors.Tests
                 var dress = task.Adapter.GetProducts().Cast<Detail>().First();
                 Assert.Equal("Summer Dress", dress.Name);
                 Assert.Equal("Women>Dresses", dress.CategoryDetail);
+                var maxi = task.Adapter.GetProducts().Cast<Detail>().Last();
+                Assert.Equal("Maxi Dress", maxi.Name);
+                Assert.Equal(new[] { "https://img.litb.com/1000x1000/c.jpg" }, maxi.PageImages);
             }
         }
 
@@ -107,13 +110,14 @@ namespace Collectors.Tests
 
         /// <summary>
         /// Page i is "page=i" at the end of the query: a "/N.html" page path and a page parameter of
-        /// the task's URL are dropped first; a URL without a query gets "?page=i".
+        /// the task's URL are dropped first; a URL without a query gets "?page=i". An AJAX reply
+        /// without a product list leaves the page's own products.
         /// </summary>
         [Fact]
         public void ListPagesArePageParameters()
         {
             using (new TestDatabase())
-            using (var site = new ShopSite("www.lightinthebox.com", ("/c/dresses", "litb_list.html"), ("/c/dresses_5.html", "litb_list.html"), ("/index.php", "litb_ajax.html")))
+            using (var site = new ShopSite("www.lightinthebox.com", ("/c/dresses", "litb_list.html"), ("/c/dresses_5.html", "litb_list.html"), ("/index.php", "litb_ajax_none.html")))
             {
                 var log = new List<string>();
                 foreach (var url in new[] { "https://www.lightinthebox.com/c/dresses/4.html?sort=new&page=4", "https://www.lightinthebox.com/c/dresses_5.html" })
@@ -124,6 +128,7 @@ namespace Collectors.Tests
                 }
                 Assert.Equal(new[] { "/c/dresses?sort=new&page=2", "/c/dresses?sort=new&page=3", "/c/dresses_5.html?page=2", "/c/dresses_5.html?page=3" },
                              site.Requests.Where(r => !r.StartsWith("/index.php")));
+                Assert.Equal(4, log.Count(l => l.EndsWith("页共采集了1个产品")));
             }
         }
     }
