@@ -321,8 +321,8 @@ namespace Imp_JD
             #region JS
 
             Sy.String Page = html;
-            // Keys are lists compared by reference, so the ContainsKey check below never catches a
-            // repeated value combination.
+            // Keys are lists compared by reference, so the check below compares their values to
+            // catch a repeated value combination.
             Dictionary<List<string>, string> Skus = new Dictionary<List<string>, string>();
 
             string geshi_fir = "var pageConfig = ";
@@ -402,7 +402,7 @@ namespace Imp_JD
                                         }
                                     }
                                 }
-                                if (!Skus.Keys.Contains(l))
+                                if (!Skus.Keys.Any(k => k.SequenceEqual(l)))
                                 {
                                     if (skuId.NotEmpty())
                                     {

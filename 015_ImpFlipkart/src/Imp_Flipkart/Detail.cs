@@ -85,7 +85,7 @@ namespace Imp_Flipkart
                 var str = (Sy.String)this.DetailUrl.ToLower();
                 var starter = "pid=";
                 var ender = "&";
-                if (this.DetailUrl.Contains(starter) && this.DetailUrl.Contains(ender))
+                if (str.Contains(starter) && str.Contains(ender))
                 {
 
                     return str.Mid(starter, ender);

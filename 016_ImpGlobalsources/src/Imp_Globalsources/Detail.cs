@@ -65,11 +65,11 @@ namespace Imp_Globalsources
             get
             {
                 // The ID is cut from the lowercased URL between "sm/" and ".htm", so it comes back
-                // lowercase while the presence test runs on the original casing.
+                // lowercase; the presence test runs on the same lowercased URL.
                 Sy.String url = (Sy.String)DetailUrl.ToLower();
                 string startstr = "sm/";
                 string endstr = ".htm";
-                if (DetailUrl.Contains(startstr) && DetailUrl.Contains(endstr))
+                if (url.Contains(startstr) && url.Contains(endstr))
                     return url.Mid(startstr, endstr);
                 return "NotFound";
             }
@@ -453,7 +453,7 @@ namespace Imp_Globalsources
                 if (item.Contains("<span") && item.Contains(">"))
                 {
                     // Only the text after the first ">" is kept when a span wraps the item.
-                    value = item.Split('>')[1];
+                    value = item.Substring(item.IndexOf('>') + 1);
                 }
                 value = value.Replace("</span>", "");
                 if (value.Contains(SpliterDetailItemStart2))

@@ -94,12 +94,12 @@ namespace Imp_Lightinthebox
         {
             get
             {
-                // Searching happens in the lowercased copy while the presence check uses the
-                // original, so an upper-case "_P" or ".HTM" fails the check and yields "NotFound".
+                // Both the check and the search use the lowercased copy, so an upper-case "_P" or
+                // ".HTM" is found too.
                 Sy.String oPId = DetailUrl.ToLower();
                 string PidStart = "_p";
                 string PidEnd = ".htm";
-                if (DetailUrl.Contains(PidStart) && DetailUrl.Contains(PidEnd))
+                if (oPId.Contains(PidStart) && oPId.Contains(PidEnd))
                 {
                     // Takes the text between "_p" and ".htm", e.g. ".../dress_p123456.htm" gives
                     // "123456".
@@ -469,9 +469,9 @@ namespace Imp_Lightinthebox
 
                     Sy.String Str = (Sy.String)Page.Split(new string[] { formUrl }, StringSplitOptions.None)[1];
                     string style_Start = "data-normal=\"", style_End = "\"";
-                    // The check runs against the whole page, but Mid reads from the text after the
-                    // marker, so it takes the first data-normal after that marker.
-                    if (!Page.Contains(style_Start) || !Page.Contains(style_End))
+                    // The check and Mid both read the text after the marker, so it takes the first
+                    // data-normal after that marker.
+                    if (!Str.Contains(style_Start) || !Str.Contains(style_End))
                     {
                         dicToImage = null;
                         break;
