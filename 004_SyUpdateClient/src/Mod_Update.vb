@@ -114,6 +114,13 @@ Module Mod_Update
     Public Sub Init()
         LogPath = Path.Combine(CurPath, LogName)
         VersionPath = Path.Combine(CurPath, VersionName)
+        Try
+            If System.IO.File.Exists(LogPath) Then
+                System.IO.File.Delete(LogPath)
+            End If
+        Catch ex As Exception
+            Log($"DeleteOldLog Fail:{ex.Message}")
+        End Try
     End Sub
 
     Public Sub Start()
@@ -125,13 +132,6 @@ Module Mod_Update
     ''' 执行更新程序
     ''' </summary>
     Public Sub Update()
-        Try
-            If System.IO.File.Exists(LogPath) Then
-                System.IO.File.Delete(LogPath)
-            End If
-        Catch ex As Exception
-            Log($"DeleteOldLog Fail:{ex.Message}")
-        End Try
         Dim BakPath As String = Path.Combine(CurPath, "OLDEXE")
 
         ExePath = Path.GetDirectoryName(CurPath)
