@@ -84,8 +84,8 @@ Public Class Cls_DefaultProperty
             For Each kv In Model.Description_Kv
                 Dim kvKey As Sy.String = kv.Key
                 ' With HasBrand False, a key that ContainsOne matches against BrandFilter is
-                ' skipped; the key is lowercased before the check.
-                If HasBrand OrElse Not kvKey.ToLower.ContainsOne(BrandFilter) Then
+                ' skipped; the key and the filter entries are lowercased before the check.
+                If HasBrand OrElse Not kvKey.ToLower.ContainsOne(BrandFilter.Select(Function(b) b.ToLower).ToArray) Then
                     sb.Append(String.Format("{0}:{1}<br/>", kv.Key, kv.Value))
                 End If
             Next

@@ -85,7 +85,7 @@ Public Enum UnitEnum
     ''' 加拿大元
     ''' </summary>
     <EnumExtension.DescriptionAttribute( _
-       "S$"), EnumExtension.DescriptionAttribute("CnName", "加拿大元")> _
+       "C$"), EnumExtension.DescriptionAttribute("CnName", "加拿大元")> _
     CAD = 8
 
     ''' <summary>

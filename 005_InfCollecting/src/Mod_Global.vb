@@ -32,7 +32,8 @@ Public Module Mod_Global
     ''' <returns></returns>
     ''' <remarks></remarks>
     Function GetLogURL(url As Sy.String) As String
-        Dim FirstSpr = url.IndexOf("/", 9)  '"/"的前一个位置
+        Dim FirstSpr = If(url.Length > 9, url.IndexOf("/", 9), -1)  '"/"的前一个位置
+        If FirstSpr < 0 Then Return url
         Return String.Format("{0}...{1}", url.Substring(0, FirstSpr), url.Substring(url.Length - 10))
     End Function
 

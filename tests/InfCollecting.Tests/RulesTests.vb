@@ -14,6 +14,13 @@ Public Class ModGlobalTests
         Assert.Equal("https://x.aliexpress.com/store/group/a/9/2.html?page=1",
                      DealPageUrl("https://x.aliexpress.com/store/group/a/9.html?page=1", 2))
     End Sub
+
+    <Fact>
+    Public Sub LogUrlKeepsTheHostAndTheEnd()
+        Assert.Equal("https://s.example...12345.html", GetLogURL("https://s.example/list/item/12345.html"))
+        Assert.Equal("https://s.example", GetLogURL("https://s.example"))
+        Assert.Equal("a/b", GetLogURL("a/b"))
+    End Sub
 End Class
 
 Public Class VariantAttrTests
@@ -57,6 +64,15 @@ Public Class DefaultPropertyTests
         Assert.Equal(UnitEnum.RMB, d.GetUnit("12.50"))
         Assert.Equal(UnitEnum.RMB, d.GetUnit(""))
         Assert.Equal("12.50", d.PriceValue("US $12.50 - 15"))
+        ' The symbol a Canadian price is shown with.
+        Assert.Equal("C$", UnitEnum.CAD.GetDescription)
+    End Sub
+
+    <Fact>
+    Public Sub DescriptionWithoutBrandDropsEveryBrandKey()
+        Dim model As New TestDetail With {.Description_Kv = New Dictionary(Of String, String) From {
+            {"Brand", "Acme"}, {"Markenname", "Acme"}, {"Nazwa marki", "Acme"}, {"Farbe", "Rot"}}}
+        Assert.Equal("Farbe:Rot<br/><br/>", Cls_DefaultProperty.Instance.Description_Html(model, False))
     End Sub
 
     <Fact>

@@ -31,7 +31,7 @@ Public Class TestDetail
     Public ReadOnly Property Sketch As String Implements INF_Detail_Property.Sketch
     Public ReadOnly Property Sketch_Html As String Implements INF_Detail_Property.Sketch_Html
     Public ReadOnly Property Description_Text As String Implements INF_Detail_Property.Description_Text
-    Public ReadOnly Property Description_Kv As Dictionary(Of String, String) Implements INF_Detail_Property.Description_Kv
+    Public Property Description_Kv As Dictionary(Of String, String) Implements INF_Detail_Property.Description_Kv
     Public ReadOnly Property Description As String Implements INF_Detail_Property.Description
     Public ReadOnly Property DescriptionNoBrand As String Implements INF_Detail_Property.DescriptionNoBrand
     Public ReadOnly Property Description_Kv_Json As String Implements INF_Detail_Property.Description_Kv_Json
