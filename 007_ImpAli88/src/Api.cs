@@ -189,7 +189,7 @@ namespace Imp_Ali88
                 // price when "strPriceMoney" is absent. Red font tags used to highlight the search
                 // term are removed.
                 string text = Encode.RemoveEscape_Java(GetElement(list[i], "\"title\":\"", "\""));
-                text = text.Replace("<font color=red>", "").Replace("</font>", "");
+                text = text?.Replace("<font color=red>", "").Replace("</font>", "");
                 product.Title = text;
                 product.Price = GetElement(list[i], "\"strPriceMoney\":\"", "\"");
                 Products.Add(product);

@@ -318,10 +318,14 @@ Public Class Detail
                     Me.Description_Kv = New Dictionary(Of String, String)
                     For Each kvItem As WingxViewData.Cls_Feature In DescKV
                         ' Value and unit are joined with no separator, so value "30" with unit
-                        ' "cm" gives "30cm". A feature name that appears twice makes
-                        ' Dictionary.Add throw.
+                        ' "cm" gives "30cm". A feature name that appears twice gets its values
+                        ' joined with a comma, as the desktop parser does.
                         Dim value As String = String.Format("{0}{1}", kvItem.value, kvItem.unit)
-                        Me.Description_Kv.Add(kvItem.name, value)
+                        If Me.Description_Kv.ContainsKey(kvItem.name) Then
+                            Me.Description_Kv(kvItem.name) &= String.Format(",{0}", value)
+                        Else
+                            Me.Description_Kv.Add(kvItem.name, value)
+                        End If
                     Next
                 End If
                 AnalysisSkuData(detailData)

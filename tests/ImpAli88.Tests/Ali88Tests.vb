@@ -73,6 +73,10 @@ Public Class Ali88Tests
             stored.UploadResult = UploadResult.Success
             Assert.Equal(UploadResult.Success, Detail.Find(cup.ObjectDBID).UploadResult)
             Assert.Equal(glass.ObjectDBID, DirectCast(adapter.GetProductsByCondition(open).Single, Detail).ObjectDBID)
+
+            ' A list entry of the ajax form without a title is still stored, with its link and price.
+            ListPageSlover.Instance.DealListPage(task, "{""aliTalk"":1,""eurl"":""https://detail.1688.com/offer/530555.html"",""strPriceMoney"":""3.00""}", "", Nothing)
+            Assert.Equal({"3.00"}, adapter.GetProducts.Cast(Of Detail).Single(Function(p) p.Url = "https://detail.1688.com/offer/530555.html").Price)
         End Using
     End Sub
 
@@ -99,7 +103,8 @@ Public Class Ali88Tests
             Assert.Equal("陶瓷水杯", cup.Name)
             Assert.Equal({"12.50 元"}, cup.Price)
             Assert.Equal("12.50", cup.PriceValue)
-            Assert.Equal("陶瓷", cup.Description_Kv("材质"))
+            ' A feature named twice keeps both values.
+            Assert.Equal("陶瓷,硅胶", cup.Description_Kv("材质"))
             Assert.Equal("350ml", cup.Description_Kv("容量"))
             Assert.Equal({"白色"}, cup.Attributes.Single.Values)
             Assert.Equal({"https://cbu01.alicdn.com/w.jpg"}, cup.Products.Single.Images)
