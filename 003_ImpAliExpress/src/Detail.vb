@@ -409,7 +409,7 @@ Public Class Detail
         ' mainBigPic value.
         If html.Contains(bigpic_json_match) Then
             firstimg = html.Mid(firstimg_match, """")
-        ElseIf PageImages IsNot Nothing AndAlso PageImages.Count > 1 Then
+        ElseIf PageImages IsNot Nothing AndAlso PageImages.Count > 0 Then
             firstimg = PageImages(0)
         End If
 
@@ -656,9 +656,9 @@ Public Class Detail
             ss = Split(html, OrderMatch)(1)
             Dim sss = ss.Mid(">", "<")
             ' All non-digits are removed, so "1,234 orders" gives 1234. If no digits are left,
-            ' CInt throws on the empty string.
+            ' the count is 0.
             Dim s3 As String = sss.RegReplace("[^0-9]+", "")
-            Return CInt(s3)
+            Return If(s3.Length > 0, CInt(s3), 0)
         Else
             '应该是库存文件的
             Return -1
