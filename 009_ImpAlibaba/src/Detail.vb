@@ -596,7 +596,7 @@ Public Class Detail
                 ElseIf bodyhtml0.Contains("US $") Then
                     mpp2 = "US $"
                 End If
-                If bodyhtml0.Contains(mpp2) Then
+                If mpp2 <> "" AndAlso bodyhtml0.Contains(mpp2) Then
                     bodyhtml0 = Split(bodyhtml0, mpp2, -1, CompareMethod.Binary)(1)
                     If bodyhtml0.Contains(">") Then
                         Dim datelist As String() = bodyhtml0.Split(New String() {">"}, StringSplitOptions.RemoveEmptyEntries)
@@ -610,7 +610,7 @@ Public Class Detail
                     End If
                 End If
 
-                If bodyhtml0.Contains(mpp2) Then
+                If mpp2 <> "" AndAlso bodyhtml0.Contains(mpp2) Then
                     mpp0 = bodyhtml0.Split(New String() {mpp2}, StringSplitOptions.RemoveEmptyEntries)(1).Replace(begintag1_end3, "").Replace(begintag1_end2, "").Trim()
                 End If
 

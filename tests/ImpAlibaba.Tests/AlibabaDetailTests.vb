@@ -23,6 +23,12 @@ Public Class AlibabaDetailTests
             Assert.Equal("Glass", stored.Description_Kv("Material:"))
             Assert.Null(stored.Attributes)
             Assert.NotNull(stored.CollectTime)
+
+            ' A reference price with neither a content attribute nor a currency keeps the minimum order.
+            page = "<body><h1 class=""ma-title"" title=""x"">Desk Lamp</h1><div id=""detail-banner""><span class=""ma-ref-price"">5.00 - 9.00</span>" &
+                   "<span class=""ma-split""></span><span class=""ma-min-order"">2 Pieces</span></div> ma-operate"
+            item = DirectCast(DetailSlover.Instance.GetDetailFromHtml(task, "https://www.alibaba.com/product-detail/1600000000006.html", "", page), Detail)
+            Assert.Equal({"2 Pieces,,"}, Detail.Find(item.ObjectDBID).Price)
         End Using
     End Sub
 
