@@ -27,11 +27,11 @@ Public Class Cls_DefaultProperty
     ''' <summary>
     '''  只要带有Brand的属性都过滤掉。反五洲亚欧澳南北美洲的方言出现的Brand关键字
     ''' </summary>
-    Private ReadOnly BrandFilter() As String = {"brand", "유명 상표", "Бренд",
+    Private ReadOnly BrandFilter() As String = {"brand", "유명 상표", "бренд",
                                 "marca", "la marque", "שם מותג",
-                                "Nazwa marki", "اسم العلامة التجارية",
-                                "Markenname", "Marka Adı",
-                                "Nama merek", "銘柄", "Nhãn hiệu",
+                                "nazwa marki", "اسم العلامة التجارية",
+                                "markenname", "marka adı",
+                                "nama merek", "銘柄", "nhãn hiệu",
                                 "naam van het merk", "ब्रांड नाम"}
     ''' <summary>
     ''' Default indexed property, so instance(model) returns the page images as JSON.
@@ -84,8 +84,8 @@ Public Class Cls_DefaultProperty
             For Each kv In Model.Description_Kv
                 Dim kvKey As Sy.String = kv.Key
                 ' With HasBrand False, a key that ContainsOne matches against BrandFilter is
-                ' skipped; the key and the filter entries are lowercased before the check.
-                If HasBrand OrElse Not kvKey.ToLower.ContainsOne(BrandFilter.Select(Function(b) b.ToLower).ToArray) Then
+                ' skipped; the key is lowercased before the check, as the filter entries are.
+                If HasBrand OrElse Not kvKey.ToLower.ContainsOne(BrandFilter) Then
                     sb.Append(String.Format("{0}:{1}<br/>", kv.Key, kv.Value))
                 End If
             Next
