@@ -4,7 +4,7 @@ Imports Sy.Data
 
 ''' <summary>
 ''' 速卖通列表页: each page of the task is fetched (through the proxy when Config.AliExpress_List is
-''' set) and handed to 010's Api; every product it finds is stored as a Detail of the task.
+''' set) and handed to Api; every product it finds is stored as a Detail of the task.
 ''' </summary>
 Public Class ListPageSlover
     Inherits SingletonObject(Of ListPageSlover)

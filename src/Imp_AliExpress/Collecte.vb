@@ -3,7 +3,7 @@ Imports Inf_AliExpress
 Imports Sy.Data
 
 ''' <summary>
-''' 速卖通平台入口: list pages go through ListPageSlover (010's Api parses them), detail pages
+''' 速卖通平台入口: list pages go through ListPageSlover (Api parses them), detail pages
 ''' through Detail itself.
 ''' </summary>
 Public Class Collecte
