@@ -1,4 +1,4 @@
-' Stand-in for the update server that the updater (004_SyUpdateClient) asks, on 127.0.0.1 only.
+' Stand-in for the update server that the updater (Sy.Update.Client) asks, on 127.0.0.1 only.
 '
 ' Usage: UpdateServer.exe <root folder> [port, 10102 when left out]
 '

@@ -1,7 +1,7 @@
 ' Stand-in for the in-house framework Sy: where a program's updater looks for its updates.
 Namespace Sy.Update
     ''' <summary>
-    ''' The program side of the updater (004_SyUpdateClient): the update server and the program's
+    ''' The program side of the updater (Sy.Update.Client): the update server and the program's
     ''' folder on it, handed to the updater as "server|folder|program" on its command line.
     ''' </summary>
     Public NotInheritable Class [Call]
