@@ -2,7 +2,7 @@ Imports Inf_Collecting
 Imports Inf_Ali88
 
 ''' <summary>
-''' 1688平台入口: list pages go through ListPageSlover (007's Api parses them), detail pages
+''' 1688平台入口: list pages go through ListPageSlover (Api parses them), detail pages
 ''' through Detail itself (desktop page, or the mobile one).
 ''' </summary>
 Public Class Collecte

@@ -2,7 +2,7 @@ Imports Inf_Collecting
 Imports Inf_Ali88
 
 ''' <summary>
-''' 1688列表页: each page of the task is fetched and handed to 007's Api; every product it finds is
+''' 1688列表页: each page of the task is fetched and handed to Api; every product it finds is
 ''' stored as a Detail of the task, with the list page's title and price.
 ''' </summary>
 Public Class ListPageSlover
@@ -11,7 +11,7 @@ Public Class ListPageSlover
 
     ''' <summary>
     ''' Pages PageStart to PageEnd, both inclusive, with the page number in the "beginpage"
-    ''' parameter (1688's paging parameter, as 007 asks its list data). The 1688 login prompt ends
+    ''' parameter (1688's paging parameter, as Api asks for its list data). The 1688 login prompt ends
     ''' the run with False.
     ''' </summary>
     ''' <param name="lst">not used: the products are stored as they are found</param>
