@@ -78,7 +78,7 @@ Public Class Frm_TrackReport
             Sub()
                 For Each report In pending
                     Try
-                        ' The report as 011 reads it; Update asks MWS stage by stage and hands the new
+                        ' The report as TarckReport reads it; Update asks MWS stage by stage and hands the new
                         ' JSON and state to the write-back once the state moved.
                         SingletonOtherObject(Of Imp_Amazon.TarckReport).Instance.Analysis(report.data).Update(
                             AddressOf Log,

@@ -1,4 +1,4 @@
-' Stand-in for Amazon MWS (Marketplace Web Service), which 011's Imp_Mws calls to submit feeds, read
+' Stand-in for Amazon MWS (Marketplace Web Service), which Imp_Mws calls to submit feeds, read
 ' their processing, pull orders and confirm shipments. It speaks HTTPS on 127.0.0.1 with its own
 ' certificate, checks each request's signature with the key's secret, and answers from a data folder.
 '

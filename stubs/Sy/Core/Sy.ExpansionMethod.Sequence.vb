@@ -1,4 +1,4 @@
-' Stand-in for the in-house framework Sy: extension methods on sequences (011 calls IsNullOrEmpty).
+' Stand-in for the in-house framework Sy: extension methods on sequences (Imp_AmazonMws calls IsNullOrEmpty).
 Imports System.Runtime.CompilerServices
 
 Namespace Sy
