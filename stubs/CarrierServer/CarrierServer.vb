@@ -1,4 +1,4 @@
-' Stand-in for the carriers' logistics service: the ShipRate SOAP contract of 021's generated client
+' Stand-in for the carriers' logistics service: the ShipRate SOAP contract of Logistics' generated client
 ' (namespace http://www.example.org/ShipRate/), its two operations addOrder and getOrders, at one
 ' endpoint per carrier: http://127.0.0.1:<port>/SELRINIA and http://127.0.0.1:<port>/FENNEVEX (the
 ' client endpoints of that name in Erp2.exe.config). Each endpoint keeps its own orders, in memory
