@@ -71,7 +71,7 @@ Public Class Frm_Main
         Lab_Text.Text = Text
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Btn_Exit.Click
+    Private Sub Btn_Exit_Click(sender As Object, e As EventArgs) Handles Btn_Exit.Click
         Close()
     End Sub
 
