@@ -167,32 +167,32 @@ Module Mod_Update
             Exit Sub
         Else
             Log($"ServerBin.Length:{ServerBin.Length}")
-            Dim Deserializable As ServerDirectory = BinObject.DeserializeSafety(Of ServerDirectory)(ServerBin)
-            If Deserializable.IsNull Then
+            Dim ServerDir As ServerDirectory = BinObject.DeserializeSafety(Of ServerDirectory)(ServerBin)
+            If ServerDir.IsNull Then
                 UIDown.ShowData.Title.Value = "更新失败"
                 Log("Deserialize ServerDirectory Failed")
                 Exit Sub
             Else
                 Log("Deserialize ServerDirectory Success")
             End If
-            Dim Serializable As Folder = Deserializable.Root
-            If Serializable.IsNull Then
+            Dim ServerFolder As Folder = ServerDir.Root
+            If ServerFolder.IsNull Then
                 UIDown.ShowData.Title.Value = "服务器异常"
                 Log("Root Is Null")
                 Exit Sub
             End If
 
-            Serializable.SetRootPath(ExePath)
+            ServerFolder.SetRootPath(ExePath)
 
             '指示总大小
-            Dim Downed As Integer = 0
+            Dim TotalLength As Integer = 0
             Dim Deploied As Integer = 0
-            Serializable.ForEachFiles(Function(f)
+            ServerFolder.ForEachFiles(Function(f)
                                           Debug.Print(f.FullPath(False))
-                                          Downed += f.Length
+                                          TotalLength += f.Length
                                           Return True
                                       End Function, True)
-            Dim Toal_Size As String = GetByteSize2String(Downed)
+            Dim Toal_Size As String = GetByteSize2String(TotalLength)
             Log($"Total Size:{Toal_Size}")
 
 
@@ -205,7 +205,7 @@ Module Mod_Update
 
             UIDown.ShowData.Title.Value = "正在下载："
             Log("DownLoad")
-            If Serializable.ForEachFiles(Function(f As Common.File) As Boolean
+            If ServerFolder.ForEachFiles(Function(f As Common.File) As Boolean
                                              f.SetCurPath(CurPath)
                                              Dim IsSuccess As Boolean
                                              If f.TempExists Then
@@ -229,7 +229,7 @@ Module Mod_Update
                                                                                                        Dim DownText As String = GetByteSize2String(MyDowned)
                                                                                                        UIDown.ShowData.ProgressText.Value = $"{DownText}/{Toal_Size}"
                                                                                                        If MyDowned <> Nothing Then
-                                                                                                           UIDown.ShowData.ProgressValue.Value = MyDowned / Downed
+                                                                                                           UIDown.ShowData.ProgressValue.Value = MyDowned / TotalLength
                                                                                                        End If
                                                                                                        Time = CurTime
                                                                                                    End Sub)
@@ -250,10 +250,10 @@ Module Mod_Update
                                                  IsSuccess = True
                                              End If
                                              Deploied += f.Length
-                                             Dim Curved As String = GetByteSize2String(Deploied)
-                                             UIDown.ShowData.ProgressText.Value = $"{Curved}/{Toal_Size}"
+                                             Dim DoneText As String = GetByteSize2String(Deploied)
+                                             UIDown.ShowData.ProgressText.Value = $"{DoneText}/{Toal_Size}"
                                              If Deploied <> Nothing Then
-                                                 UIDown.ShowData.ProgressValue.Value = Deploied / Downed
+                                                 UIDown.ShowData.ProgressValue.Value = Deploied / TotalLength
                                              End If
                                              Return IsSuccess
                                          End Function, True) Then
@@ -276,7 +276,7 @@ Module Mod_Update
             Log("Deploy")
 
             Log("Rename")
-            If Serializable.ForEachRenames(Function(f As Common.Rename) As Boolean
+            If ServerFolder.ForEachRenames(Function(f As Common.Rename) As Boolean
                                                Dim State As Result = f.Invoke()
                                                Select Case State
                                                    Case Result.Success
@@ -303,7 +303,7 @@ Module Mod_Update
                 Exit Sub
             End If
             Log("Delete")
-            If Serializable.ForEachDeletes(Function(f As Common.Delete) As Boolean
+            If ServerFolder.ForEachDeletes(Function(f As Common.Delete) As Boolean
                                                Dim State As Result = f.Invoke()
                                                Select Case State
                                                    Case Result.Success
@@ -333,7 +333,7 @@ Module Mod_Update
             UIExit.Invoke(Sub() UIExit.Visible = False)
             Log("Folder")
             Deploied = 0
-            If Serializable.ForEachFolders(Function(f As Folder) As Boolean
+            If ServerFolder.ForEachFolders(Function(f As Folder) As Boolean
                                                Dim State As Result = f.Invoke()
                                                Select Case State
                                                    Case Result.Success
@@ -364,7 +364,7 @@ Module Mod_Update
 
             Log("File")
             Deploied = 0
-            If Serializable.ForEachFiles(Function(f As Common.File) As Boolean
+            If ServerFolder.ForEachFiles(Function(f As Common.File) As Boolean
                                              Dim IsSuccess As Boolean
                                              Dim State As Result = f.Invoke()
                                              Select Case State
@@ -383,7 +383,7 @@ Module Mod_Update
                                              If IsSuccess Then
                                                  Deploied += f.Length
                                                  If Deploied <> Nothing Then
-                                                     UIDeploy.ShowData.ProgressValue.Value = Deploied / Downed
+                                                     UIDeploy.ShowData.ProgressValue.Value = Deploied / TotalLength
                                                  End If
                                              End If
                                              Return IsSuccess
@@ -402,7 +402,7 @@ Module Mod_Update
 
 
             Log("Open")
-            If Serializable.ForEachOpens(Function(f As Open) As Boolean
+            If ServerFolder.ForEachOpens(Function(f As Open) As Boolean
                                              Dim State As Result = f.Invoke()
                                              Select Case State
                                                  Case Result.Success
@@ -432,7 +432,7 @@ Module Mod_Update
 
             Log("DEL TMEP")
             Try
-                Serializable.ForEachFiles(Function(f As Common.File) As Boolean
+                ServerFolder.ForEachFiles(Function(f As Common.File) As Boolean
                                               System.IO.File.Delete(f.TempName)
                                               Return True
                                           End Function, True)
@@ -458,9 +458,9 @@ Module Mod_Update
                 Log($"DEL {BakPath} Fail")
             End Try
 
-            If Deserializable.HasVersionFile Then
+            If ServerDir.HasVersionFile Then
                 Try
-                    System.IO.File.WriteAllText(VersionPath, Deserializable.Version.ToString)
+                    System.IO.File.WriteAllText(VersionPath, ServerDir.Version.ToString)
                     Log($"Write {VersionPath} Success")
                 Catch ex As Exception
                     Log($"Write {VersionPath} Fail")
