@@ -7,9 +7,7 @@ Public Class Platforms
     ''' platform can register only once.
     ''' </summary>
     Sub Reg(Adapter As IAdapter, Collecte As INF_Collecte)
-        Dim plat = Collecte.Platform
-        Dim info = New PlatformRegInfo(Adapter, Collecte)
-        DicPlatform.Add(plat, info)
+        DicPlatform.Add(Collecte.Platform, New PlatformRegInfo(Adapter, Collecte))
     End Sub
 
     ReadOnly Property Count As Integer
