@@ -100,8 +100,7 @@ namespace Logistics.SELRINIA
             ShipRate httpUrlClient = new ShipRateClient("SELRINIA");
             getOrdersResponse getOrdersResponse = httpUrlClient.getOrders(wsmetod);
 
-            string actionStatus = getOrdersResponse.message;
-            return actionStatus;
+            return getOrdersResponse.message;
         }
     }
 
