@@ -36,21 +36,21 @@ namespace VELVERO
             _JsonPage
             )
         {
-            Sy.String      j = _JsonPage ;
+            Sy.String      json = _JsonPage ;
             // Empty input skips all parsing and returns null.
-            if( j.Length != 0 )
+            if( json.Length != 0 )
             {
-                string C = CbValue + "(";
-                string D = ");";
+                string prefix = CbValue + "(";
+                string suffix = ");";
                 // The text is unwrapped only when it has both "CallBack(" at the start and ");" at
                 // the end. Any other text, including a bare JSON object, returns null.
-                if( j.StartsWith( C ) && j.EndsWith( D ) )
+                if( json.StartsWith( prefix ) && json.EndsWith( suffix ) )
                 {
                     // Mid is given both markers to keep the text between them, so
                     // "CallBack({...});" becomes "{...}".
-                    j = j.Mid( C , D );
+                    json = json.Mid( prefix , suffix );
                     // A null from DeserializeSafety is treated the same as a failed lookup.
-                    Cls_FitmentData rtn = Cls_FitmentData.DeserializeSafety( ( string )j );
+                    Cls_FitmentData rtn = Cls_FitmentData.DeserializeSafety( ( string )json );
                     string x = "SUCCESS";
                     // The match is case-sensitive and exact. An error body such as Status Id 1000
                     // "ERROR", or a body without Status, falls through to null.
