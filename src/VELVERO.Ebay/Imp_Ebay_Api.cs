@@ -51,10 +51,9 @@ namespace VELVERO
                     json = json.Mid( prefix , suffix );
                     // A null from DeserializeSafety is treated the same as a failed lookup.
                     Cls_FitmentData rtn = Cls_FitmentData.DeserializeSafety( ( string )json );
-                    string x = "SUCCESS";
                     // The match is case-sensitive and exact. An error body such as Status Id 1000
                     // "ERROR", or a body without Status, falls through to null.
-                    if( rtn != null && rtn.Status?.Name == x ) return rtn;
+                    if( rtn != null && rtn.Status?.Name == "SUCCESS" ) return rtn;
                 }
             }
 
