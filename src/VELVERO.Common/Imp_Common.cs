@@ -30,14 +30,14 @@ namespace VELVERO
             {
                 // Only these two casings are matched; "<HEAD>" fails.
                 string[] _Array_Head = new string[] { "<head>", "<Head>" };
-                string[] _Array_HEAD = new string[] { "</head>", "</Head>"};
+                string[] _Array_HeadEnd = new string[] { "</head>", "</Head>"};
                 if (!_Str_HtmlPage.ContainsOne(_Array_Head))
                 {
                     // Null means failure; a non-null list is success, even if empty.
                     return null;
                 }
 
-                Sy.String _Str_Head = _Str_HtmlPage.Mid(_Array_Head, _Array_HEAD);
+                Sy.String _Str_Head = _Str_HtmlPage.Mid(_Array_Head, _Array_HeadEnd);
                 
                 string[] _Array_Keywords = new string[]{"\"keywords\"","\"Keywords\""};
 
