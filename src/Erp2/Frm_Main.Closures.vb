@@ -3,9 +3,9 @@ Imports Sy.Data
 Imports Inf_Collecting
 
 ''' <summary>
-''' The halves of Frm_Main.3.vb's nested classes that the file uses but does not hold: the sales
-''' monitor loop (de), the monitor controls' switch (dg), the proxy dialog's actions (dh, di) and the
-''' keyword rank worker (QueryThreadContext.tp).
+''' The halves of Frm_Main.SettingsAndWorkers.vb's nested classes that the file uses but does not
+''' hold: the sales monitor loop (de), the monitor controls' switch (dg), the proxy dialog's actions
+''' (dh, di) and the keyword rank worker (QueryThreadContext.tp).
 ''' </summary>
 Partial Public Class Frm_Main
 
