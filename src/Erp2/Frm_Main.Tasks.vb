@@ -4,12 +4,9 @@ Imports Imp_Collecting
 Imports System.Net
 Imports System.IO
 Imports System.Data.Common
-Imports Imp_Amazon_VB
 Imports Sy.Data
 Imports Sy.Data.SQLite
-Imports Y7F
 Imports Inf_Common
-Imports Update
 Imports Inf_Collecting
 
 Partial Public Class Frm_Main
