@@ -4,52 +4,53 @@ Imports Inf_Collecting
 
 ''' <summary>
 ''' The halves of Frm_Main.SettingsAndWorkers.vb's nested classes that the file uses but does not
-''' hold: the sales monitor loop (de), the monitor controls' switch (dg), the proxy dialog's actions
-''' (dh, di) and the keyword rank worker (QueryThreadContext.tp).
+''' hold: the sales monitor loop (SalesMonitorContext), the monitor controls' switch
+''' (MonitorEnableContext), the proxy dialog's actions (ProxyChoiceContext, ProxyConfirmContext) and
+''' the keyword rank worker (QueryThreadContext.QueryRanks).
 ''' </summary>
 Partial Public Class Frm_Main
 
     ''' <summary>
-    ''' 销量监控: the run BtnListenerStart starts for the checked monitor tasks (up). Every
+    ''' 销量监控: the run BtnListenerStart starts for the checked monitor tasks (Rows). Every
     ''' TimeIntervalMin minutes it collects each product's detail page again; a product whose sales
     ''' rose by MaxValue or more between two collections (IMaxSaleValue.MaxSaleChange) is reported
     ''' once per new rise in TxtLog2. It runs until ThreadExecutor aborts it.
     ''' </summary>
-    Friend NotInheritable Class de
-        Public us As Frm_Main
+    Friend NotInheritable Class SalesMonitorContext
+        Public Form As Frm_Main
         ''' <summary> 每个监控任务与它的商品(以Url为键); 商品对象在各轮之间保留,销量变化记在对象上 </summary>
-        Public ur As List(Of KeyValuePair(Of Model_Task, Dictionary(Of String, Object)))
+        Public Tasks As List(Of KeyValuePair(Of Model_Task, Dictionary(Of String, Object)))
         ''' <summary> 已上报的商品(Url)与上报时的销量变化 </summary>
-        Public uq As Dictionary(Of String, Object)
+        Public ReportedChanges As Dictionary(Of String, Object)
         ''' <summary> 开始时勾选的监控任务行 </summary>
-        Public up As List(Of ListViewItem)
+        Public Rows As List(Of ListViewItem)
 
-        Public Sub New(arg0 As de)
+        Public Sub New(arg0 As SalesMonitorContext)
             If arg0 IsNot Nothing Then
-                us = arg0.us
-                ur = arg0.ur
-                uq = arg0.uq
-                up = arg0.up
+                Form = arg0.Form
+                Tasks = arg0.Tasks
+                ReportedChanges = arg0.ReportedChanges
+                Rows = arg0.Rows
             End If
         End Sub
 
         Private Sub Log(m As String)
-            us.TxtLog2.AppendLogOnThread(m)
+            Form.TxtLog2.AppendLogOnThread(m)
         End Sub
 
-        Friend Sub ut()
-            For Each row In up
+        Friend Sub Run()
+            For Each row In Rows
                 Dim task = TryCast(row.Tag, Model_Task)
-                If task IsNot Nothing Then ur.Add(New KeyValuePair(Of Model_Task, Dictionary(Of String, Object))(task, New Dictionary(Of String, Object)))
+                If task IsNot Nothing Then Tasks.Add(New KeyValuePair(Of Model_Task, Dictionary(Of String, Object))(task, New Dictionary(Of String, Object)))
             Next
-            If ur.Count = 0 Then
+            If Tasks.Count = 0 Then
                 Log("请勾选要监控的任务")
-                us.Invoke(New PlainAction(Sub() us.BtnListenerStart.Text = "开   始"))
-                us.SetEnable(True)
+                Form.Invoke(New PlainAction(Sub() Form.BtnListenerStart.Text = "开   始"))
+                Form.SetEnable(True)
                 Return
             End If
             Do
-                For Each kv In ur
+                For Each kv In Tasks
                     Watch(kv.Key, kv.Value)
                 Next
                 Log(String.Format("本轮监控完成,{0}分钟后再次更新", Mod_GlobalVariables.TimeIntervalMin))
@@ -76,8 +77,8 @@ Partial Public Class Frm_Main
                 End Try
                 Dim sale = CType(product, IMaxSaleValue)
                 Dim reported As Object = Nothing
-                If sale.MaxSaleChange >= Mod_GlobalVariables.MaxValue AndAlso Not (uq.TryGetValue(detail.Url, reported) AndAlso CInt(reported) = sale.MaxSaleChange) Then
-                    uq(detail.Url) = sale.MaxSaleChange
+                If sale.MaxSaleChange >= Mod_GlobalVariables.MaxValue AndAlso Not (ReportedChanges.TryGetValue(detail.Url, reported) AndAlso CInt(reported) = sale.MaxSaleChange) Then
+                    ReportedChanges(detail.Url) = sale.MaxSaleChange
                     Log(String.Format("[{0}] 销量变化:{1} 当前销量:{2} {3}", CType(product, INF_Detail_Property).Name, sale.MaxSaleChange, sale.CurrentSaleValue, detail.Url))
                 End If
             Next
@@ -85,50 +86,50 @@ Partial Public Class Frm_Main
     End Class
 
     ''' <summary> 监控运行时锁定监控任务列表和设置,停止后解锁 </summary>
-    Friend NotInheritable Class dg
-        Public vb As Frm_Main
-        Public va As Boolean
+    Friend NotInheritable Class MonitorEnableContext
+        Public Form As Frm_Main
+        Public Enabled As Boolean
 
-        Friend Sub vc()
-            vb.Lst_Task_listen.Enabled = va
-            vb.NumTimeInterval.Enabled = va
-            vb.NumThreshold.Enabled = va
+        Friend Sub Apply()
+            Form.Lst_Task_listen.Enabled = Enabled
+            Form.NumTimeInterval.Enabled = Enabled
+            Form.NumThreshold.Enabled = Enabled
         End Sub
     End Class
 
     ''' <summary> 代理设置: the chosen proxy type and its combo box </summary>
-    Friend NotInheritable Class dh
-        Public vf As Frm_Main
-        Public vd As ComboBox
-        Public ve As Mod_Proxy.ProxyType
+    Friend NotInheritable Class ProxyChoiceContext
+        Public Form As Frm_Main
+        Public Combo As ComboBox
+        Public Provider As Mod_Proxy.ProxyType
 
         ''' <summary> 再改改: unlocks Appkey and Neek and sets the combo back to 未设置代理 </summary>
-        Friend Sub vg()
-            vf.Txt_Proxy.Enabled = True
-            vf.Txt_Neek.Enabled = True
-            vd.SelectedIndex = 0
+        Friend Sub EditAgain()
+            Form.Txt_Proxy.Enabled = True
+            Form.Txt_Neek.Enabled = True
+            Combo.SelectedIndex = 0
         End Sub
     End Class
 
-    ''' <summary> 代理信息确认: the Appkey (vi) and Neek (vh) shown in the dialog </summary>
-    Friend NotInheritable Class di
-        Public vk As dh
-        Public vi As String
-        Public vh As String
-        Public vj As PlainAction
+    ''' <summary> 代理信息确认: the Appkey and Neek shown in the dialog </summary>
+    Friend NotInheritable Class ProxyConfirmContext
+        Public Choice As ProxyChoiceContext
+        Public Appkey As String
+        Public Neek As String
+        Public EditAgainAction As PlainAction
 
         ''' <summary>
         ''' 确认: stores Appkey and Neek (Token) in Config_Proxy, locks the two boxes, and the account
         ''' at the chosen provider becomes Global_Fun.Proxy.
         ''' </summary>
-        Friend Sub vm()
+        Friend Sub Confirm()
             Dim config = SingletonSqlObject(Of Config_Proxy).Instance
-            config.Appkey = vi
-            config.Token = vh
+            config.Appkey = Appkey
+            config.Token = Neek
             config.Save(Nothing)
-            vk.vf.Txt_Proxy.Enabled = False
-            vk.vf.Txt_Neek.Enabled = False
-            Global_Fun.Proxy = New Sy.Net.ProxyService(vk.ve.GetDescription, vi, vh)
+            Choice.Form.Txt_Proxy.Enabled = False
+            Choice.Form.Txt_Neek.Enabled = False
+            Global_Fun.Proxy = New Sy.Net.ProxyService(Choice.Provider.GetDescription, Appkey, Neek)
         End Sub
     End Class
 
@@ -140,7 +141,7 @@ Partial Public Class Frm_Main
         ''' place on that page to 排名, and the outcome to 当前状态. When no row is left, the thread
         ''' leaves Form.Threads and the query button is restored once every thread has.
         ''' </summary>
-        Friend Sub tp(name As String)
+        Friend Sub QueryRanks(name As String)
             Dim form = Handler.Form
             Dim store As String = Nothing
             Dim pages As Integer

@@ -8,28 +8,28 @@ Partial Public Class Frm_Main
     ''' <summary>
     ''' Toggles the listener run by the button caption: the start caption builds a fresh context
     ''' holding the form, empty result lists and a snapshot of the checked monitor rows, then runs
-    ''' its ut delegate through Sy.Threading.ThreadExecutor; the pause caption restores the controls
+    ''' its Run method through Sy.Threading.ThreadExecutor; the pause caption restores the controls
     ''' and aborts that executor.
     ''' </summary>
     Private Sub BtnListenerStart_Click(sender As Object, e As EventArgs) Handles BtnListenerStart.Click
         Dim btn As Button = CType(sender, Button)
-        Dim ctx As de = Nothing
+        Dim ctx As SalesMonitorContext = Nothing
         ' Both branches flip the caption, so its text is the only record of whether a run is
         ' active.
         If btn.Text = "开   始" Then
-            ctx = New de(ctx)
-            ctx.us = Me
+            ctx = New SalesMonitorContext(ctx)
+            ctx.Form = Me
             SetEnable(False)
             btn.Text = "暂   停"
-            ctx.ur = New List(Of KeyValuePair(Of Model_Task, Dictionary(Of String, Object)))()
-            ctx.uq = New Dictionary(Of String, Object)()
-            ctx.up = New List(Of ListViewItem)()
+            ctx.Tasks = New List(Of KeyValuePair(Of Model_Task, Dictionary(Of String, Object)))()
+            ctx.ReportedChanges = New Dictionary(Of String, Object)()
+            ctx.Rows = New List(Of ListViewItem)()
             ' Only rows checked at the moment of clicking are copied, so checking more rows during
             ' a run does not add them.
             For Each item As Object In Lst_Task_listen.CheckedItems
-                ctx.up.Add(CType(item, ListViewItem))
+                ctx.Rows.Add(CType(item, ListViewItem))
             Next
-            Sy.Threading.ThreadExecutor.Instance.Execute(New ThreadStart(AddressOf ctx.ut), CStr(True), False)
+            Sy.Threading.ThreadExecutor.Instance.Execute(New ThreadStart(AddressOf ctx.Run), CStr(True), False)
         Else
             btn.Text = "开   始"
             SetEnable(True)
@@ -42,10 +42,10 @@ Partial Public Class Frm_Main
     ''' blocks until the UI thread has applied it.
     ''' </summary>
     Public Sub SetEnable(enable As Boolean)
-        Dim ctx As New dg()
-        ctx.vb = Me
-        ctx.va = enable
-        Me.Invoke(New PlainAction(AddressOf ctx.vc))
+        Dim ctx As New MonitorEnableContext()
+        ctx.Form = Me
+        ctx.Enabled = enable
+        Me.Invoke(New PlainAction(AddressOf ctx.Apply))
     End Sub
 
     ''' <summary>
@@ -150,27 +150,28 @@ Partial Public Class Frm_Main
     ''' </summary>
     Private Sub ComboBox3_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Cmb_Proxy.SelectedIndexChanged
         If InitUIed Then
-            Dim ctx As New dh()
-            ctx.vf = Me
-            ctx.vd = CType(sender, ComboBox)
-            Dim item As Sy.[Enum].Item(Of Mod_Proxy.ProxyType) = CType(ctx.vd.SelectedItem, Sy.[Enum].Item(Of Mod_Proxy.ProxyType))
-            ctx.ve = item.Value
-            If ctx.ve = 0 Then
+            Dim ctx As New ProxyChoiceContext()
+            ctx.Form = Me
+            ctx.Combo = CType(sender, ComboBox)
+            Dim item As Sy.[Enum].Item(Of Mod_Proxy.ProxyType) = CType(ctx.Combo.SelectedItem, Sy.[Enum].Item(Of Mod_Proxy.ProxyType))
+            ctx.Provider = item.Value
+            If ctx.Provider = 0 Then
                 Txt_Proxy.Enabled = True
                 Txt_Neek.Enabled = True
             Else
                 ' Stores the current Appkey and Neek text on a context so the confirm and
                 ' edit-again buttons act on the values shown in the dialog.
-                Dim confirmCtx As New di()
-                confirmCtx.vk = ctx
-                confirmCtx.vi = Txt_Proxy.Text
-                confirmCtx.vh = Txt_Neek.Text
-                Dim message As String = String.Format("Neek：{0}{1}Appkey：{2}", confirmCtx.vh, vbCrLf, confirmCtx.vi)
+                Dim confirmCtx As New ProxyConfirmContext()
+                confirmCtx.Choice = ctx
+                confirmCtx.Appkey = Txt_Proxy.Text
+                confirmCtx.Neek = Txt_Neek.Text
+                Dim message As String = String.Format("Neek：{0}{1}Appkey：{2}", confirmCtx.Neek, vbCrLf, confirmCtx.Appkey)
                 Dim title As String = "信息确认"
-                confirmCtx.vj = New PlainAction(AddressOf confirmCtx.vk.vg)
+                confirmCtx.EditAgainAction = New PlainAction(AddressOf confirmCtx.Choice.EditAgain)
                 ' The two actions line up with the two button captions: the first runs
-                ' confirmCtx.vm and the second invokes the vj delegate built just above.
-                Sy.UI.Form.MsgBox.Show(message, New String() {"确认", "再改改"}, title, Me, New Action() {AddressOf confirmCtx.vm, AddressOf confirmCtx.vj.Invoke})
+                ' confirmCtx.Confirm and the second invokes the EditAgainAction delegate built just
+                ' above.
+                Sy.UI.Form.MsgBox.Show(message, New String() {"确认", "再改改"}, title, Me, New Action() {AddressOf confirmCtx.Confirm, AddressOf confirmCtx.EditAgainAction.Invoke})
             End If
         End If
     End Sub
@@ -716,9 +717,9 @@ Partial Public Class Frm_Main
         ''' The logger is built on the first call and reused; the thread argument is converted with
         ''' CStr before it is passed on.
         ''' </summary>
-        Friend Sub Run(a0 As Object)
-            If Logger Is Nothing Then Logger = New NameAction(Of String)(AddressOf tp)
-            Logger.Invoke(CStr(a0))
+        Friend Sub Run(threadName As Object)
+            If Logger Is Nothing Then Logger = New NameAction(Of String)(AddressOf QueryRanks)
+            Logger.Invoke(CStr(threadName))
         End Sub
     End Class
 End Class

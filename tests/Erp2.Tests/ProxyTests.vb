@@ -14,7 +14,7 @@ Public Class ProxyTests
     Implements IDisposable
 
     Private ReadOnly Main As Frm_Main
-    Private ReadOnly Choice As Frm_Main.dh
+    Private ReadOnly Choice As Frm_Main.ProxyChoiceContext
     Private ReadOnly Provider As ProxyProvider.Provider
     Private ReadOnly Shop As New HttpListener
     Private ReadOnly ShopUrl As String
@@ -32,7 +32,7 @@ Public Class ProxyTests
         Main.Cmb_Proxy.SelectedIndex = 2
         Main.Txt_Proxy.Text = "key-1"
         Main.Txt_Neek.Text = "neek-1"
-        Choice = New Frm_Main.dh With {.vf = Main, .vd = Main.Cmb_Proxy, .ve = Mod_Proxy.ProxyType.JiGuang}
+        Choice = New Frm_Main.ProxyChoiceContext With {.Form = Main, .Combo = Main.Cmb_Proxy, .Provider = Mod_Proxy.ProxyType.JiGuang}
 
         Dim port = ShopSite.FreePort()
         Provider = New ProxyProvider.Provider(port, "neek-1:key-1:10")
@@ -77,9 +77,9 @@ Public Class ProxyTests
 
     <Fact>
     Public Sub Confirm_StoresKeyAndNeek_TakesAProxyAndTheBalance_AndPagesGoThroughIt()
-        Dim dialog As New Frm_Main.di With {.vk = Choice, .vi = Main.Txt_Proxy.Text, .vh = Main.Txt_Neek.Text}
+        Dim dialog As New Frm_Main.ProxyConfirmContext With {.Choice = Choice, .Appkey = Main.Txt_Proxy.Text, .Neek = Main.Txt_Neek.Text}
 
-        dialog.vm()
+        dialog.Confirm()
 
         Dim stored = Sy.Data.SqlObject(Of Config_Proxy).Load(Nothing).Single
         Assert.Equal({"key-1", "neek-1"}, {stored.Appkey, stored.Token})
@@ -93,9 +93,9 @@ Public Class ProxyTests
 
     <Fact>
     Public Sub Confirm_AnAccountTheProviderRefuses_ShowsWhyAndPagesGoDirect()
-        Dim dialog As New Frm_Main.di With {.vk = Choice, .vi = "key-1", .vh = "neek-2"}
+        Dim dialog As New Frm_Main.ProxyConfirmContext With {.Choice = Choice, .Appkey = "key-1", .Neek = "neek-2"}
 
-        dialog.vm()
+        dialog.Confirm()
 
         Assert.Equal("[Proxy：极光代理 余额：Unknown account (neek ""neek-2"")]", ProxyLabel())
         Assert.Null(Sy.Global_Fun.Proxy.Address)
@@ -108,7 +108,7 @@ Public Class ProxyTests
         Main.Txt_Proxy.Enabled = False
         Main.Txt_Neek.Enabled = False
 
-        Choice.vg()
+        Choice.EditAgain()
 
         Assert.True(Main.Txt_Proxy.Enabled AndAlso Main.Txt_Neek.Enabled)
         Assert.Equal("未设置代理", Main.Cmb_Proxy.SelectedItem.ToString)
