@@ -25,12 +25,12 @@ Partial Public Class Frm_Main
         ''' <summary> 开始时勾选的监控任务行 </summary>
         Public Rows As List(Of ListViewItem)
 
-        Public Sub New(arg0 As SalesMonitorContext)
-            If arg0 IsNot Nothing Then
-                Form = arg0.Form
-                Tasks = arg0.Tasks
-                ReportedChanges = arg0.ReportedChanges
-                Rows = arg0.Rows
+        Public Sub New(other As SalesMonitorContext)
+            If other IsNot Nothing Then
+                Form = other.Form
+                Tasks = other.Tasks
+                ReportedChanges = other.ReportedChanges
+                Rows = other.Rows
             End If
         End Sub
 

@@ -411,8 +411,8 @@ Partial Public Class Frm_Main
         ''' The copy constructor copies only ListItem, so Pauser and ViewUpdater must be set
         ''' afterwards.
         ''' </summary>
-        Public Sub New(arg0 As CollectTaskContext)
-            If arg0 IsNot Nothing Then ListItem = arg0.ListItem
+        Public Sub New(other As CollectTaskContext)
+            If other IsNot Nothing Then ListItem = other.ListItem
         End Sub
 
         ''' <summary>
@@ -515,8 +515,8 @@ Partial Public Class Frm_Main
         Public ModelTask As Model_Task
         Public Owner As CollectTaskContext
 
-        Public Sub New(arg0 As TaskContext)
-            If arg0 IsNot Nothing Then ModelTask = arg0.ModelTask
+        Public Sub New(other As TaskContext)
+            If other IsNot Nothing Then ModelTask = other.ModelTask
         End Sub
     End Class
 
@@ -528,8 +528,8 @@ Partial Public Class Frm_Main
         Public Item As Object
         Public Page As PageProgress
 
-        Public Sub New(arg0 As ProductWorker)
-            If arg0 IsNot Nothing Then Item = arg0.Item
+        Public Sub New(other As ProductWorker)
+            If other IsNot Nothing Then Item = other.Item
         End Sub
 
         ''' <summary>
@@ -574,10 +574,10 @@ Partial Public Class Frm_Main
         Public Total As Integer
         Public Context As TaskContext
 
-        Public Sub New(arg0 As PageProgress)
-            If arg0 IsNot Nothing Then
-                Done = arg0.Done
-                Total = arg0.Total
+        Public Sub New(other As PageProgress)
+            If other IsNot Nothing Then
+                Done = other.Done
+                Total = other.Total
             End If
         End Sub
     End Class
@@ -591,10 +591,10 @@ Partial Public Class Frm_Main
         Public ResumeSuffix As String
         Public Owner As Frm_Main
 
-        Public Sub New(arg0 As ButtonPauseHandler)
-            If arg0 IsNot Nothing Then
-                Button = arg0.Button
-                ResumeSuffix = arg0.ResumeSuffix
+        Public Sub New(other As ButtonPauseHandler)
+            If other IsNot Nothing Then
+                Button = other.Button
+                ResumeSuffix = other.ResumeSuffix
             End If
         End Sub
 
@@ -674,8 +674,8 @@ Partial Public Class Frm_Main
         Public Form As Frm_Main
         Public Callback As PlainAction
 
-        Public Sub New(arg0 As QueryButtonContext)
-            If arg0 IsNot Nothing Then Button = arg0.Button
+        Public Sub New(other As QueryButtonContext)
+            If other IsNot Nothing Then Button = other.Button
         End Sub
 
         ''' <summary>
@@ -706,10 +706,10 @@ Partial Public Class Frm_Main
         ''' The copy constructor carries over only Index and Name; Handler, Logger and Starter must
         ''' be set again.
         ''' </summary>
-        Public Sub New(arg0 As QueryThreadContext)
-            If arg0 IsNot Nothing Then
-                Index = arg0.Index
-                Name = arg0.Name
+        Public Sub New(other As QueryThreadContext)
+            If other IsNot Nothing Then
+                Index = other.Index
+                Name = other.Name
             End If
         End Sub
 
