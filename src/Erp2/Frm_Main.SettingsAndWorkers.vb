@@ -52,7 +52,7 @@ Partial Public Class Frm_Main
     ''' Opens the data view for the first selected monitor task in Sale mode; with nothing selected
     ''' it only shows a prompt.
     ''' </summary>
-    Private Sub Button7_Click_1(sender As Object, e As EventArgs) Handles Button7.Click
+    Private Sub Button7_Click(sender As Object, e As EventArgs) Handles Button7.Click
         If Lst_Task_listen.SelectedItems.Count > 0 Then
             Dim frm As New Frm_DataView()
             frm.ShowDialog(Me, CType(Lst_Task_listen.SelectedItems(0).Tag, Model_Task), Frm_DataView.ShowType.Sale)
@@ -81,7 +81,7 @@ Partial Public Class Frm_Main
     ''' The platform box is reset to "UU" on every visibility change, but the stored credentials are
     ''' loaded only when the group becomes visible.
     ''' </summary>
-    Private Sub GroupBox16_VisibleChanged(sender As GroupBox, e As EventArgs) Handles Gpb_5_AutoCodeConfig.VisibleChanged
+    Private Sub Gpb_5_AutoCodeConfig_VisibleChanged(sender As GroupBox, e As EventArgs) Handles Gpb_5_AutoCodeConfig.VisibleChanged
         H5_Cmb_CodingPlatform.Text = "UU"
         If sender.Visible Then
             H5_Txt_U.Text = SingletonSqlObject(Of Config_CodingPlatform).Instance.UserName
@@ -93,7 +93,7 @@ Partial Public Class Frm_Main
     ''' Writes both text boxes into the coding-platform config singleton and persists it with a
     ''' single Save call.
     ''' </summary>
-    Private Sub Button6_Click_1(sender As Object, e As EventArgs) Handles Button6.Click
+    Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
         SingletonSqlObject(Of Config_CodingPlatform).Instance.UserName = H5_Txt_U.Text
         SingletonSqlObject(Of Config_CodingPlatform).Instance.Password = H5_Txt_P.Text
         SingletonSqlObject(Of Config_CodingPlatform).Instance.Save(Nothing)
@@ -148,7 +148,7 @@ Partial Public Class Frm_Main
     ''' Does nothing until InitUIed is True; afterwards, proxy type value 0 unlocks the two text
     ''' boxes, and any other type first asks for confirmation.
     ''' </summary>
-    Private Sub ComboBox3_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Cmb_Proxy.SelectedIndexChanged
+    Private Sub Cmb_Proxy_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Cmb_Proxy.SelectedIndexChanged
         If InitUIed Then
             Dim ctx As New ProxyChoiceContext()
             ctx.Form = Me
@@ -196,7 +196,7 @@ Partial Public Class Frm_Main
     ''' Runs only for the radio that became checked, because the one being unchecked raises
     ''' CheckedChanged too and would otherwise apply settings twice.
     ''' </summary>
-    Private Sub RadioButton2_CheckedChanged(sender As Object, e As EventArgs) Handles Rdb_5_Fast.CheckedChanged, Rdb_5_Slow.CheckedChanged, Rdb_5_Browser.CheckedChanged
+    Private Sub Rdb_5_CollectMode_CheckedChanged(sender As Object, e As EventArgs) Handles Rdb_5_Fast.CheckedChanged, Rdb_5_Slow.CheckedChanged, Rdb_5_Browser.CheckedChanged
         Dim rdb As RadioButton = CType(sender, RadioButton)
         If rdb.Checked Then
             Dim fast As Boolean = Rdb_5_Fast.Checked
@@ -249,7 +249,7 @@ Partial Public Class Frm_Main
     ''' The global upload client is set to a new Erp_ServerV1 when checked and to Nothing otherwise;
     ''' ProductWorker uploads only while it is non-Nothing.
     ''' </summary>
-    Private Sub Chk_5_AutoUploadConfig_CheckedChanged(sender As Object, e As EventArgs) Handles H6_Chk_AutoUpload.CheckedChanged
+    Private Sub H6_Chk_AutoUpload_CheckedChanged(sender As Object, e As EventArgs) Handles H6_Chk_AutoUpload.CheckedChanged
         Dim chk As CheckBox = CType(sender, CheckBox)
         If chk.Checked Then
             Mod_GlobalVariables.Global_PrirezoCommunication = New Erp_ServerV1(Nothing, Nothing, Nothing, Nothing)
@@ -289,7 +289,7 @@ Partial Public Class Frm_Main
         End If
     End Sub
 
-    Private Sub CheckBox5_CheckedChanged(sender As Object, e As EventArgs) Handles H6_Amazon.CheckedChanged
+    Private Sub H6_Amazon_CheckedChanged(sender As Object, e As EventArgs) Handles H6_Amazon.CheckedChanged
         If InitUIed Then
             SingletonSqlObject(Of Imp_Amazon.Config).Instance.ListPrice = H6_Amazon.Checked
             DirectCast(SingletonSqlObject(Of Imp_Amazon.Config).Instance, ConfigObject(Of Imp_Amazon.Config)).Save(Nothing)

@@ -118,7 +118,7 @@ Finish:
 
         For Each Item In Model_Task.LoadWhere(2, TaskScope.UnClear)
             Dim it = myListView.Items.Add(Count)
-            ' Column order matters: index 7 is the progress text Button1_Click overwrites and
+            ' Column order matters: index 7 is the progress text But_Operation_Click overwrites and
             ' index 8 the database id. Example: extension count 2, IsTOP true, IsAll false gives
             ' "2,TOP,Verified"; a 60-character URL with pages 1 to 5 shows its first 40
             ' characters, "..", then ",1-5". Tasks with PageStart 0 show IsUrl without a page
@@ -329,7 +329,7 @@ Finish:
         End If
     End Sub
 
-    Private Sub Button6_Click(sender As Object, e As EventArgs) Handles But_Del.Click
+    Private Sub But_Del_Click(sender As Object, e As EventArgs) Handles But_Del.Click
         If MsgBox("确定删除选中任务吗?", vbYesNo, "提示") = vbNo Then Return
         Dim Selected As New List(Of Model_Task)
         ' The task objects are gathered first and deleted in one call; the list is then rebuilt
@@ -380,7 +380,7 @@ Finish:
         End If
     End Sub
 
-    Private Sub Button1_Click(sender As Button, e As EventArgs) Handles But_Operation.Click
+    Private Sub But_Operation_Click(sender As Button, e As EventArgs) Handles But_Operation.Click
         ' The caption is both label and state: start, pause (while running) and resume share this
         ' suffix, so changing any caption text changes the behaviour.
         Const ResumeSuffix = "抓取"
@@ -664,7 +664,7 @@ Finish:
         Button4.Enabled = False
     End Sub
 
-    Private Sub ListViewProgress1_ItemChecked(sender As Object, e As ItemCheckedEventArgs) Handles Ltv_SortTask.ItemChecked
+    Private Sub Ltv_SortTask_ItemChecked(sender As Object, e As ItemCheckedEventArgs) Handles Ltv_SortTask.ItemChecked
         ' Delete is available only with checked keyword rows.
         Button4.Enabled = Ltv_SortTask.CheckedItems.Count <> 0
     End Sub
@@ -689,7 +689,7 @@ Finish:
         Frm_Logistics.Show()
     End Sub
 
-    Private Sub Button7_Click(sender As Object, e As EventArgs) Handles Btn_TestYp.Click
+    Private Sub Btn_TestYp_Click(sender As Object, e As EventArgs) Handles Btn_TestYp.Click
     End Sub
 
     Private Sub Head_2_DownPic_Click(sender As Object, e As EventArgs) Handles Head_2_DownPic.Click
