@@ -537,11 +537,11 @@ Finish:
             Client = Nothing
             Return
         End If
-        Dim path_us = DirectCast(Item.Tag, String())
+        Dim UrlDirFile = DirectCast(Item.Tag, String())
 
-        Dim url = path_us(0)
-        Dim dir = path_us(1)
-        Dim FileName = path_us(2)
+        Dim url = UrlDirFile(0)
+        Dim dir = UrlDirFile(1)
+        Dim FileName = UrlDirFile(2)
 
 
         ' Unchecking removes the row from CheckedItems, so the next call takes the following row.
@@ -575,8 +575,8 @@ Finish:
                         Dim Imgs() As String = Reader.Item(9).ToString.Split(";")
                         Dim tmpImgs As String = ""
                         For j = 0 To UBound(Imgs) - 1
-                            Dim re() As String = Imgs(j).Split({"/", "\"}, StringSplitOptions.None)
-                            tmpImgs += "Pic\" + Reader.Item(3).ToString + "\" + re(UBound(re)) + ";"
+                            Dim PathParts() As String = Imgs(j).Split({"/", "\"}, StringSplitOptions.None)
+                            tmpImgs += "Pic\" + Reader.Item(3).ToString + "\" + PathParts(UBound(PathParts)) + ";"
                         Next
                         tmpstr = tmpstr + """" + tmpImgs + ""","
                     End If

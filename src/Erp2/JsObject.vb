@@ -32,9 +32,9 @@ Public Class JsObject
 
 
 
-    Public Function Translate1(p1 As String) As String
+    Public Function Translate1(text As String) As String
 
-        Return SingletonOtherObject(Of Sy.Net.Google.Translate).Instance.Deal(p1)
+        Return SingletonOtherObject(Of Sy.Net.Google.Translate).Instance.Deal(text)
 
     End Function
 

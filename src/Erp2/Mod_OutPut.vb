@@ -43,11 +43,11 @@ Module Mod_OutPut
                     ' loop takes the first two and writes Pic\12\x.jpg;Pic\12\y.jpg; so an entry
                     ' without a trailing semicolon is left out.
                     If i = 10 AndAlso rs(10).ToString.IndexOf(";") <> -1 Then
-                        Dim strss As String() = rs(10).ToString.Split(";")
+                        Dim imgs As String() = rs(10).ToString.Split(";")
                         Dim strsbigImg As String = ""
-                        For j As Integer = 0 To UBound(strss) - 1
-                            Dim pii As String() = strss(j).Split({"/", "\"}, StringSplitOptions.None)
-                            strsbigImg &= "Pic\" & rs(3).ToString & "\" & pii(UBound(pii)) & ";"
+                        For j As Integer = 0 To UBound(imgs) - 1
+                            Dim pathParts As String() = imgs(j).Split({"/", "\"}, StringSplitOptions.None)
+                            strsbigImg &= "Pic\" & rs(3).ToString & "\" & pathParts(UBound(pathParts)) & ";"
                         Next
                         sb.Append("""" & strsbigImg & """,")
                     End If
