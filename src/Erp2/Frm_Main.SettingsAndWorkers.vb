@@ -285,14 +285,14 @@ Partial Public Class Frm_Main
             ' pair in step.
             SingletonSqlObject(Of Imp_AliExpress.Config).Instance.AliExpress_List = H6_AliExpress_List.Checked
             SingletonSqlObject(Of Imp_AliExpress.Config).Instance.AliExpress_Detial = H6_AliExpress_Detial.Checked
-            DirectCast(SingletonSqlObject(Of Imp_AliExpress.Config).Instance, ConfigObject(Of Imp_AliExpress.Config)).Save(Nothing)
+            SingletonSqlObject(Of Imp_AliExpress.Config).Instance.Save(Nothing)
         End If
     End Sub
 
     Private Sub H6_Amazon_CheckedChanged(sender As Object, e As EventArgs) Handles H6_Amazon.CheckedChanged
         If InitUIed Then
             SingletonSqlObject(Of Imp_Amazon.Config).Instance.ListPrice = H6_Amazon.Checked
-            DirectCast(SingletonSqlObject(Of Imp_Amazon.Config).Instance, ConfigObject(Of Imp_Amazon.Config)).Save(Nothing)
+            SingletonSqlObject(Of Imp_Amazon.Config).Instance.Save(Nothing)
         End If
     End Sub
 
