@@ -201,8 +201,7 @@ Public Class ExcelProcess
     ''' when nothing was written.
     ''' </summary>
     Public Function ExportToExcel() As Boolean
-        Dim dt As DataTable = GetDataTable(ps)
-        Return DataTableToExcel(dt)
+        Return DataTableToExcel(GetDataTable(ps))
     End Function
 
     ''' <summary>

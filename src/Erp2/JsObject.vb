@@ -89,8 +89,7 @@ Public Class JsObject
                 .secret_key = jsonStore("secret_key")}
             p.Shop = shop
             p.AmazonOrderID = AmazonOrderID
-            Dim r = mws.GetOrdeItem(p)
-            Return r
+            Return mws.GetOrdeItem(p)
         End If
         Throw New ArgumentException("Json Error #195")
     End Function
@@ -142,10 +141,9 @@ Public Class JsObject
                 p.AmazonOrderItemCode = vals("AmazonOrderItemCode")
                 p.Quantity = vals("Quantity")
                 p.Log = Global_Frm_ErpWeb.WebLog
-                Dim m2 = mws.DeliverGoods(p)
                 ' Each pass replaces r, so the return carries the last entry's result, or an empty
                 ' string when that result was Nothing.
-                r = If(m2, String.Empty)
+                r = If(mws.DeliverGoods(p), String.Empty)
             Next
 
 
