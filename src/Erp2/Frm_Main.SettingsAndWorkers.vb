@@ -155,7 +155,7 @@ Partial Public Class Frm_Main
             ctx.Combo = CType(sender, ComboBox)
             Dim item As Sy.[Enum].Item(Of Mod_Proxy.ProxyType) = CType(ctx.Combo.SelectedItem, Sy.[Enum].Item(Of Mod_Proxy.ProxyType))
             ctx.Provider = item.Value
-            If ctx.Provider = 0 Then
+            If ctx.Provider = Mod_Proxy.ProxyType.None Then
                 Txt_Proxy.Enabled = True
                 Txt_Neek.Enabled = True
             Else

@@ -408,7 +408,7 @@ Finish:
                     Dim ListItem = Lst_Task.CheckedItems(ItemIndex)
 
                     ' Column 7 is the progress column laid out in LoadTaskView.
-                    ListItem.SubItems(7).Text = "待执行"
+                    ListItem.SubItems(UITaskCol.Progress).Text = "待执行"
                     ' Tag is called late-bound; it is the Model_Task set by LoadTaskView, and
                     ' Start receives the row so it can report progress.
                     SyMulThread.AddTask(Sub() ListItem.Tag.Start(ListItem))
