@@ -147,7 +147,7 @@ namespace Imp_Jumia
         public Detail(Model_Task task, Inf_Jumia.INF_DetailSimple p, List<Detail> lst):this(task,((Inf_Collecting.INF_DetailSimple)p).URL,p.Price,p.Title,lst)
         {
         }
-        [Sy.Data.SQLEnumKey(0)]
+        [Sy.Data.SQLEnumKey(SQLKey.Task)]
         public Model_Task Task { get; set; }
         [Sy.Data.NonSQL]
         [UIAdapter("价格", Width = 80)]
