@@ -55,8 +55,7 @@ namespace Imp_Jumia
         }
         public Sy.Enum.Item[] GetAllCountry()
         {
-            var items = Sy.Enum.GetItems<Country>();
-            return items;
+            return Sy.Enum.GetItems<Country>();
         }
         public string GetDomainFromCountry(Sy.Enum.Item item)
         {
@@ -75,8 +74,7 @@ namespace Imp_Jumia
 
         public Sy.Enum.Item[] GetSupportedTaskMode()
         {
-            var items = Sy.Enum.GetItems<TaskMode>();
-            return items;
+            return Sy.Enum.GetItems<TaskMode>();
         }
         public PageType GetPageTypeTaskMode(Sy.Enum.Item item)
         {
@@ -107,7 +105,7 @@ namespace Imp_Jumia
             }
             // The constructor saves the record through Add(), so creating the object is the
             // import.
-            Detail dt = new Detail(task, str);
+            new Detail(task, str);
             return true;
         }
 
@@ -783,8 +781,7 @@ namespace Imp_Jumia
                     {
                         pCategory = "";
                     }
-                    var o = new DetailSimple(pURL, pTitle, unitStr + pPrice, pCategory, pOff);
-                    Items.Add(o);
+                    Items.Add(new DetailSimple(pURL, pTitle, unitStr + pPrice, pCategory, pOff));
                 }
             }
 
@@ -801,7 +798,7 @@ namespace Imp_Jumia
                 foreach (var v in Items)
                 {
                     // A null list means each item is saved immediately by the constructor.
-                    Detail det = new Detail(task, v, null);
+                    new Detail(task, v, null);
                 }
             }
             return Items.Count;
