@@ -541,7 +541,7 @@ namespace Imp_Jumia
                             // The first attribute seeds one variant per value, and each later
                             // attribute clones every existing variant once per value. That builds
                             // the full cartesian product: 2 sizes and 3 colours give 6 variants.
-                            tempResult.Add(new VariantAttr(PID.ToString(), new List<string>() { item2 }, Attributes, PageImages, Price));
+                            tempResult.Add(new VariantAttr(PID, new List<string>() { item2 }, Attributes, PageImages, Price));
                         }
                         else
                         {
