@@ -59,8 +59,8 @@ namespace Imp_Jumia
         }
         public string GetDomainFromCountry(Sy.Enum.Item item)
         {
-            var e= item as Sy.Enum.Item<Country>;
-            return "https://"+ e.Enum.ToString().Replace("_",".") + "/";
+            var country= item as Sy.Enum.Item<Country>;
+            return "https://"+ country.Enum.ToString().Replace("_",".") + "/";
         }
         public PageType GetPageTypeFormUrl(string URL)
         {
@@ -78,8 +78,8 @@ namespace Imp_Jumia
         }
         public PageType GetPageTypeTaskMode(Sy.Enum.Item item)
         {
-            var e = item as Sy.Enum.Item<TaskMode>;
-            switch ((TaskMode)e)
+            var modeItem = item as Sy.Enum.Item<TaskMode>;
+            switch ((TaskMode)modeItem)
             {
                 case TaskMode.DetailPage:
                     return PageType.Detail;
@@ -142,7 +142,7 @@ namespace Imp_Jumia
             if (lst == null) Add();
             else lst.Add(this);
         }
-        public Detail(Model_Task task, Inf_Jumia.INF_DetailSimple p, List<Detail> lst):this(task,((Inf_Collecting.INF_DetailSimple)p).URL,p.Price,p.Title,lst)
+        public Detail(Model_Task task, Inf_Jumia.INF_DetailSimple product, List<Detail> lst):this(task,((Inf_Collecting.INF_DetailSimple)product).URL,product.Price,product.Title,lst)
         {
         }
         [Sy.Data.SQLEnumKey(SQLKey.Task)]
@@ -164,15 +164,15 @@ namespace Imp_Jumia
                 // PID is the text after the last '-' and before ".html". For
                 // ".../power-bank-12345.html" it is "12345". Without a '-' or ".html" it is
                 // "NotFound".
-                var s = DetailUrl.ToLower();
+                var lowerUrl = DetailUrl.ToLower();
                 char spliter = '-';
-                if(s.Contains(spliter))
+                if(lowerUrl.Contains(spliter))
                 {
-                    var arr = s.Split(spliter);
-                    var t = arr[arr.Length - 1];
-                    if (t.Contains(".html"))
+                    var arr = lowerUrl.Split(spliter);
+                    var lastPart = arr[arr.Length - 1];
+                    if (lastPart.Contains(".html"))
                     {
-                        return t.Split(new string[] { ".html" },StringSplitOptions.None)[0];
+                        return lastPart.Split(new string[] { ".html" },StringSplitOptions.None)[0];
                     }
                 }
                 return "NotFound";
@@ -318,8 +318,8 @@ namespace Imp_Jumia
                 {
                     // The text after the first '>' is the visible currency symbol, which is mapped
                     // to the unit enum.
-                    var p= UnitSymble.Split('>')[1];
-                    Unit = SingletonOtherObject<Cls_DefaultProperty>.Instance.GetUnit(p);
+                    var symbol= UnitSymble.Split('>')[1];
+                    Unit = SingletonOtherObject<Cls_DefaultProperty>.Instance.GetUnit(symbol);
                 }
             }
             #endregion
@@ -355,10 +355,10 @@ namespace Imp_Jumia
             #endregion
 
             //<meta property="og:description" content="The power supply that ensures that your battery is always active when CAPACITY: Within 30000 mAh. ">
-            string co_p = "<meta property=\"og:description\" content=\"";
-            if (html.Contains(co_p))
+            string sketchSpliter = "<meta property=\"og:description\" content=\"";
+            if (html.Contains(sketchSpliter))
             {
-                Sketch = html_str.Mid(co_p, "\"");
+                Sketch = html_str.Mid(sketchSpliter, "\"");
             }
 
             #region 属性
@@ -386,21 +386,21 @@ namespace Imp_Jumia
                         // themselves are read.
                         for (int i = 1; i < arr.Length; i++)
                         {
-                            var ca = arr[i];
-                            Sy.String ca2 = Sy.Text.Html.RemoveTag(ca, Sy.Text.Html.RemoveType.PairAll);
+                            var entry = arr[i];
+                            Sy.String entryText = Sy.Text.Html.RemoveTag(entry, Sy.Text.Html.RemoveType.PairAll);
                             // When tags remain, only the text between the first '>' and the next
                             // '<' is kept.
-                            if (!ca2.Contains("img") && ca2.ContainsAll(new[] { ">", "<" }))
+                            if (!entryText.Contains("img") && entryText.ContainsAll(new[] { ">", "<" }))
                             {
-                                ca2 = ca2.Mid(">", "<");
+                                entryText = entryText.Mid(">", "<");
                             }
-                            if (!ca2.Contains("img") && ca2.Contains(":"))
+                            if (!entryText.Contains("img") && entryText.Contains(":"))
                             {
                                 // Only the first two colon-separated parts are used, so any value
                                 // text after a second ':' is dropped. Entries with an empty name
                                 // or value are skipped.
-                                string left = ca2.Split(new[] { ':' })[0];
-                                string right = ca2.Split(new[] { ':' })[1];
+                                string left = entryText.Split(new[] { ':' })[0];
+                                string right = entryText.Split(new[] { ':' })[1];
                                 if (!string.IsNullOrEmpty(left) && !string.IsNullOrEmpty(right))
                                 {
                                     // On duplicate names the first occurrence wins, so
@@ -424,17 +424,17 @@ namespace Imp_Jumia
                     var arr = html.Split(new[] { spliter4 }, StringSplitOptions.None);
                     for (int i = 1; i < arr.Length; i++)
                     {
-                        var ca = arr[i];
+                        var row = arr[i];
                         // In each table row the heading cell becomes the key and the following
                         // plain cell becomes the value.
-                        var rightContent = ca.Split(new[] { "</div>" }, StringSplitOptions.None)[0];
+                        var rightContent = row.Split(new[] { "</div>" }, StringSplitOptions.None)[0];
                         //<div class="osh-col ">Power bank – 30 000 mAh</div>
                         var spliter5 = "<div class=\"osh-col \">";
                         var spliter6 = "</div>";
                         if (arr[i].Contains(spliter5))
                         {
-                            Sy.String temp2 = arr[i];
-                            string leftContent = temp2.Mid(spliter5, spliter6);
+                            Sy.String rowText = arr[i];
+                            string leftContent = rowText.Mid(spliter5, spliter6);
                             if (!enough.Keys.Contains(rightContent))
                             {
                                 enough.Add(rightContent, leftContent);
@@ -532,23 +532,23 @@ namespace Imp_Jumia
                 var result = new List<VariantAttr>();
                 var tempResult = new List<VariantAttr>();
                 bool First = true;
-                foreach (var item1 in Attributes)
+                foreach (var attribute in Attributes)
                 {
-                    foreach (var item2 in item1.Values)
+                    foreach (var value in attribute.Values)
                     {
                         if (First)
                         {
                             // The first attribute seeds one variant per value, and each later
                             // attribute clones every existing variant once per value. That builds
                             // the full cartesian product: 2 sizes and 3 colours give 6 variants.
-                            tempResult.Add(new VariantAttr(PID, new List<string>() { item2 }, Attributes, PageImages, Price));
+                            tempResult.Add(new VariantAttr(PID, new List<string>() { value }, Attributes, PageImages, Price));
                         }
                         else
                         {
-                            foreach (var item3 in result)
+                            foreach (var variant in result)
                             {
-                                var cur = item3.Clone();
-                                cur.AddAttrValue(item1, item2);
+                                var cur = variant.Clone();
+                                cur.AddAttrValue(attribute, value);
                                 tempResult.Add(cur);
                             }
                         }
@@ -637,9 +637,9 @@ namespace Imp_Jumia
     {
         public INF_Detail_Function GetDetailFromHtml(Model_Task Task, string URL, string Html, string DomHtml, Action<string> UILog = null)
         {
-            var p=new Detail(Task, URL);
-            p.Deal(Html, DomHtml, null);
-            return p;
+            var detail=new Detail(Task, URL);
+            detail.Deal(Html, DomHtml, null);
+            return detail;
         }
     }
 
@@ -769,8 +769,8 @@ namespace Imp_Jumia
                 // or discount is stored as an empty string.
                 if (!string.IsNullOrEmpty(pTitle) && !string.IsNullOrEmpty(pURL) && !string.IsNullOrEmpty(pPrice))
                 {
-                    var temp2= pURL.Split('-');
-                    var pid = temp2[temp2.Length - 1].Split(new[] { ".html" }, StringSplitOptions.None)[0];
+                    var urlParts= pURL.Split('-');
+                    var pid = urlParts[urlParts.Length - 1].Split(new[] { ".html" }, StringSplitOptions.None)[0];
                     UILog("新增商品：PID="+pid);
 
                     if(pOff == null)
@@ -795,10 +795,10 @@ namespace Imp_Jumia
             }
             else
             {
-                foreach (var v in Items)
+                foreach (var item in Items)
                 {
                     // A null list means each item is saved immediately by the constructor.
-                    new Detail(task, v, null);
+                    new Detail(task, item, null);
                 }
             }
             return Items.Count;
