@@ -362,7 +362,7 @@ namespace Imp_Jumia
             }
 
             #region 属性
-            Dictionary<string, string> enough = new Dictionary<string, string>();
+            Dictionary<string, string> descriptionKv = new Dictionary<string, string>();
             //in specification
             //<div class="product-description">
             var mid = "class=\"product-description\"";
@@ -406,9 +406,9 @@ namespace Imp_Jumia
                                     // On duplicate names the first occurrence wins, so
                                     // specification entries take precedence over the description
                                     // table read below.
-                                    if (!enough.Keys.Contains(left))
+                                    if (!descriptionKv.Keys.Contains(left))
                                     {
-                                        enough.Add(left, right);
+                                        descriptionKv.Add(left, right);
                                     }
                                 }
                             }
@@ -427,23 +427,23 @@ namespace Imp_Jumia
                         var row = arr[i];
                         // In each table row the heading cell becomes the key and the following
                         // plain cell becomes the value.
-                        var rightContent = row.Split(new[] { "</div>" }, StringSplitOptions.None)[0];
+                        var headContent = row.Split(new[] { "</div>" }, StringSplitOptions.None)[0];
                         //<div class="osh-col ">Power bank – 30 000 mAh</div>
                         var spliter5 = "<div class=\"osh-col \">";
                         var spliter6 = "</div>";
                         if (arr[i].Contains(spliter5))
                         {
                             Sy.String rowText = arr[i];
-                            string leftContent = rowText.Mid(spliter5, spliter6);
-                            if (!enough.Keys.Contains(rightContent))
+                            string valueContent = rowText.Mid(spliter5, spliter6);
+                            if (!descriptionKv.Keys.Contains(headContent))
                             {
-                                enough.Add(rightContent, leftContent);
+                                descriptionKv.Add(headContent, valueContent);
                             }
                         }
                     }
                 }
             }
-            Description_Kv = enough;
+            Description_Kv = descriptionKv;
 
             Description_Text = GetDescriptionText(html);
             //<div class="list -sizes" data-selected-sku="1019212">
