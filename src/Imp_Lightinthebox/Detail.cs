@@ -229,7 +229,7 @@ namespace Imp_Lightinthebox
         /// <summary>
         /// 所属任务
         /// </summary>
-        [SQLEnumKey(0)]
+        [SQLEnumKey(SQLKey.Task)]
         public Model_Task Task { get; set; }
         #endregion
 
@@ -335,7 +335,7 @@ namespace Imp_Lightinthebox
             Cls_PID oProductInfo = arrProps.Values.ToList()[0];
             string String_Unit = oProductInfo.currencySymbol;
             if (string.IsNullOrEmpty((string)String_Unit))
-                Unit = (UnitEnum)0;
+                Unit = UnitEnum.Unknow;
             else
                 Unit = SingletonOtherObject<Cls_DefaultProperty>.Instance.GetUnit(oProductInfo.currencySymbol);
             // "-1" marks a missing sale price.
