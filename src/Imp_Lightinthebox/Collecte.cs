@@ -73,8 +73,7 @@ namespace Imp_Lightinthebox
 
         public Sy.Enum.Item[] GetAllCountry()
         {
-            var count = Sy.Enum.GetItems<Inf_Lightinthebox.Country>(null);
-            return count;
+            return Sy.Enum.GetItems<Inf_Lightinthebox.Country>(null);
         }
 
         public string GetDomainFromCountry(Sy.Enum.Item item)
@@ -102,8 +101,7 @@ namespace Imp_Lightinthebox
 
         public Sy.Enum.Item[] GetSupportedTaskMode()
         {
-            var tmcp = Sy.Enum.GetItems<Inf_Lightinthebox.TaskMode>(null);
-            return tmcp;
+            return Sy.Enum.GetItems<Inf_Lightinthebox.TaskMode>(null);
         }
 
         /// <summary>
@@ -144,7 +142,7 @@ namespace Imp_Lightinthebox
                     return false;
                 }
             }
-            var detail = new Detail(task, str);
+            new Detail(task, str);
             return true;
         }
         #region PowerEditor

@@ -124,7 +124,7 @@ namespace Imp_Lightinthebox
             {
                 foreach (var item in Lst)
                 {
-                    var detail = new Detail(task, item, null);
+                    new Detail(task, item, null);
                 }
             }
             return Lst.Count;
