@@ -151,7 +151,7 @@ namespace Imp_Lightinthebox
         [NonSQL]
         public string Description_Kv_Json
         {
-            get { return (Sy.String)SingletonOtherObject<Cls_DefaultProperty>.Instance.get_Description_Json(this).RemoveEscape_Java(); }
+            get { return SingletonOtherObject<Cls_DefaultProperty>.Instance.get_Description_Json(this).RemoveEscape_Java(); }
         }
 
         [NonSQL]
@@ -323,7 +323,7 @@ namespace Imp_Lightinthebox
             Sy.String htmlTxt = Page, sJson = htmlTxt.Mid(sStart, sEnd);
             // The JSON sits inside an HTML attribute, so entities must be decoded before it is
             // parsed.
-            sJson = (Sy.String)Encode.RemoveEscape_HTML(sJson);
+            sJson = Encode.RemoveEscape_HTML(sJson);
             Dictionary<string, Cls_PID> arrProps = Sy.Data.JsonObject.DeserializeSafety<Dictionary<string, Cls_PID>>(sJson);
             if (arrProps == null)
             {
@@ -334,7 +334,7 @@ namespace Imp_Lightinthebox
             // Only the first entry of the dictionary is read; an empty dictionary throws here.
             Cls_PID oProductInfo = arrProps.Values.ToList()[0];
             string String_Unit = oProductInfo.currencySymbol;
-            if (string.IsNullOrEmpty((string)String_Unit))
+            if (string.IsNullOrEmpty(String_Unit))
                 Unit = UnitEnum.Unknow;
             else
                 Unit = SingletonOtherObject<Cls_DefaultProperty>.Instance.GetUnit(oProductInfo.currencySymbol);
@@ -353,7 +353,7 @@ namespace Imp_Lightinthebox
             {
                 // Takes the text between the first quote after "image":[ and the closing "]", i.e.
                 // the inner URLs joined by ",".
-                string Images = ((Sy.String)html1.Mid(ImageStart, ImageEnd));
+                string Images = html1.Mid(ImageStart, ImageEnd);
                 string Images_splitStart = "\",\"";
                 // An empty image list leaves PageImages null.
                 if (Images.Length == 0)
@@ -467,7 +467,7 @@ namespace Imp_Lightinthebox
                         break;
                     }
 
-                    Sy.String Str = (Sy.String)Page.Split(new string[] { formUrl }, StringSplitOptions.None)[1];
+                    Sy.String Str = Page.Split(new string[] { formUrl }, StringSplitOptions.None)[1];
                     string style_Start = "data-normal=\"", style_End = "\"";
                     // The check and Mid both read the text after the marker, so it takes the first
                     // data-normal after that marker.
@@ -562,7 +562,7 @@ namespace Imp_Lightinthebox
                 if (html1.ContainsAll(ProductCategoryStart, ProductCategoryEnd))
                 {
                     Sy.String ProductCategory = html1.Mid(ProductCategoryStart, ProductCategoryEnd);
-                    ProductCategory = (Sy.String)Sy.Text.Encode.RemoveEscape_HTML(ProductCategory);
+                    ProductCategory = Sy.Text.Encode.RemoveEscape_HTML(ProductCategory);
                     string item_start = "item";
                     if (ProductCategory.Contains(item_start))
                     {
@@ -599,7 +599,7 @@ namespace Imp_Lightinthebox
         private string GetDescriptionText(string Page)
         {
             string Description_Text = "";
-            Sy.String html = Page.ToString();
+            Sy.String html = Page;
             string ul_start = "<ul class=\"please-note-ul\">", ul_end = "</ul>";
             if (html.Contains(ul_start))
             {
