@@ -56,8 +56,8 @@ namespace Imp_Lightinthebox
             else
                 lst.Add(this);
         }
-        public Detail(Model_Task task, INF_Product l, List<Detail> lst)
-            : this(task, l.URL, l.Price, l.Title, lst)
+        public Detail(Model_Task task, INF_Product product, List<Detail> lst)
+            : this(task, product.URL, product.Price, product.Title, lst)
         {
         }
 
@@ -286,9 +286,9 @@ namespace Imp_Lightinthebox
                 CollectTime = Sy.DataTimeFormat.Default();
         }
 
-        public string GetImageName(string Str)
+        public string GetImageName(string url)
         {
-            return SingletonOtherObject<Cls_DefaultProperty>.Instance.GetImageName(this, Str);
+            return SingletonOtherObject<Cls_DefaultProperty>.Instance.GetImageName(this, url);
         }
 
         public string GetImageSavePath(ImageInfo url, bool p, bool t, bool i, bool m)
@@ -344,8 +344,8 @@ namespace Imp_Lightinthebox
             //产品图片。
             string ImageStart = ",\"image\":[\"",
                 ImageEnd = "\"]";
-            Sy.String html1 = Page;
-            if (!html1.Contains(ImageStart) || !html1.Contains(ImageEnd))
+            Sy.String html = Page;
+            if (!html.Contains(ImageStart) || !html.Contains(ImageEnd))
             {
                 PageImages = null;
             }
@@ -353,7 +353,7 @@ namespace Imp_Lightinthebox
             {
                 // Takes the text between the first quote after "image":[ and the closing "]", i.e.
                 // the inner URLs joined by ",".
-                string Images = html1.Mid(ImageStart, ImageEnd);
+                string Images = html.Mid(ImageStart, ImageEnd);
                 string Images_splitStart = "\",\"";
                 // An empty image list leaves PageImages null.
                 if (Images.Length == 0)
@@ -369,11 +369,11 @@ namespace Imp_Lightinthebox
                         arrImages[i] = Sy.Text.Encode.RemoveEscape_Java(arrImages[i]);
 
                         //获取不到，不管。
-                        System.Text.RegularExpressions.Regex r = new System.Text.RegularExpressions.Regex(@"/\d+x\d+/");
+                        System.Text.RegularExpressions.Regex sizeRegex = new System.Text.RegularExpressions.Regex(@"/\d+x\d+/");
                         // Size segments are rewritten to full size, e.g. ".../400x400/a.jpg"
                         // becomes ".../1000x1000/a.jpg". URLs without a size segment stay as they
                         // are.
-                        arrImages[i] = r.Replace(arrImages[i], "/1000x1000/");
+                        arrImages[i] = sizeRegex.Replace(arrImages[i], "/1000x1000/");
                     }
                     PageImages = arrImages;
                 }
@@ -397,14 +397,14 @@ namespace Imp_Lightinthebox
             // The specification table is found by exact markup; any change to this class string
             // leaves Description_Kv empty.
             string mtable_class_Start = "<table class=\"table table-condensed mini-text ctr-info ctr-track-a\" ctr=\"{'area':'speciflcations','type':'public'}\">", mtable_class_End = "</table>";
-            if (html1.Contains(mtable_class_Start) && html1.Contains(mtable_class_End))
+            if (html.Contains(mtable_class_Start) && html.Contains(mtable_class_End))
             {
                 //描述简介 属性与属性值信息。
                 string ivalue_Start = "<tr>", ikey_Start = "<th class=\"strong-title\">", ikey_Start2 = "<th >";
                 string ikey_End = "</th>";
                 string spliterValue_Start = "target=\"_blank\">", spliterValue_End = "</a>";
 
-                string FirstTxt = html1.Mid(mtable_class_Start, mtable_class_End);
+                string FirstTxt = html.Mid(mtable_class_Start, mtable_class_End);
                 if (FirstTxt.Contains(ivalue_Start))
                 {
                     // Each table row becomes one chunk; header cells with or without the
@@ -484,8 +484,8 @@ namespace Imp_Lightinthebox
             if (dicToImage != null)
                 foreach (var item in dicToImage)
                 {
-                    System.Text.RegularExpressions.Regex r = new System.Text.RegularExpressions.Regex(@"/\d+x\d+/");
-                    _dicToImageTemp.Add(item.Key, r.Replace(dicToImage[item.Key], "/1000x1000/"));
+                    System.Text.RegularExpressions.Regex sizeRegex = new System.Text.RegularExpressions.Regex(@"/\d+x\d+/");
+                    _dicToImageTemp.Add(item.Key, sizeRegex.Replace(dicToImage[item.Key], "/1000x1000/"));
                 }
             // Always a dictionary from here on, empty if images were dropped, so the ContainsKey
             // lookups below never see null.
@@ -526,9 +526,9 @@ namespace Imp_Lightinthebox
                                     ));
                         }
                         else
-                            foreach (var att2 in products)
+                            foreach (var variant in products)
                             {
-                                var att_copy = att2.Clone();
+                                var att_copy = variant.Clone();
                                 att_copy.AddAttrValue(att, value);
                                 // The image of a later value replaces the one inherited from an
                                 // earlier value.
@@ -559,9 +559,9 @@ namespace Imp_Lightinthebox
                 // Breadcrumb data: each "name" inside an item becomes one level, joined by ">" in
                 // CategoryDetail, e.g. "Women>Dresses". Category keeps only the last level.
                 string ProductCategoryStart = "\"itemListElement\"", ProductCategoryEnd = "</script>";
-                if (html1.ContainsAll(ProductCategoryStart, ProductCategoryEnd))
+                if (html.ContainsAll(ProductCategoryStart, ProductCategoryEnd))
                 {
-                    Sy.String ProductCategory = html1.Mid(ProductCategoryStart, ProductCategoryEnd);
+                    Sy.String ProductCategory = html.Mid(ProductCategoryStart, ProductCategoryEnd);
                     ProductCategory = Sy.Text.Encode.RemoveEscape_HTML(ProductCategory);
                     string item_start = "item";
                     if (ProductCategory.Contains(item_start))

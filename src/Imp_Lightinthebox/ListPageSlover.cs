@@ -155,13 +155,13 @@ namespace Imp_Lightinthebox
         private void GetAjaxList(string html, List<INF_Product> Lst, System.Action<string> UILog)
         {
             // Unparseable JSON, or a reply without a product list, adds nothing.
-            var obj = JsonObject.DeserializeSafety<Cls_AjaxJson>(html);
-            if (obj == null || obj.product_list == null)
+            var ajaxJson = JsonObject.DeserializeSafety<Cls_AjaxJson>(html);
+            if (ajaxJson == null || ajaxJson.product_list == null)
             {
                 return;
             }
 
-            var productList = obj.product_list;
+            var productList = ajaxJson.product_list;
 
             foreach (var item in productList)
             {
