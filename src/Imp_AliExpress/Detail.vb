@@ -107,14 +107,14 @@ Public Class Detail
                     ' The lowercased URL is cut before ".html", and the last "_", "/", "\" or
                     ' "." segment must be all digits. Example: ".../item/123.html" gives
                     ' "123". Anything else gives NotFound.
-                    Dim urlss As Sy.String = DetailUrl.ToLower()
+                    Dim lowerUrl As Sy.String = DetailUrl.ToLower()
 
-                    If urlss.Contains(".html") Then
-                        Dim s = urlss.SplitEx(".html", 0, StringSplitOptions.None)
-                        Dim ss = s.Split({"_", "/", "\", "."})
-                        Dim sss = ss(ss.Length - 1)
-                        If Sy.CommonReg.AllNumber.IsMatch(sss) Then
-                            _PID = sss
+                    If lowerUrl.Contains(".html") Then
+                        Dim beforeHtml = lowerUrl.SplitEx(".html", 0, StringSplitOptions.None)
+                        Dim segments = beforeHtml.Split({"_", "/", "\", "."})
+                        Dim lastSegment = segments(segments.Length - 1)
+                        If Sy.CommonReg.AllNumber.IsMatch(lastSegment) Then
+                            _PID = lastSegment
                         Else
                             _PID = NotFound
                         End If
@@ -304,19 +304,19 @@ Public Class Detail
         ElseIf html.Contains(SingletonOtherObject(Of Api).Instance.Key) Then
 
             '2号 接口
-            Dim IApi As IApi = SingletonOtherObject(Of Api).Instance
-            Dim Detail As INF_Product = IApi.DetailSlover(html)
-            If Detail IsNot Nothing Then
-                Name = Detail.Title
-                Unit = Detail.Unit
-                Sketch = Detail.Sketch
-                Shopname = Detail.ShopName
-                Products = Detail.Products
-                PriceValue = Detail.PriceValue
-                PageImages = Detail.PageImages
-                Description_Kv = Detail.Description
-                Description_Text = Detail.DescriptionText
-                Attributes = Detail.Attributes
+            Dim api As IApi = SingletonOtherObject(Of Api).Instance
+            Dim product As INF_Product = api.DetailSlover(html)
+            If product IsNot Nothing Then
+                Name = product.Title
+                Unit = product.Unit
+                Sketch = product.Sketch
+                Shopname = product.ShopName
+                Products = product.Products
+                PriceValue = product.PriceValue
+                PageImages = product.PageImages
+                Description_Kv = product.Description
+                Description_Text = product.DescriptionText
+                Attributes = product.Attributes
             End If
         End If
         ' This runs after either parser, so both branches feed the category from their Name
@@ -354,25 +354,25 @@ Public Class Detail
             ' The description URL is the text between the detailDesc marker and the first `";`
             ' after it.
             Dim url As String = html.Split({htmlSplit}, StringSplitOptions.None)(1).Split({Splitend}, StringSplitOptions.None)(0)
-            Dim pagehtmlss As String = GetHtml(url, Nothing, Nothing)
-            Dim srcxx As String = ""
-            Dim SRCS As String() = pagehtmlss.Split({srcsplit}, StringSplitOptions.None)
-            Dim ss As New System.Text.StringBuilder
-            For index = 1 To SRCS.Length - 1
-                srcxx = SRCS(index).Split({srcsplitend}, StringSplitOptions.None)(0)
+            Dim descHtml As String = GetHtml(url, Nothing, Nothing)
+            Dim src As String = ""
+            Dim srcParts As String() = descHtml.Split({srcsplit}, StringSplitOptions.None)
+            Dim joinedSrcs As New System.Text.StringBuilder
+            For index = 1 To srcParts.Length - 1
+                src = srcParts(index).Split({srcsplitend}, StringSplitOptions.None)(0)
                 ' No separator after the last source, so sources "a" and "b" give "a--b".
-                If index = SRCS.Length - 1 Then
-                    ss.Append(srcxx)
+                If index = srcParts.Length - 1 Then
+                    joinedSrcs.Append(src)
                 Else
-                    ss.Append(srcxx + "--")
+                    joinedSrcs.Append(src + "--")
                 End If
 
             Next
-            srcxx = ss.ToString
-            pagehtmlss = NoHTML(pagehtmlss)
+            src = joinedSrcs.ToString
+            descHtml = NoHTML(descHtml)
 
-            LSTResult.Add(srcxx)
-            LSTResult.Add(pagehtmlss)
+            LSTResult.Add(src)
+            LSTResult.Add(descHtml)
 
         End If
         Return LSTResult
@@ -384,8 +384,8 @@ Public Class Detail
 
         '名称
         If html.Contains(NameMatch) Then
-            Dim s1 = html.SplitEx(NameMatch, 1, StringSplitOptions.None)
-            Dim s2 = s1.Mid(">", "<")
+            Dim afterName = html.SplitEx(NameMatch, 1, StringSplitOptions.None)
+            Dim s2 = afterName.Mid(">", "<")
             Name = RemoveEscape_HTML(s2)
         End If
 
@@ -509,10 +509,10 @@ Public Class Detail
             End If
         End If
 
-        Const p = "var skuProducts="
-        If html.Contains(p) Then
+        Const SkuProductsMatch = "var skuProducts="
+        If html.Contains(SkuProductsMatch) Then
             '获取skuproduct集合
-            Dim skuproductjson = html.Mid(p, "];") & "]"
+            Dim skuproductjson = html.Mid(SkuProductsMatch, "];") & "]"
             ' The nested loops below rely on the skuAttr format shown in the SkuProduct
             ' comments, e.g. "14:29571#50cm;5:200010250": property ID, then value ID, then an
             ' optional "#" suffix.
@@ -651,14 +651,14 @@ Public Class Detail
     Public Function GetOrders(html As String) As Integer
         Dim OrderMatch = "id=""j-order-num"""
 
-        Dim ss As Sy.String
+        Dim afterOrder As Sy.String
         If html.Contains(OrderMatch) Then
-            ss = Split(html, OrderMatch)(1)
-            Dim sss = ss.Mid(">", "<")
+            afterOrder = Split(html, OrderMatch)(1)
+            Dim orderText = afterOrder.Mid(">", "<")
             ' All non-digits are removed, so "1,234 orders" gives 1234. If no digits are left,
             ' the count is 0.
-            Dim s3 As String = sss.RegReplace("[^0-9]+", "")
-            Return If(s3.Length > 0, CInt(s3), 0)
+            Dim digits As String = orderText.RegReplace("[^0-9]+", "")
+            Return If(digits.Length > 0, CInt(digits), 0)
         Else
             '应该是库存文件的
             Return -1
@@ -672,15 +672,15 @@ Public Class Detail
         Const PropertyListEnd = "</ul>"
         ' Returns an empty dictionary when the property list or its closing </ul> is missing.
         If html.Contains(PropertyListStart) Then
-            Dim ss = html.SplitEx(PropertyListStart, 1, StringSplitOptions.None)
-            If Not ss.Contains(PropertyListEnd) Then
+            Dim propertyList = html.SplitEx(PropertyListStart, 1, StringSplitOptions.None)
+            If Not propertyList.Contains(PropertyListEnd) Then
                 Return dic
             End If
-            ss = ss.SplitEx(PropertyListEnd, 0, StringSplitOptions.None)
+            propertyList = propertyList.SplitEx(PropertyListEnd, 0, StringSplitOptions.None)
             Const desclistssplit = "<span"
 
-            If ss.Contains(desclistssplit) Then
-                Dim desclistss = ss.Split({desclistssplit}, StringSplitOptions.RemoveEmptyEntries)
+            If propertyList.Contains(desclistssplit) Then
+                Dim desclistss = propertyList.Split({desclistssplit}, StringSplitOptions.RemoveEmptyEntries)
                 Dim RamKey As String = String.Empty
                 ' Spans alternate between name and value. Odd indexes set RamKey, and even
                 ' indexes store the value under it. Example: "Brand Name:" then "Foo" gives
