@@ -385,8 +385,7 @@ Public Class Detail
         '名称
         If html.Contains(NameMatch) Then
             Dim afterName = html.SplitEx(NameMatch, 1, StringSplitOptions.None)
-            Dim s2 = afterName.Mid(">", "<")
-            Name = RemoveEscape_HTML(s2)
+            Name = RemoveEscape_HTML(afterName.Mid(">", "<"))
         End If
 
         Dim cnTitleMatch As String = "name=""description"" content="""
@@ -398,8 +397,7 @@ Public Class Detail
         '多语言 
         If html.Contains(bigpic_json_match) Then
             Dim bigpic_json As Sy.String = html.Mid(bigpic_json_match, ";")
-            Dim bigpic_list = Deserialize(Of List(Of String))(bigpic_json)
-            PageImages = bigpic_list
+            PageImages = Deserialize(Of List(Of String))(bigpic_json)
         End If
 
         '默认首页图
@@ -462,9 +460,8 @@ Public Class Detail
                         ' lookups later.
                         For Each attvs In attrs.Split(stylevalue_flag, StringSplitOptions.None).Skip(1)
                             '单个属性值
-                            Dim attvsL = attvs
                             '属性值ID
-                            Dim stylevaluelistsvs = attvsL.SplitEx("""", 0, StringSplitOptions.None)
+                            Dim stylevaluelistsvs = attvs.SplitEx("""", 0, StringSplitOptions.None)
                             Dim stylevaluelistsvalue = ""
                             Dim stylevaluelistsvalue_flag = "<span>"
                             Dim stylevaluelistsvalue_flag1 = "</span>"
@@ -474,10 +471,10 @@ Public Class Detail
                             ' The value name comes from the <span> text first, then from the
                             ' title attribute. If neither is present, the page is written to a
                             ' debug file and an empty name is still added.
-                            If attvsL.Contains(stylevaluelistsvalue_flag) Then
-                                stylevaluelistsvalue = attvsL.Mid(stylevaluelistsvalue_flag, stylevaluelistsvalue_flag1)
-                            ElseIf attvsL.Contains(stylevaluelistsvalue_title) Then
-                                stylevaluelistsvalue = attvsL.Mid(stylevaluelistsvalue_title, stylevaluelistsvalue_title1)
+                            If attvs.Contains(stylevaluelistsvalue_flag) Then
+                                stylevaluelistsvalue = attvs.Mid(stylevaluelistsvalue_flag, stylevaluelistsvalue_flag1)
+                            ElseIf attvs.Contains(stylevaluelistsvalue_title) Then
+                                stylevaluelistsvalue = attvs.Mid(stylevaluelistsvalue_title, stylevaluelistsvalue_title1)
                             Else
                                 Sy.Debug.PrintHtmltoFile("NotFoundAttrValue", html, DetailUrl)
                             End If
@@ -492,15 +489,14 @@ Public Class Detail
                                 Dim bigpic = ""
                                 ' The value image comes from bigpic first, then from src, then
                                 ' from the page's first image.
-                                If attvsL.Contains(bigimagmatch) Then bigpic = attvsL.Mid(bigimagmatch, """") Else If attvsL.Contains(srcmach) Then bigpic = attvsL.Mid(srcmach, """") Else bigpic = firstimg
+                                If attvs.Contains(bigimagmatch) Then bigpic = attvs.Mid(bigimagmatch, """") Else If attvs.Contains(srcmach) Then bigpic = attvs.Mid(srcmach, """") Else bigpic = firstimg
                                 imgdic.Add(stylevaluelistsvs, bigpic)
                             End If
                         Next
 
                         ' Attributes.Count before the Add makes the first argument the
                         ' zero-based position of this group.
-                        Dim attr = New Inf_Collecting.Attribute(Attributes.Count, Style, stylevalueID, stylevaluelists.ToArray)
-                        Attributes.Add(attr)
+                        Attributes.Add(New Inf_Collecting.Attribute(Attributes.Count, Style, stylevalueID, stylevaluelists.ToArray))
                         allattrdic.Add(stylevalueID, _Dic_Attr)
 
                     End If
@@ -552,8 +548,7 @@ Public Class Detail
                                 ' the indexer throws KeyNotFoundException.
                                 Dim dic = allattrdic(key)
                                 If dic.ContainsKey(attrvalue) Then
-                                    Dim attrvvlue = dic(attrvalue)
-                                    attrList.Add(attrvvlue)
+                                    attrList.Add(dic(attrvalue))
                                 End If
                                 '颜色要求更高效果更好
                                 If key.Equals(imgcolorId) Then
@@ -571,9 +566,7 @@ Public Class Detail
                     ' This is assigned on every pass, so after the loop PriceValue holds the
                     ' last variant's price.
                     PriceValue = skuproductprice
-                    Dim prodx = New Inf_Collecting.VariantAttr(skuprod.skuAttr, attrList, Attributes, {img}.ToList, skuproductprice)
-
-                    prodlist.Add(prodx)
+                    prodlist.Add(New Inf_Collecting.VariantAttr(skuprod.skuAttr, attrList, Attributes, {img}.ToList, skuproductprice))
                 Next
                 Products = prodlist
             End If
@@ -581,8 +574,7 @@ Public Class Detail
         Const CURRENTMatch = ".currencySymbol="""
         ' The currency comes from the page symbol and replaces any Unit set earlier.
         If html.Contains(CURRENTMatch) Then
-            Dim ss1 = html.Mid(CURRENTMatch, """")
-            Unit = SingletonOtherObject(Of Cls_DefaultProperty).Instance.GetUnit(ss1)
+            Unit = SingletonOtherObject(Of Cls_DefaultProperty).Instance.GetUnit(html.Mid(CURRENTMatch, """"))
         End If
 
     End Sub
