@@ -52,9 +52,9 @@ namespace Imp_AliExpress
             string jsonHtml = (string)subHtml.Split(new string[] { KeyJson }, StringSplitOptions.None)[1].Before(KeyJsonEnd) + "}";
 
             // Returns null on bad JSON instead of throwing, so the check below catches it.
-            var obj = JsonObject.DeserializeSafety<ProductJson>(jsonHtml);
+            var data = JsonObject.DeserializeSafety<ProductJson>(jsonHtml);
 
-            if (obj == null)
+            if (data == null)
             {
                 Debug.PrintHtmltoFile("AliExpress:GetDetail_JsonToClass_Error", jsonHtml, "");
 
@@ -63,68 +63,68 @@ namespace Imp_AliExpress
 
             // A page whose data has no title section yields a placeholder product rather than
             // null.
-            if (obj.titleModule != null)
+            if (data.titleModule != null)
             {
-                var title = obj.titleModule.subject;
+                var title = data.titleModule.subject;
                 // Reads commonModule without a null check, so a title section without a common
                 // section throws here.
-                var pid = obj.commonModule.productId.ToString();
+                var pid = data.commonModule.productId.ToString();
 
                 var price = Mod_Global.NotFound;
                 UnitEnum unit = 0;
-                var pm = obj.priceModule;
-                if (pm != null)
+                var priceModule = data.priceModule;
+                if (priceModule != null)
                 {
                     // The activity price wins over the regular one; when neither is present the
                     // price stays NotFound and the unit 0.
-                    ProductJson.Amount pa = pm.maxActivityAmount ?? pm.maxAmount;
-                    if (pa != null)
+                    ProductJson.Amount amount = priceModule.maxActivityAmount ?? priceModule.maxAmount;
+                    if (amount != null)
                     {
-                        price = pa.value.ToString();
-                        unit = Cls_DefaultProperty.Instance.GetUnit(pa.currency);
+                        price = amount.value.ToString();
+                        unit = Cls_DefaultProperty.Instance.GetUnit(amount.currency);
                     }
                 }
                 string sketch = Mod_Global.NotFound;
 
-                var shopName = obj.storeModule?.storeName;
+                var shopName = data.storeModule?.storeName;
 
                 List<Attribute> attributes = null;
 
-                List<string> PageImages = obj.imageModule?.imagePathList;
+                List<string> PageImages = data.imageModule?.imagePathList;
 
-                List<Inf_Collecting.VariantAttr> vas = null;
+                List<Inf_Collecting.VariantAttr> variants = null;
 
-                var sm = obj.skuModule;
-                if (sm != null)
+                var skuModule = data.skuModule;
+                if (skuModule != null)
                 {
-                    List<ProductJson.SkuModule.ProductSKUPropertyListItem> pslis = sm.productSKUPropertyList;
-                    if (pslis != null)
+                    List<ProductJson.SkuModule.ProductSKUPropertyListItem> propertyList = skuModule.productSKUPropertyList;
+                    if (propertyList != null)
                     {
                         attributes = new List<Attribute>();
                         List<string> imgs = new List<string>();
 
-                        foreach (var psli in pslis)
+                        foreach (var property in propertyList)
                         {
-                            var name = psli.skuPropertyName;
+                            var name = property.skuPropertyName;
                             // order is an int, so this string is never empty and only the name
                             // decides below.
-                            var orders = psli.order.ToString();
-                            List<string> orderS = new List<string>();
+                            var order = property.order.ToString();
+                            List<string> values = new List<string>();
                             // Images of option values are gathered so they can serve as page
                             // images when the page lists none.
-                            foreach (ProductJson.SkuModule.ProductSKUPropertyListItem.SkuPropertyValuesItem sp in psli.skuPropertyValues)
+                            foreach (ProductJson.SkuModule.ProductSKUPropertyListItem.SkuPropertyValuesItem value in property.skuPropertyValues)
                             {
-                                orderS.Add(sp.propertyValueDisplayName);
-                                if (sp.skuPropertyImagePath != null)
-                                    imgs.Add(sp.skuPropertyImagePath);
+                                values.Add(value.propertyValueDisplayName);
+                                if (value.skuPropertyImagePath != null)
+                                    imgs.Add(value.skuPropertyImagePath);
                             }
-                            if (!string.IsNullOrEmpty(name) && !string.IsNullOrEmpty(orders))
+                            if (!string.IsNullOrEmpty(name) && !string.IsNullOrEmpty(order))
                             {
-                                if (orderS.Count > 0)
+                                if (values.Count > 0)
                                 {
                                     // The attribute index is its position in the list, so skipped
                                     // groups leave no gaps.
-                                    Attribute attribute = new Attribute(attributes.Count, name, orders, orderS.ToArray());
+                                    Attribute attribute = new Attribute(attributes.Count, name, order, values.ToArray());
                                     attributes.Add(attribute);
                                 }
                             }
@@ -133,43 +133,43 @@ namespace Imp_AliExpress
                         // that list is absent.
                         PageImages = PageImages ?? imgs;
                     }
-                    List<ProductJson.SkuModule.SkuPriceListItem> spl = sm.skuPriceList;
-                    if (spl != null)
+                    List<ProductJson.SkuModule.SkuPriceListItem> priceList = skuModule.skuPriceList;
+                    if (priceList != null)
                     {
-                        vas = new List<VariantAttr>();
-                        foreach (ProductJson.SkuModule.SkuPriceListItem v in spl)
+                        variants = new List<VariantAttr>();
+                        foreach (ProductJson.SkuModule.SkuPriceListItem sku in priceList)
                         {
-                            string pms = v.skuPropIds;
-                            ProductJson.Amount pa = v.skuVal.skuActivityAmount ?? v.skuVal.skuAmount;
-                            string prices = pa?.value.ToString() ?? Mod_Global.NotFound;
+                            string propIds = sku.skuPropIds;
+                            ProductJson.Amount amount = sku.skuVal.skuActivityAmount ?? sku.skuVal.skuAmount;
+                            string skuPrice = amount?.value.ToString() ?? Mod_Global.NotFound;
                             char CharAttr = ',';
-                            if (pms.Length > 0)
+                            if (propIds.Length > 0)
                             {
 
-                                string[] pmsArr = pms.Split(CharAttr);
+                                string[] propIdArr = propIds.Split(CharAttr);
                                 // Only variants naming exactly one value per option group are
                                 // kept; others are skipped quietly.
-                                if (pmsArr.Length == pslis.Count)
+                                if (propIdArr.Length == propertyList.Count)
                                 {
                                     List<string> attrValues = new List<string>();
                                     // The first page image is the fallback picture for a variant
                                     // whose options have no images.
                                     string defImg = Convert.ToBoolean(PageImages?.Count) ? PageImages[0] : "";
-                                    List<string> Imgs = new List<string>();
-                                    for (int i = 0; i < pmsArr.Length; i++)
+                                    List<string> variantImages = new List<string>();
+                                    for (int i = 0; i < propIdArr.Length; i++)
                                     {
-                                        var attrValueId = pmsArr[i];
+                                        var attrValueId = propIdArr[i];
 
                                         // Position i in skuPropIds maps to option group i; an id
                                         // missing from that group throws KeyNotFoundException.
-                                        var AttrValueItem = pslis[i].AttrValues[long.Parse(attrValueId)];
+                                        var AttrValueItem = propertyList[i].AttrValues[long.Parse(attrValueId)];
 
                                         attrValues.Add(AttrValueItem.propertyValueDisplayName);
                                         if (AttrValueItem.skuPropertyImagePath != null)
-                                            Imgs.Add(AttrValueItem.skuPropertyImagePath);
+                                            variantImages.Add(AttrValueItem.skuPropertyImagePath);
                                     }
-                                    vas.Add(new VariantAttr(pid, attrValues, attributes,
-                                        Imgs.Count > 0 ? Imgs : new List<string>() { defImg }, prices));
+                                    variants.Add(new VariantAttr(pid, attrValues, attributes,
+                                        variantImages.Count > 0 ? variantImages : new List<string>() { defImg }, skuPrice));
                                 }
                             }
                         }
@@ -177,10 +177,10 @@ namespace Imp_AliExpress
                 }
 
                 Dictionary<string, string> description = null;
-                if (obj.specsModule != null && obj.specsModule.props != null)
+                if (data.specsModule != null && data.specsModule.props != null)
                 {
                     description = new Dictionary<string, string>();
-                    foreach (var prop in obj.specsModule.props)
+                    foreach (var prop in data.specsModule.props)
                     {
                         // Only the first value of a repeated specification name is kept.
                         if (!description.ContainsKey(prop.AttrName))
@@ -189,11 +189,11 @@ namespace Imp_AliExpress
                 }
 
                 var descriptiontext = "";
-                if (obj.pageModule != null)
+                if (data.pageModule != null)
                 {
-                    descriptiontext = obj.pageModule.description ?? "";
+                    descriptiontext = data.pageModule.description ?? "";
                 }
-                return new Product(shopName, title, pid, price, attributes, unit, sketch, PageImages, vas, description, descriptiontext);
+                return new Product(shopName, title, pid, price, attributes, unit, sketch, PageImages, variants, description, descriptiontext);
             }
             else
             {

@@ -12,7 +12,7 @@ namespace Imp_AliExpress
         /// are passed through unchanged.
         /// </summary>
         public Product(string shopName, string title, string pID, string priceValue, List<Attribute> attributes, UnitEnum unit
-            , string sketch, List<string> pageImages, List<VariantAttr> pro, Dictionary<string, string> description, string descriptiontext)
+            , string sketch, List<string> pageImages, List<VariantAttr> variants, Dictionary<string, string> description, string descriptiontext)
         {
             this.ShopName = shopName;
             this.Title = title;
@@ -23,7 +23,7 @@ namespace Imp_AliExpress
             this.Sketch = sketch;
             this.PageImages = pageImages;
             // Variants are stored in the Products property.
-            this.Products = pro;
+            this.Products = variants;
             this.Description = description;
             this.DescriptionText = descriptiontext;
         }

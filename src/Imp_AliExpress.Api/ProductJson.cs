@@ -63,23 +63,23 @@ namespace Imp_AliExpress
                     {
                         // Built once on first read, so values added to skuPropertyValues
                         // afterwards are not seen.
-                        if (_skuPropertyValues == null)
+                        if (_attrValues == null)
                         {
-                            _skuPropertyValues = new Dictionary<long, SkuPropertyValuesItem>();
+                            _attrValues = new Dictionary<long, SkuPropertyValuesItem>();
                             if (skuPropertyValues != null)
                             {
-                                foreach (var d in skuPropertyValues)
+                                foreach (var value in skuPropertyValues)
                                 {
                                     // Add throws on a repeated id, so two values with the same
                                     // long id in one group make the first read fail.
-                                    _skuPropertyValues.Add(d.propertyValueIdLong, d);
+                                    _attrValues.Add(value.propertyValueIdLong, value);
                                 }
                             }
                         }
-                        return _skuPropertyValues;
+                        return _attrValues;
                     }
                 }
-                Dictionary<long, SkuPropertyValuesItem> _skuPropertyValues;
+                Dictionary<long, SkuPropertyValuesItem> _attrValues;
                 public class SkuPropertyValuesItem
                 {
                     public string propertyValueDisplayName { get; set; }
