@@ -124,8 +124,7 @@ namespace Imp_AliExpress
                                 {
                                     // The attribute index is its position in the list, so skipped
                                     // groups leave no gaps.
-                                    Attribute attribute = new Attribute(attributes.Count, name, order, values.ToArray());
-                                    attributes.Add(attribute);
+                                    attributes.Add(new Attribute(attributes.Count, name, order, values.ToArray()));
                                 }
                             }
                         }
@@ -247,8 +246,7 @@ namespace Imp_AliExpress
                             // Protocol-relative links, such as "//host/item", become absolute by
                             // adding "https:".
                             if (!aItemUrls.Contains("https:")) aItemUrls = "https:" + aItemUrls;
-                            var detail = new DetailSimple(aItemTitles, aProductIds, aStoreNames, aItemUrls);
-                            Datas.Add(detail);
+                            Datas.Add(new DetailSimple(aItemTitles, aProductIds, aStoreNames, aItemUrls));
                         }
                     }
                     break;
