@@ -71,12 +71,12 @@ namespace Imp_AliExpress
                 var pid = data.commonModule.productId.ToString();
 
                 var price = Mod_Global.NotFound;
-                UnitEnum unit = 0;
+                UnitEnum unit = UnitEnum.Unknow;
                 var priceModule = data.priceModule;
                 if (priceModule != null)
                 {
                     // The activity price wins over the regular one; when neither is present the
-                    // price stays NotFound and the unit 0.
+                    // price stays NotFound and the unit Unknow.
                     ProductJson.Amount amount = priceModule.maxActivityAmount ?? priceModule.maxAmount;
                     if (amount != null)
                     {
@@ -197,7 +197,7 @@ namespace Imp_AliExpress
             else
             {
                 // Fixed placeholder for a page whose data has no title section.
-                return new Product("", "Page Not Found", "", "", null, 0, "", null, null, null, "");
+                return new Product("", "Page Not Found", "", "", null, UnitEnum.Unknow, "", null, null, null, "");
             }
         }
 
