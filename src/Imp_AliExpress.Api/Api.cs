@@ -233,20 +233,20 @@ namespace Imp_AliExpress
                     for (var j = 1; j < stringLists.Count; j++)
                     {
                         Sy.String ProPage = stringLists[j];
-                        var aItemUrls = GetValue(ProPage, "\"productDetailUrl\":\"", "\"");
-                        var aItemTitles = GetValue(ProPage, "\"title\":\"", "\"");
-                        var aProductIds = GetValue(ProPage, "\"productId\":", ",");
-                        var aStoreNames = GetValue(ProPage, "\"storeName\":\"", "\"");
+                        var aItemUrl = GetValue(ProPage, "\"productDetailUrl\":\"", "\"");
+                        var aItemTitle = GetValue(ProPage, "\"title\":\"", "\"");
+                        var aProductId = GetValue(ProPage, "\"productId\":", ",");
+                        var aStoreName = GetValue(ProPage, "\"storeName\":\"", "\"");
 
                         // A product is kept only when all four fields were found and are
                         // non-empty.
-                        if (!string.IsNullOrEmpty(aItemUrls) && !string.IsNullOrEmpty(aItemTitles) && !string.IsNullOrEmpty(aProductIds)
-                            && !string.IsNullOrEmpty(aStoreNames))
+                        if (!string.IsNullOrEmpty(aItemUrl) && !string.IsNullOrEmpty(aItemTitle) && !string.IsNullOrEmpty(aProductId)
+                            && !string.IsNullOrEmpty(aStoreName))
                         {
                             // Protocol-relative links, such as "//host/item", become absolute by
                             // adding "https:".
-                            if (!aItemUrls.Contains("https:")) aItemUrls = "https:" + aItemUrls;
-                            Datas.Add(new DetailSimple(aItemTitles, aProductIds, aStoreNames, aItemUrls));
+                            if (!aItemUrl.Contains("https:")) aItemUrl = "https:" + aItemUrl;
+                            Datas.Add(new DetailSimple(aItemTitle, aProductId, aStoreName, aItemUrl));
                         }
                     }
                     break;
