@@ -62,12 +62,12 @@ namespace Imp_Ali88
                         // as found.
                         if (Ajax.ContainsAll(new string[] { "asyncCount=", "startIndex=" }))
                         {
-                            string start = (string)Ajax.Mid("asyncCount=", "&");
-                            string end = (string)Ajax.Mid("startIndex=", "&");
+                            string asyncCount = (string)Ajax.Mid("asyncCount=", "&");
+                            string startIndex = (string)Ajax.Mid("startIndex=", "&");
                             // RegReplace treats the old text as a pattern, so a captured value
                             // holding regex characters may not match as written.
-                            Ajax = Ajax.RegReplace((Sy.String)("asyncCount=" + start), (Sy.String)"asyncCount=60");
-                            Ajax = Ajax.RegReplace((Sy.String)("startIndex=" + end), (Sy.String)"startIndex=0");
+                            Ajax = Ajax.RegReplace((Sy.String)("asyncCount=" + asyncCount), (Sy.String)"asyncCount=60");
+                            Ajax = Ajax.RegReplace((Sy.String)("startIndex=" + startIndex), (Sy.String)"startIndex=0");
                         }
 
                         Sy.String AjaxPage = (Sy.String)Global_Fun.GetHtml((string)Ajax, null, null);
@@ -85,24 +85,24 @@ namespace Imp_Ali88
             {
                 #region 获得html中子串集合
                 Sy.String CataHtml = (Sy.String)ListPage;
-                Sy.String[] slit = CataHtml.Split(SpliterCataOne, StringSplitOptions.None);
+                Sy.String[] cards = CataHtml.Split(SpliterCataOne, StringSplitOptions.None);
                 #endregion
 
                 #region 拼接出Product对象
                 // Index 0 is the text before the first card marker and holds no product, so the
                 // loop starts at 1. The card-layout and GetProduct loops below skip a card when
                 // any of its fields is missing.
-                for (int i = 1; i < slit.Length; i++)
+                for (int i = 1; i < cards.Length; i++)
                 {
-                    string Funzh = GetElement((string)slit[i], "<div class=\"offer-title\">", "</div>");
+                    string Title = GetElement((string)cards[i], "<div class=\"offer-title\">", "</div>");
                     // The currency sign and the number are joined, so if either span is missing
                     // the other is still used alone.
-                    string Price = GetElement((string)slit[i], "<span class=\"price-sign\">", "</span>") + GetElement((string)slit[i], "<span class=\"alife-bc-uc-number\">", "</span>");
-                    string Url = GetElement((string)slit[i], "<a href=\"", "\"");
+                    string Price = GetElement((string)cards[i], "<span class=\"price-sign\">", "</span>") + GetElement((string)cards[i], "<span class=\"alife-bc-uc-number\">", "</span>");
+                    string Url = GetElement((string)cards[i], "<a href=\"", "\"");
                     //将信息添加到Product对象中
-                    if (!string.IsNullOrEmpty(Funzh) && !string.IsNullOrEmpty(Price) && !string.IsNullOrEmpty(Url))
+                    if (!string.IsNullOrEmpty(Title) && !string.IsNullOrEmpty(Price) && !string.IsNullOrEmpty(Url))
                     {
-                        Products.Add(new Product(Funzh, Price, Url));
+                        Products.Add(new Product(Title, Price, Url));
                     }
                 }
                 #endregion
@@ -169,9 +169,9 @@ namespace Imp_Ali88
             }
         }
 
-        private void GetAjaxProduct(string AjaxHtml, string SpliterCataOne, List<Inf_Ali88.INF_Product> Products)
+        private void GetAjaxProduct(string AjaxHtml, string SpliterFirst, List<Inf_Ali88.INF_Product> Products)
         {
-            List<string> list = AjaxHtml.Split(new string[] { SpliterCataOne }, StringSplitOptions.None).ToList();
+            List<string> list = AjaxHtml.Split(new string[] { SpliterFirst }, StringSplitOptions.None).ToList();
             for (int i = 1; i < list.Count; i++)
             {
                 string url = GetElement(list[i], "\"eurl\":\"", "\"");
