@@ -146,8 +146,7 @@ namespace Imp_Ali88
                 //将信息添加到Product对象中
                 if (!string.IsNullOrEmpty(url) && !string.IsNullOrEmpty(name) && !string.IsNullOrEmpty(price))
                 {
-                    Product product = new Product(name, price, url);
-                    Products.Add(product);
+                    Products.Add(new Product(name, price, url));
                 }
             }
         }
@@ -160,8 +159,7 @@ namespace Imp_Ali88
         {
             if (CutPage != null && CutPage.Contains(SpliterStart) && CutPage.Contains(SpliterEnd))
             {
-                string Wantted = (string)new Sy.String(CutPage).Mid(SpliterStart, SpliterEnd);
-                return Wantted;
+                return (string)new Sy.String(CutPage).Mid(SpliterStart, SpliterEnd);
             }
             else
             {
