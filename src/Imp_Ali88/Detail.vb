@@ -743,23 +743,23 @@ Public Class Detail
                 ' Each ladder segment becomes "label:" followed by its span texts joined with
                 ' no separator. Segment 0, the text before the first ladder, is skipped.
                 If tmpHtml.Contains(mRightStyle2) Then
-                    Dim items1 As String() = tmpHtml.Split(New String() {mRightStyle2}, StringSplitOptions.RemoveEmptyEntries)
-                    For i As Integer = 1 To items1.Length - 1
-                        Dim mString4 = items1(i)
-                        If (mString4.Contains(">")) Then
-                            Dim mString5 = mString4.Split(New String() {">"}, StringSplitOptions.RemoveEmptyEntries)(1)
-                            If (mString5.Contains("<")) Then
-                                mString5 = mString5.Split(New String() {"<"}, StringSplitOptions.RemoveEmptyEntries)(0)
-                                If mString4.Contains("<span") Then
-                                    Dim mArry = mString4.Split(New String() {"<span"}, StringSplitOptions.RemoveEmptyEntries)
-                                    Dim mList1 = New List(Of String)
-                                    For j = 1 To mArry.Length - 1
-                                        Dim msg1 = Sy.Text.Encode.RemoveEscape_HTML(mArry(j))
-                                        If msg1.Contains(">") And msg1.Contains("<") Then
-                                            mList1.Add(StrMid(msg1, ">", "<").Trim)
+                    Dim ladders As String() = tmpHtml.Split(New String() {mRightStyle2}, StringSplitOptions.RemoveEmptyEntries)
+                    For i As Integer = 1 To ladders.Length - 1
+                        Dim ladder = ladders(i)
+                        If (ladder.Contains(">")) Then
+                            Dim label = ladder.Split(New String() {">"}, StringSplitOptions.RemoveEmptyEntries)(1)
+                            If (label.Contains("<")) Then
+                                label = label.Split(New String() {"<"}, StringSplitOptions.RemoveEmptyEntries)(0)
+                                If ladder.Contains("<span") Then
+                                    Dim spans = ladder.Split(New String() {"<span"}, StringSplitOptions.RemoveEmptyEntries)
+                                    Dim spanTexts = New List(Of String)
+                                    For j = 1 To spans.Length - 1
+                                        Dim span = Sy.Text.Encode.RemoveEscape_HTML(spans(j))
+                                        If span.Contains(">") And span.Contains("<") Then
+                                            spanTexts.Add(StrMid(span, ">", "<").Trim)
                                         End If
                                     Next
-                                    lst.Add(mString5 + ":" + String.Join("", mList1.ToArray))
+                                    lst.Add(label + ":" + String.Join("", spanTexts.ToArray))
                                 End If
                             End If
 
@@ -767,21 +767,21 @@ Public Class Detail
                     Next
                 ElseIf tmpHtml.Contains(mLeftStyle2) Then
                     Dim items As String() = tmpHtml.Split(New String() {mLeftStyle2}, StringSplitOptions.RemoveEmptyEntries)
-                    Dim mDex As String = ""
+                    Dim currencySign As String = ""
                     For i As Integer = 1 To items.Length - 1
-                        Dim mStr = items(i)
+                        Dim tier = items(i)
 
-                        If mStr.Contains("&yen;") Or mStr.Contains("¥") Then
-                            mDex = "¥"
+                        If tier.Contains("&yen;") Or tier.Contains("¥") Then
+                            currencySign = "¥"
 
                         End If
 
-                        If mStr.Contains("""}'>") Then
+                        If tier.Contains("""}'>") Then
                             ' For example, begin":"1","price":"5.00 becomes
-                            ' begin:1,price:¥5.00 once a yen sign has been seen. mDex is not
-                            ' reset, so every later tier also gets the sign.
-                            mStr = mStr.Split(New String() {"""}'>"}, StringSplitOptions.RemoveEmptyEntries)(0).Replace(""":""", ":").Replace(""",""", ",").Replace("price:", "price:" + mDex).Trim
-                            lst.Add(mStr)
+                            ' begin:1,price:¥5.00 once a yen sign has been seen. currencySign is
+                            ' not reset, so every later tier also gets the sign.
+                            tier = tier.Split(New String() {"""}'>"}, StringSplitOptions.RemoveEmptyEntries)(0).Replace(""":""", ":").Replace(""",""", ",").Replace("price:", "price:" + currencySign).Trim
+                            lst.Add(tier)
                         End If
                     Next
                 Else
@@ -790,24 +790,24 @@ Public Class Detail
                     If tmpHtml.Contains("ladder-1-1") Then
                         Dim items As String() = tmpHtml.Split(New String() {"ladder-1-1"}, StringSplitOptions.RemoveEmptyEntries)
                         For i As Integer = 1 To items.Length - 1
-                            Dim mString As String = items(i)
-                            If (mString.Contains(">")) Then
-                                Dim mString6 As String
-                                If (mString.Contains("fd-cny")) Then
-                                    mString6 = "价格"
+                            Dim ladder As String = items(i)
+                            If (ladder.Contains(">")) Then
+                                Dim label As String
+                                If (ladder.Contains("fd-cny")) Then
+                                    label = "价格"
                                 Else
-                                    mString6 = "起始量"
+                                    label = "起始量"
                                 End If
-                                If mString.Contains("<span") Then
-                                    Dim mStringArry = mString.Split(New String() {"<span"}, StringSplitOptions.RemoveEmptyEntries)
-                                    Dim mList3 = New List(Of String)
-                                    For t = 1 To mStringArry.Length - 1
-                                        Dim msg1 = Sy.Text.Encode.RemoveEscape_HTML(mStringArry(t))
-                                        If msg1.Contains(">") And msg1.Contains("<") Then
-                                            mList3.Add(StrMid(msg1, ">", "<").Trim)
+                                If ladder.Contains("<span") Then
+                                    Dim spans = ladder.Split(New String() {"<span"}, StringSplitOptions.RemoveEmptyEntries)
+                                    Dim spanTexts = New List(Of String)
+                                    For t = 1 To spans.Length - 1
+                                        Dim span = Sy.Text.Encode.RemoveEscape_HTML(spans(t))
+                                        If span.Contains(">") And span.Contains("<") Then
+                                            spanTexts.Add(StrMid(span, ">", "<").Trim)
                                         End If
                                     Next
-                                    lst.Add(mString6 + ":" + String.Join("", mList3.ToArray))
+                                    lst.Add(label + ":" + String.Join("", spanTexts.ToArray))
                                 End If
                             End If
                         Next
@@ -820,52 +820,52 @@ Public Class Detail
 
             If tmpHtml.Contains(mRightStyle4) Then
                 tmpHtml = tmpHtml.Split(New String() {mRightStyle4}, StringSplitOptions.RemoveEmptyEntries)(0)
-                Dim mString As String = "d-header"
-                Dim mList = tmpHtml.Split(New String() {mString}, StringSplitOptions.RemoveEmptyEntries)
-                For i As Integer = 1 To mList.Length - 1
-                    Dim mStr = mList(i)
-                    If (mStr.Contains(">") And mStr.Contains("<")) Then
-                        Dim mString4 = mStr.Split(New String() {">"}, StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {"<"}, StringSplitOptions.None)(0).Replace(Chr(10), "").Trim
-                        Dim mList2 = New List(Of String)
+                Dim headerKey As String = "d-header"
+                Dim rows = tmpHtml.Split(New String() {headerKey}, StringSplitOptions.RemoveEmptyEntries)
+                For i As Integer = 1 To rows.Length - 1
+                    Dim row = rows(i)
+                    If (row.Contains(">") And row.Contains("<")) Then
+                        Dim label = row.Split(New String() {">"}, StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {"<"}, StringSplitOptions.None)(0).Replace(Chr(10), "").Trim
+                        Dim texts = New List(Of String)
                         ' The 起批量 row is read only when it has exactly one span. The text
                         ' before the span is followed by the span's text, so "≥2" and "件" give
                         ' "起批量:≥2件". Other rows concatenate all span texts. Rows that yield
                         ' nothing are dropped.
-                        If mStr.Contains("<span") And mString4 = "起批量" Then
-                            Dim mArry = mStr.Split(New String() {"<span"}, StringSplitOptions.RemoveEmptyEntries)
-                            If mArry.Length = 2 Then
-                                Dim mString5 As String = mArry(0).Substring(mArry(0).LastIndexOf(">") + 1).Replace(Chr(10), "").Trim
-                                mList2.Add(mString5)
-                                Dim mString6 As String = mArry(1)
-                                If mString6.Contains(">") And mString6.Contains("<") Then
-                                    mString6 = mString6.Split(New String() {">"}, StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {"<"}, StringSplitOptions.None)(0).Replace(Chr(10), "").Trim
-                                    mList2.Add(mString6)
+                        If row.Contains("<span") And label = "起批量" Then
+                            Dim spans = row.Split(New String() {"<span"}, StringSplitOptions.RemoveEmptyEntries)
+                            If spans.Length = 2 Then
+                                Dim before As String = spans(0).Substring(spans(0).LastIndexOf(">") + 1).Replace(Chr(10), "").Trim
+                                texts.Add(before)
+                                Dim span As String = spans(1)
+                                If span.Contains(">") And span.Contains("<") Then
+                                    span = span.Split(New String() {">"}, StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {"<"}, StringSplitOptions.None)(0).Replace(Chr(10), "").Trim
+                                    texts.Add(span)
                                 End If
                             End If
-                        ElseIf mStr.Contains("<span") Then
-                            Dim mArry = mStr.Split(New String() {"<span"}, StringSplitOptions.RemoveEmptyEntries)
-                            For j = 1 To mArry.Length - 1
-                                Dim mString5 = Sy.Text.Encode.RemoveEscape_HTML(mArry(j))
-                                If mString5.Contains(">") And mString5.Contains("<") Then
-                                    mString5 = mString5.Split(New String() {">"}, StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {"<"}, StringSplitOptions.None)(0).Replace(Chr(10), "").Trim
-                                    mList2.Add(mString5)
+                        ElseIf row.Contains("<span") Then
+                            Dim spans = row.Split(New String() {"<span"}, StringSplitOptions.RemoveEmptyEntries)
+                            For j = 1 To spans.Length - 1
+                                Dim span = Sy.Text.Encode.RemoveEscape_HTML(spans(j))
+                                If span.Contains(">") And span.Contains("<") Then
+                                    span = span.Split(New String() {">"}, StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {"<"}, StringSplitOptions.None)(0).Replace(Chr(10), "").Trim
+                                    texts.Add(span)
                                 End If
                             Next
                         End If
-                        If mList2.Count > 0 Then
-                            lst.Add(mString4 + ":" + String.Join("", mList2))
+                        If texts.Count > 0 Then
+                            lst.Add(label + ":" + String.Join("", texts))
                         End If
                     End If
                 Next
             End If
         ElseIf html.Contains(mLeftStyle3) Then
-            Dim mString1 As Sy.String = html
-            Dim mList = mString1.Split(mLeftStyle3, StringSplitOptions.None)
-            For i As Integer = 1 To mList.Length - 1
-                Dim mStr As Sy.String = mList(i)
+            Dim pageHtml As Sy.String = html
+            Dim priceSpans = pageHtml.Split(mLeftStyle3, StringSplitOptions.None)
+            For i As Integer = 1 To priceSpans.Length - 1
+                Dim priceSpan As Sy.String = priceSpans(i)
                 ' One entry is added per price-num span: the text between its first ">" and
                 ' the next "<".
-                lst.Add(mStr.Mid(">", "<"))
+                lst.Add(priceSpan.Mid(">", "<"))
             Next
         Else
             Sy.Debug.PrintHtmltoFile("Ali1688_GetPrice", html, "")
