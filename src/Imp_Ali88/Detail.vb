@@ -556,25 +556,25 @@ Public Class Detail
         ''' Nothing rather than an empty list when neither field yields text.
         ''' </summary>
         Public Function GetPrice() As List(Of String)
-            Dim l As New List(Of String)
+            Dim prices As New List(Of String)
             If Not displayPrice Is Nothing Then
                 If displayPrice.Contains("-") Then
-                    l.AddRange(displayPrice.Split("-"c))
+                    prices.AddRange(displayPrice.Split("-"c))
                 ElseIf displayPrice.Length > 0 Then
-                    l.Add(displayPrice)
+                    prices.Add(displayPrice)
                 End If
             End If
             If Not promotionDisplayPrice Is Nothing Then
                 If promotionDisplayPrice.Contains("-") Then
-                    l.AddRange(promotionDisplayPrice.Split("-"c))
+                    prices.AddRange(promotionDisplayPrice.Split("-"c))
                 ElseIf promotionDisplayPrice.Length > 0 Then
-                    l.Add(promotionDisplayPrice)
+                    prices.Add(promotionDisplayPrice)
                 End If
             End If
-            If l.Count = 0 Then
+            If prices.Count = 0 Then
                 Return Nothing
             End If
-            Return l
+            Return prices
         End Function
     End Class
 
@@ -679,17 +679,17 @@ Public Class Detail
     ''' </summary>
     Private Function GetDetail_Description_China(ByVal html As Sy.String) As Dictionary(Of String, String)
         Dim KeyWords As String() = {"id=""mod-detail-attributes""", "id=""Mod-detail-attributes"""}
-        Dim s As New Dictionary(Of String, String)
+        Dim descKv As New Dictionary(Of String, String)
         If html.ContainsOne(KeyWords) Then
             Dim items As Sy.String() = html.SplitEx(KeyWords, 1, StringSplitOptions.None).Mid("<table", "</table>").Split("<td", StringSplitOptions.None)
             Dim key As String = Nothing
             For i As Integer = 1 To items.Length - 1
                 Dim value As String = Sy.Text.Encode.RemoveEscape_HTML(items(i).SplitEx(">", 1, StringSplitOptions.None).SplitEx("<", 0, StringSplitOptions.None))
                 If i Mod 2 = 0 Then
-                    If s.ContainsKey(key) Then
-                        s(key) &= String.Format(",{0}", value)
+                    If descKv.ContainsKey(key) Then
+                        descKv(key) &= String.Format(",{0}", value)
                     Else
-                        s.Add(key, value)
+                        descKv.Add(key, value)
                     End If
                 Else
                     key = value
@@ -698,7 +698,7 @@ Public Class Detail
         Else
             Sy.Debug.PrintHtmltoFile("Ali1688_GetDesc", html, "")
         End If
-        Return s
+        Return descKv
     End Function
 
     ''' <summary>
