@@ -103,7 +103,7 @@ namespace Imp_Amazon
         }
 
         #region INF_Detail_Property
-        [SQLEnumKey(0)]
+        [SQLEnumKey(SQLKey.Task)]
         public Model_Task Task { get; set; }
         [NonSQL]
         [UIAdapter("价格", Width = 80)]
