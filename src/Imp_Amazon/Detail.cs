@@ -257,7 +257,7 @@ namespace Imp_Amazon
             {
                 if (html.Contains(PriceStart))
                 {
-                    PriceText = ((Sy.String)html.After(PriceStart)).Mid(">", "<").Trim();
+                    PriceText = html.After(PriceStart).Mid(">", "<").Trim();
                     if (PriceText.Length > 0) break;
                 }
             }
@@ -276,7 +276,7 @@ namespace Imp_Amazon
             {
                 if (html.Contains(ShopStart))
                 {
-                    Shopname = Encode.RemoveEscape_HTML(((Sy.String)html.After(ShopStart)).Mid(">", "<").Trim());
+                    Shopname = Encode.RemoveEscape_HTML(html.After(ShopStart).Mid(">", "<").Trim());
                     break;
                 }
             }
@@ -285,7 +285,7 @@ namespace Imp_Amazon
             string BulletStart = "id=\"feature-bullets\"";
             if (html.Contains(BulletStart))
             {
-                Sy.String Bullets = ((Sy.String)html.After(BulletStart)).Mid("<ul", "</ul>");
+                Sy.String Bullets = html.After(BulletStart).Mid("<ul", "</ul>");
                 var lines = Bullets.Split("<li").Skip(1)
                     .Select(li => Encode.RemoveEscape_HTML(Html.RemoveTag("<li" + li).Trim()))
                     .Where(li => li.Length > 0);
@@ -298,8 +298,8 @@ namespace Imp_Amazon
             {
                 if (row.ContainsAll("prodDetSectionEntry", "prodDetAttrValue"))
                 {
-                    string key = Encode.RemoveEscape_HTML(((Sy.String)row.After("prodDetSectionEntry")).Mid(">", "</th>").Trim());
-                    string value = Encode.RemoveEscape_HTML(Html.RemoveTag(((Sy.String)row.After("prodDetAttrValue")).Mid(">", "</td>")).Trim());
+                    string key = Encode.RemoveEscape_HTML(row.After("prodDetSectionEntry").Mid(">", "</th>").Trim());
+                    string value = Encode.RemoveEscape_HTML(Html.RemoveTag(row.After("prodDetAttrValue").Mid(">", "</td>")).Trim());
                     if (key.Length > 0 && !Description_Kv_Dic.ContainsKey(key))
                         Description_Kv_Dic.Add(key, Regex.Replace(value, @"\s+", " "));
                 }
@@ -308,13 +308,13 @@ namespace Imp_Amazon
 
             string DescriptionStart = "id=\"productDescription\"";
             if (html.Contains(DescriptionStart))
-                Description_Text = Encode.RemoveEscape_HTML(Html.RemoveTag(((Sy.String)html.After(DescriptionStart)).Mid(">", "</div>")).Trim());
+                Description_Text = Encode.RemoveEscape_HTML(Html.RemoveTag(html.After(DescriptionStart).Mid(">", "</div>")).Trim());
 
             //图片: the large image of each picture of the gallery script
             string ImageStart = "'colorImages':";
             if (html.Contains(ImageStart))
             {
-                Sy.String Gallery = ((Sy.String)html.After(ImageStart)).Mid("'initial':", "]}");
+                Sy.String Gallery = html.After(ImageStart).Mid("'initial':", "]}");
                 var Images = new List<string>();
                 foreach (Sy.String item in Gallery.Split("},{"))
                 {
@@ -330,7 +330,7 @@ namespace Imp_Amazon
             if (!html.Contains(VariationStart)) VariationStart = "\"variationValues\":";
             if (html.Contains(VariationStart))
             {
-                var Variations = JsonObject.DeserializeSafety<Dictionary<string, List<string>>>(((Sy.String)html.After(VariationStart)).Mid("{", "}").ToString().Insert(0, "{") + "}");
+                var Variations = JsonObject.DeserializeSafety<Dictionary<string, List<string>>>(html.After(VariationStart).Mid("{", "}").ToString().Insert(0, "{") + "}");
                 if (Variations != null)
                     foreach (var kv in Variations)
                         Attributes.Add(new Attribute(Attributes.Count, kv.Key.Replace("_name", ""), kv.Value.ToArray()));
@@ -373,9 +373,9 @@ namespace Imp_Amazon
             string CategoryStart = "id=\"wayfinding-breadcrumbs_feature_div\"";
             if (html.Contains(CategoryStart))
             {
-                Sy.String Crumbs = ((Sy.String)html.After(CategoryStart)).Mid("<ul", "</ul>");
+                Sy.String Crumbs = html.After(CategoryStart).Mid("<ul", "</ul>");
                 var names = Crumbs.Split("<a").Skip(1)
-                    .Select(a => Encode.RemoveEscape_HTML(((Sy.String)a).Mid(">", "</a>").Trim()))
+                    .Select(a => Encode.RemoveEscape_HTML(a.Mid(">", "</a>").Trim()))
                     .Where(a => a.Length > 0).ToList();
                 if (names.Count > 0)
                 {

@@ -182,7 +182,7 @@ namespace Imp_Amazon
                             String c = "data-asin=\"";
                             if (item.Contains(c))
                             {
-                                Sy.String TempText = (Sy.String)item.SplitEx(c, 1);
+                                Sy.String TempText = item.SplitEx(c, 1);
                                 if (TempText.Contains("\""))
                                     Asin = (String)TempText.SplitEx("\"", 0).Trim();
                             }
@@ -195,7 +195,7 @@ namespace Imp_Amazon
                             String c3 = "title=\"";
                             if (item.Contains(c2))
                             {
-                                Sy.String TempText = (Sy.String)item.SplitEx(c2, 1);
+                                Sy.String TempText = item.SplitEx(c2, 1);
                                 if (TempText.Contains(c3))
                                     Title = (String)TempText.SplitEx(c3, 1).Trim();
                                 // Keeps only the title attribute value, up to its closing quote.
@@ -210,12 +210,12 @@ namespace Imp_Amazon
                                 String PriceText2 = "s-price";
                                 if (item.Contains(PriceText1))
                                 {
-                                    Sy.String TempText = (Sy.String)item.Split(PriceText1)[1];
+                                    Sy.String TempText = item.Split(PriceText1)[1];
 
                                     String PriceText3 = "</a>";
                                     if (TempText.Contains(PriceText3))
                                     {
-                                        TempText = (Sy.String)TempText.Split(PriceText3)[0];
+                                        TempText = TempText.Split(PriceText3)[0];
 
                                         // The large price is split across sup/span tags; the text
                                         // of each tag after the first is joined, so pieces "12"
@@ -230,7 +230,7 @@ namespace Imp_Amazon
                                             String Price = "";
                                             for (Int32 a2 = 1; a2 <= TempArr.Length - 1; a2++)
                                             {
-                                                Sy.String PriceTempStr = ((Sy.String)TempArr[a2]).Mid(">", "<");
+                                                Sy.String PriceTempStr = TempArr[a2].Mid(">", "<");
                                                 Price += PriceTempStr;
                                             }
                                             CurrentPrice =  Price ;
@@ -239,7 +239,7 @@ namespace Imp_Amazon
                                 }
                                 else if (item.Contains(PriceText2))
                                 {
-                                    Sy.String TempText = (Sy.String)item.Split(PriceText2)[1];
+                                    Sy.String TempText = item.Split(PriceText2)[1];
                                     CurrentPrice = (String)TempText.Mid(">", "<");
                                 }
                             }
@@ -249,7 +249,7 @@ namespace Imp_Amazon
 
                             if (item.Contains(CompanyText))
                             {
-                                Sy.String TempText = (Sy.String)item.Split(CompanyText)[1];
+                                Sy.String TempText = item.Split(CompanyText)[1];
                                 if (TempText.ContainsOne(new String[] { ">", "<" }))
                                     Company = (String)TempText.Mid(">", "<");
                             }
