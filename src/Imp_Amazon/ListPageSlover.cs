@@ -103,9 +103,8 @@ namespace Imp_Amazon
                         Company = (String)item.Mid(TempText, "<");
 
                     Num++;
-                    // Constructing the Detail is what records the product; the local variable is
-                    // not used afterwards.
-                    var Detail = new Detail(Task, Asin, CurrentPrice, Company, Title);
+                    // Constructing the Detail is what records the product.
+                    new Detail(Task, Asin, CurrentPrice, Company, Title);
 
                 }
                 A();
@@ -143,7 +142,7 @@ namespace Imp_Amazon
                             CurrentPrice = (String)item.SplitEx(PriceText1, 1).Mid(">", "<");
                     }
 
-                    var Detail = new Detail(Task, Asin, CurrentPrice, Company, Title);
+                    new Detail(Task, Asin, CurrentPrice, Company, Title);
                     Num++;
 
                 }
@@ -230,8 +229,7 @@ namespace Imp_Amazon
                                             String Price = "";
                                             for (Int32 a2 = 1; a2 <= TempArr.Length - 1; a2++)
                                             {
-                                                Sy.String PriceTempStr = TempArr[a2].Mid(">", "<");
-                                                Price += PriceTempStr;
+                                                Price += TempArr[a2].Mid(">", "<");
                                             }
                                             CurrentPrice =  Price ;
                                         }
@@ -255,7 +253,7 @@ namespace Imp_Amazon
                             }
 
 
-                            Detail Detail = new Detail(Task, Asin, CurrentPrice, Company, Title);
+                            new Detail(Task, Asin, CurrentPrice, Company, Title);
 
                             Num++;
                         }
@@ -327,7 +325,7 @@ namespace Imp_Amazon
                         String asin2 = asinlist[i].Split(new String[] { "?" }, StringSplitOptions.None)[0];
                         if (asin2.Length > 0)
                         {
-                            var pBase = new Detail(Task, asin2);
+                            new Detail(Task, asin2);
                             UILog("新增商品Asin:" + asin2);
                         }
                         else
@@ -337,11 +335,8 @@ namespace Imp_Amazon
                 }
                 else
                 {
-                    Sy.String TempStr2 = (Sy.String)Task.IsUrl; 
-
-
                     //URL添加页码后GET
-                    var TempURL = Mod_Global.DealPageUrl((String)TempStr2, X, "page");
+                    var TempURL = Mod_Global.DealPageUrl(Task.IsUrl, X, "page");
                     // The page number is written into the "page" query parameter before fetching.
                     String TempHtml = Mod_Fun.GetHtml(TempURL, UILog);
 
