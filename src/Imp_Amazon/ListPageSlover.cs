@@ -45,7 +45,7 @@ namespace Imp_Amazon
 
             // Counts the products created on this page; the count is logged once, after the loop.
             Int32 Num = 0;
-            Action A = () =>
+            Action LogCount = () =>
             {
                 UILog(String.Format("{0}当前列表页提取到{1}件商品", Task.Name, Num));
             };
@@ -53,14 +53,14 @@ namespace Imp_Amazon
 
             if (SyHtml.Contains(DivClass))
             {
-                String a = "s-result-item";
-                Sy.String[] b = SyHtml.Split(a);
+                String ItemSeparator = "s-result-item";
+                Sy.String[] Items = SyHtml.Split(ItemSeparator);
                 Sy.String item;
                 Int32 i;
                 // Index 0 is the text before the first marker, so items start at index 1.
-                for (i = 1; i <= b.Length - 1; ++i)
+                for (i = 1; i <= Items.Length - 1; ++i)
                 {
-                    item = b[i];
+                    item = Items[i];
 
 
                     // A segment beginning with a quote and comma comes from a marker inside an
@@ -107,19 +107,19 @@ namespace Imp_Amazon
                     new Detail(Task, Asin, CurrentPrice, Company, Title);
 
                 }
-                A();
+                LogCount();
             }
             else if (SyHtml.Contains(DivClass_2)) 
             {
-                String a = "zg-item-immersion";
-                Sy.String[] b = SyHtml.Split(a);
+                String ItemSeparator = "zg-item-immersion";
+                Sy.String[] Items = SyHtml.Split(ItemSeparator);
                 Sy.String item;
                 Int32 i;
                 
 
-                for (i = 1; i <= b.Length - 1; ++i)
+                for (i = 1; i <= Items.Length - 1; ++i)
                 {
-                    item = b[i];
+                    item = Items[i];
 
 
                     String Title = NotFound;
@@ -146,7 +146,7 @@ namespace Imp_Amazon
                     Num++;
 
                 }
-                A();
+                LogCount();
             }
             else if (SyHtml.Contains(Id1))
             {
@@ -158,16 +158,16 @@ namespace Imp_Amazon
                 {
                     SyHtml = SyHtml.SplitEx(Id2, 0);
 
-                    String a = "<li id=";
-                    if (SyHtml.Contains(a))
+                    String ItemSeparator = "<li id=";
+                    if (SyHtml.Contains(ItemSeparator))
                     {
-                        Sy.String[] b = SyHtml.Split(a);
+                        Sy.String[] Items = SyHtml.Split(ItemSeparator);
                         Sy.String item;
                         Int32 i;
 
-                        for (i = 1; i <= b.Length - 1; ++i)
+                        for (i = 1; i <= Items.Length - 1; ++i)
                         {
-                            item = b[i];
+                            item = Items[i];
                             // Divider list entries carry no product and are skipped.
                             if (item.Contains("acs-mn2-divider")) continue;
 
@@ -178,10 +178,10 @@ namespace Imp_Amazon
                             String Company = NotFound;
 
 
-                            String c = "data-asin=\"";
-                            if (item.Contains(c))
+                            String AsinText = "data-asin=\"";
+                            if (item.Contains(AsinText))
                             {
-                                Sy.String TempText = item.SplitEx(c, 1);
+                                Sy.String TempText = item.SplitEx(AsinText, 1);
                                 if (TempText.Contains("\""))
                                     Asin = (String)TempText.SplitEx("\"", 0).Trim();
                             }
@@ -190,13 +190,13 @@ namespace Imp_Amazon
                             // empty value skips the entry here.
                             if (Asin.Length == 0) continue;
 
-                            String c2 = "s-access-detail-page";
-                            String c3 = "title=\"";
-                            if (item.Contains(c2))
+                            String TitleText1 = "s-access-detail-page";
+                            String TitleText2 = "title=\"";
+                            if (item.Contains(TitleText1))
                             {
-                                Sy.String TempText = item.SplitEx(c2, 1);
-                                if (TempText.Contains(c3))
-                                    Title = (String)TempText.SplitEx(c3, 1).Trim();
+                                Sy.String TempText = item.SplitEx(TitleText1, 1);
+                                if (TempText.Contains(TitleText2))
+                                    Title = (String)TempText.SplitEx(TitleText2, 1).Trim();
                                 // Keeps only the title attribute value, up to its closing quote.
                                 if (Title.Contains("\""))
                                     Title = Title.Split(new String[] { "\"" }, StringSplitOptions.None)[0].Trim();
@@ -227,9 +227,9 @@ namespace Imp_Amazon
                                                "<sup","<span"
                                             }, StringSplitOptions.RemoveEmptyEntries);
                                             String Price = "";
-                                            for (Int32 a2 = 1; a2 <= TempArr.Length - 1; a2++)
+                                            for (Int32 j = 1; j <= TempArr.Length - 1; j++)
                                             {
-                                                Price += TempArr[a2].Mid(">", "<");
+                                                Price += TempArr[j].Mid(">", "<");
                                             }
                                             CurrentPrice =  Price ;
                                         }
@@ -259,7 +259,7 @@ namespace Imp_Amazon
                         }
                     }
                 }
-                A();
+                LogCount();
             }
             else
             {
@@ -279,38 +279,38 @@ namespace Imp_Amazon
 
             // A seller-store URL needs both marketplaceID and seller parameters; such stores are
             // read through the product endpoint instead of HTML pages.
-            Boolean TempBool = Task.IsUrl.Contains("marketplaceID") & Task.IsUrl.Contains("seller");
-            String TempStr = "";
-            if (TempBool)
+            Boolean IsStore = Task.IsUrl.Contains("marketplaceID") & Task.IsUrl.Contains("seller");
+            String StorePostData = "";
+            if (IsStore)
             {
                 String market = Task.GetQuery(Task.IsUrl, "marketplaceID");
                 String seller = Task.GetQuery(Task.IsUrl, "seller");
                 // URL-encoded JSON request of 12 products per page; the [Page] placeholder is
                 // replaced with the page number on each request.
-                TempStr = "marketplaceID=" + market + "&seller=" + seller + "&productSearchRequestData=%7B%22marketplace%22%3A%22" + market + "%22%2C%22Seller%22%3A%22" + seller + "%22%2C%22url%22%3A%22%2Fsp%2Fajax%2Fproducts%22%2C%22pageSize%22%3A12%2C%22searchKeyword%22%3A%22%22%2C%22extraRestrictions%22%3A%7B%7D%2C%22pageNumber%22%3A%22[Page]%22%7D";
+                StorePostData = "marketplaceID=" + market + "&seller=" + seller + "&productSearchRequestData=%7B%22marketplace%22%3A%22" + market + "%22%2C%22Seller%22%3A%22" + seller + "%22%2C%22url%22%3A%22%2Fsp%2Fajax%2Fproducts%22%2C%22pageSize%22%3A12%2C%22searchKeyword%22%3A%22%22%2C%22extraRestrictions%22%3A%7B%7D%2C%22pageNumber%22%3A%22[Page]%22%7D";
             }
 
 
 
 
             // PageStart and PageEnd are both inclusive.
-            for (Int32 X = Task.PageStart; X <= Task.PageEnd; X++)
+            for (Int32 Page = Task.PageStart; Page <= Task.PageEnd; Page++)
             {
                 // Lets the task be paused or stopped between pages.
                 MultiThread.SetSafePoint();
 
 
 
-                if (TempBool)
+                if (IsStore)
                 {
                     //当列表页是店铺链接时，需要特殊处理才能获取到所有asin
                     Debug.Print("解析Asin...");
 
                     //构造请求
-                    Uri url2 = new Uri(Task.IsUrl);
-                    String url3 = "https://" + url2.Host + "/sp/ajax/products";
+                    Uri TaskUri = new Uri(Task.IsUrl);
+                    String ProductsUrl = "https://" + TaskUri.Host + "/sp/ajax/products";
                     // The store endpoint is posted on the same host as the task URL.
-                    String html = ModuleFun.Post(url3, Sy.Net.Data.Factory.Get_PostDataBuilder().Add(TempStr.Replace("[Page]", X.ToString())));
+                    String html = ModuleFun.Post(ProductsUrl, Sy.Net.Data.Factory.Get_PostDataBuilder().Add(StorePostData.Replace("[Page]", Page.ToString())));
 
 
                     //拆分，提取
@@ -322,11 +322,11 @@ namespace Imp_Amazon
                     // 0 precedes the first link and is skipped.
                     for (i = 1; i <= asinNum; i++)
                     {
-                        String asin2 = asinlist[i].Split(new String[] { "?" }, StringSplitOptions.None)[0];
-                        if (asin2.Length > 0)
+                        String Asin = asinlist[i].Split(new String[] { "?" }, StringSplitOptions.None)[0];
+                        if (Asin.Length > 0)
                         {
-                            new Detail(Task, asin2);
-                            UILog("新增商品Asin:" + asin2);
+                            new Detail(Task, Asin);
+                            UILog("新增商品Asin:" + Asin);
                         }
                         else
                             continue;
@@ -336,7 +336,7 @@ namespace Imp_Amazon
                 else
                 {
                     //URL添加页码后GET
-                    var TempURL = Mod_Global.DealPageUrl(Task.IsUrl, X, "page");
+                    var TempURL = Mod_Global.DealPageUrl(Task.IsUrl, Page, "page");
                     // The page number is written into the "page" query parameter before fetching.
                     String TempHtml = Mod_Fun.GetHtml(TempURL, UILog);
 
@@ -349,7 +349,7 @@ namespace Imp_Amazon
 
                 // Percent done after this page; for pages 3 to 7, finishing page 4 reports 2*100/5
                 // = 40.
-                Process(((Double)((X - Task.PageStart + 1) * 100) / (Task.PageEnd - Task.PageStart + 1)).ToString()); 
+                Process(((Double)((Page - Task.PageStart + 1) * 100) / (Task.PageEnd - Task.PageStart + 1)).ToString()); 
 
             }
 
