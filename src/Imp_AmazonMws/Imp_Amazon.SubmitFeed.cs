@@ -378,8 +378,8 @@ namespace Imp_Amazon
             // All times are sent as UTC with invariant formatting, so the local culture and time
             // zone do not change the signed text.
             var UtcTime = System.DateTime.UtcNow.ToString("yyyy-MM-ddTHH:mm:ssZ", System.Globalization.DateTimeFormatInfo.InvariantInfo);
-            string CreateAfterTime = Convert.ToDateTime(OP.CreateAfterTime).ToUniversalTime().ToString("yyyy-MM-ddTHH:mm:ssZ", System.Globalization.DateTimeFormatInfo.InvariantInfo);
-            string CreateBeforeTime = Convert.ToDateTime(OP.CreateBeforeTime).ToUniversalTime().ToString("yyyy-MM-ddTHH:mm:ssZ", System.Globalization.DateTimeFormatInfo.InvariantInfo);
+            string CreateAfterTime = OP.CreateAfterTime.ToUniversalTime().ToString("yyyy-MM-ddTHH:mm:ssZ", System.Globalization.DateTimeFormatInfo.InvariantInfo);
+            string CreateBeforeTime = OP.CreateBeforeTime.ToUniversalTime().ToString("yyyy-MM-ddTHH:mm:ssZ", System.Globalization.DateTimeFormatInfo.InvariantInfo);
 
             // Keys must be ordered by ordinal byte order, not by culture rules, because the signed
             // string lists parameters in this order; for example "SellerId" must sort before

@@ -465,7 +465,7 @@ namespace Imp_Amazon
         {
             // The serializer writes a utf-16 declaration because it works on a string. The
             // declaration is changed to utf-8 to match the encoding of the feed that is sent.
-            string xml = XmlObject.Serialize(pro).Replace("utf-16", "utf-8") as string;
+            string xml = XmlObject.Serialize(pro).Replace("utf-16", "utf-8");
             // The serializer writes an empty element as self-closing. It is expanded so the string
             // replacements below can find it.
             string stp = "<ProductType />";
@@ -983,7 +983,7 @@ namespace Imp_Amazon
 
         private string GetOtherXml(AmazonEnvelope ProOtherInfo)
         {
-            string otherxml = XmlObject.Serialize(ProOtherInfo).Replace("utf-16", "utf-8") as string;
+            string otherxml = XmlObject.Serialize(ProOtherInfo).Replace("utf-16", "utf-8");
             return otherxml;
         }
         #endregion
