@@ -221,8 +221,7 @@ namespace Imp_Amazon
             else
             {
                 HtmlReport.Relation = new Session(_RelationId, 10);
-                string Mes = Sy.Data.JsonObject.Serialize(HtmlReport);
-                Up.Report(Mes);
+                Up.Report(Sy.Data.JsonObject.Serialize(HtmlReport));
                 Up.Log("上传变体：Successed;FeedSubmissionId:" + _RelationId);
             }
             return INF_Mws.Result.Successed;
@@ -983,8 +982,7 @@ namespace Imp_Amazon
 
         private string GetOtherXml(AmazonEnvelope ProOtherInfo)
         {
-            string otherxml = XmlObject.Serialize(ProOtherInfo).Replace("utf-16", "utf-8");
-            return otherxml;
+            return XmlObject.Serialize(ProOtherInfo).Replace("utf-16", "utf-8");
         }
         #endregion
 
@@ -1089,9 +1087,8 @@ namespace Imp_Amazon
                 Allorders.OrderMessage = ValidOrderItem;
                 OP.Log(string.Format("正在提交第{0}个订单...", i));
 
-                string SendData = Sy.Data.JsonObject.Serialize(Allorders);
                 //调用提交订单信息方法
-                OP.UpLoadServer(SendData);
+                OP.UpLoadServer(Sy.Data.JsonObject.Serialize(Allorders));
                 OP.Log(string.Format("同步第{0}个订单结束！订单号:{1}\r\n", i, Allorders.OrderBasic.AmazonOrderId));
                 i++;
             }

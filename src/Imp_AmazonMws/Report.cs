@@ -155,8 +155,7 @@ namespace Imp_Amazon
 	{
 		public INF_Report Analysis(string Json)
 		{
-			var r = JsonOtherObject<Report>.DeserializeSafety(Json);
-			return r;
+			return JsonOtherObject<Report>.DeserializeSafety(Json);
 		}
 	}
 }
