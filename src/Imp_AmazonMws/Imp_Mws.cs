@@ -467,9 +467,9 @@ namespace Imp_Amazon
             string xml = XmlObject.Serialize(pro).Replace("utf-16", "utf-8");
             // The serializer writes an empty element as self-closing. It is expanded so the string
             // replacements below can find it.
-            string stp = "<ProductType />";
-            if (xml.Contains(stp))
-                xml = xml.Replace(stp, "<ProductType></ProductType>");
+            string EmptyProductType = "<ProductType />";
+            if (xml.Contains(EmptyProductType))
+                xml = xml.Replace(EmptyProductType, "<ProductType></ProductType>");
             string ProdataData1 = "<ProductData>";
             string ProdataData2 = "</ProductData>";
             string ProType1 = "<ProductType>";
@@ -512,37 +512,37 @@ namespace Imp_Amazon
                 // joined again, so that tag is restored only between pieces.
                 if (ProdataData == "Jewelry" || ProdataData == "HomeImprovement" || ProdataData == "Wireless" || ProdataData == "ToysBaby")
                 {
-                    Sy.String XML = (Sy.String)xml;
+                    Sy.String XmlText = (Sy.String)xml;
                     string Message = "<Message>";
-                    if (XML.Contains(Message))
+                    if (XmlText.Contains(Message))
                     {
-                        Sy.String[] MessageL = XML.Split(Message, StringSplitOptions.None);
+                        Sy.String[] MessageL = XmlText.Split(Message, StringSplitOptions.None);
                         string Msg = "";
-                        foreach (Sy.String MsG in MessageL)
+                        foreach (Sy.String MessagePiece in MessageL)
                         {
-                            Sy.String mg = MsG;
+                            Sy.String Piece = MessagePiece;
                             string VariationTheme1 = "</VariationTheme>";
                             string VariationTheme2 = "</VariationData>";
-                            if (mg.ContainsAll(new string[] { VariationTheme1, VariationTheme2 }))
+                            if (Piece.ContainsAll(new string[] { VariationTheme1, VariationTheme2 }))
                             {
-                                string VariationTheme = (string)mg.Mid(VariationTheme1, VariationTheme2);
+                                string VariationTheme = (string)Piece.Mid(VariationTheme1, VariationTheme2);
                                 if (!string.IsNullOrEmpty(VariationTheme.Trim()))
                                 {
-                                    mg = mg.Replace((Sy.String)VariationTheme, (Sy.String)"");
+                                    Piece = Piece.Replace((Sy.String)VariationTheme, (Sy.String)"");
                                     if (ProdataData == "Jewelry")
                                     {
-                                        int Theme = mg.IndexOf("</" + ProdataData + ">");
-                                        mg = mg.Insert(Theme, VariationTheme);
+                                        int CloseTagIndex = Piece.IndexOf("</" + ProdataData + ">");
+                                        Piece = Piece.Insert(CloseTagIndex, VariationTheme);
                                     }
                                     else if (ProdataData == "HomeImprovement" || ProdataData == "Wireless" || ProdataData == "ToysBaby" || ProdataData == "Lighting")
                                     {
-                                        int Theme = mg.IndexOf("</" + ProductType + ">");
-                                        mg = mg.Insert(Theme, VariationTheme);
+                                        int CloseTagIndex = Piece.IndexOf("</" + ProductType + ">");
+                                        Piece = Piece.Insert(CloseTagIndex, VariationTheme);
                                     }
                                 }
                             }
                             if (Msg.Length > 0) Msg += "<Message>";
-                            Msg += (string)mg;
+                            Msg += (string)Piece;
                         }
                         xml = Msg;
                     }
@@ -558,31 +558,30 @@ namespace Imp_Amazon
         }
 
         /// <summary>
-        /// Adds an element named by _ProdataData right after every opening ProdataData tag, or
-        /// right before every closing tag when ProdataData contains "/". Leaves xml unchanged when
-        /// the tag does not occur.
+        /// Adds an element named by Element right after every opening Tag, or right before every
+        /// closing Tag when Tag contains "/". Leaves xml unchanged when the tag does not occur.
         /// </summary>
-        private string AddProData(string xml, string ProdataData, string _ProdataData)
+        private string AddProData(string xml, string Tag, string Element)
         {
-            if (xml.Contains(ProdataData))
+            if (xml.Contains(Tag))
             {
-                string[] spP = xml.Split(new string[] { ProdataData }, StringSplitOptions.None);
+                string[] Pieces = xml.Split(new string[] { Tag }, StringSplitOptions.None);
                 xml = "";
-                for (int j = 0; j < spP.Length; j++)
+                for (int j = 0; j < Pieces.Length; j++)
                 {
-                    if (j == spP.Length - 1)
+                    if (j == Pieces.Length - 1)
                     {
-                        xml += spP[j];
+                        xml += Pieces[j];
                     }
                     else
                     {
-                        if (ProdataData.Contains("/"))
+                        if (Tag.Contains("/"))
                         {
-                            xml += spP[j] + "</" + _ProdataData + ">" + ProdataData;
+                            xml += Pieces[j] + "</" + Element + ">" + Tag;
                         }
                         else
                         {
-                            xml += spP[j] + ProdataData + "<" + _ProdataData + ">";
+                            xml += Pieces[j] + Tag + "<" + Element + ">";
                         }
                     }
                 }
@@ -925,10 +924,10 @@ namespace Imp_Amazon
             return null;
         }
 
-        private Message GetPicMessage(UploadParameter Up, int num, int i, string img, IVaritantProduct AttrPro = null)
+        private Message GetPicMessage(UploadParameter Up, int messageNo, int imageIndex, string img, IVaritantProduct AttrPro = null)
         {
             Message UpMessage = new Message();
-            UpMessage.MessageID = num.ToString();
+            UpMessage.MessageID = messageNo.ToString();
             UpMessage.OperationType = "Update";
             UpMessage.ProductImage = new Message.Cls_ProductImage();
             if (AttrPro == null)
@@ -941,7 +940,7 @@ namespace Imp_Amazon
             }
             // The index 0 to 9 becomes the ImageType enum value, so its meaning follows that
             // enum's member order.
-            UpMessage.ProductImage.ImageType = (ImageType)i;
+            UpMessage.ProductImage.ImageType = (ImageType)imageIndex;
             UpMessage.ProductImage.ImageLocation = img;
             return UpMessage;
         }
