@@ -200,19 +200,19 @@ namespace Imp_Amazon
         /// <returns></returns>
         public static INF_Mws.Result Upload(String xml, String FeedType, Imp_ShopInfo shop,out String FeedSubmissionId)
         {
-            INF_Mws.Result re = INF_Mws.Result.UploadBasicProFaile;
+            INF_Mws.Result result = INF_Mws.Result.UploadBasicProFaile;
             FeedSubmissionId =null;
             OrderParameter OP = new OrderParameter(shop, DateTime.Now, DateTime.Now, true);
-            Sy.String ss = (Sy.String)Gethtml(OP, "SubmitFeed", "", "", "", xml, FeedType);
+            Sy.String html = (Sy.String)Gethtml(OP, "SubmitFeed", "", "", "", xml, FeedType);
             SubmitFeedResponse feedsubmit = new SubmitFeedResponse();
             try
             {
-                using (StringReader orderstream = new StringReader((string)ss))
+                using (StringReader stringReader = new StringReader((string)html))
                 {
-                    XmlSerializer Singelseries = new XmlSerializer(typeof(SubmitFeedResponse));
-                    feedsubmit = Singelseries.Deserialize(orderstream) as SubmitFeedResponse;
+                    XmlSerializer xmlSerializer = new XmlSerializer(typeof(SubmitFeedResponse));
+                    feedsubmit = xmlSerializer.Deserialize(stringReader) as SubmitFeedResponse;
                     FeedSubmissionId = feedsubmit.SubmitFeedResult.FeedSubmissionInfo.FeedSubmissionId;
-                    re = INF_Mws.Result.Successed;
+                    result = INF_Mws.Result.Successed;
                 }
             }
             catch
@@ -226,10 +226,10 @@ namespace Imp_Amazon
             {
                 try
                 {
-                    using (StringReader orderstream = new StringReader((string)ss))
+                    using (StringReader stringReader = new StringReader((string)html))
                     {
-                        XmlSerializer Singelseries = new XmlSerializer(typeof(ErrorResponse));
-                        ErrorResponse error = Singelseries.Deserialize(orderstream) as ErrorResponse;
+                        XmlSerializer xmlSerializer = new XmlSerializer(typeof(ErrorResponse));
+                        ErrorResponse error = xmlSerializer.Deserialize(stringReader) as ErrorResponse;
                         FeedSubmissionId = error.RequestID; 
                     }
                 }
@@ -238,7 +238,7 @@ namespace Imp_Amazon
                     FeedSubmissionId = null;
                 }
             }
-            return re;
+            return result;
 
         }
 
@@ -260,10 +260,10 @@ namespace Imp_Amazon
 
             try
             {
-                using (StringReader orderstream = new StringReader(html))
+                using (StringReader stringReader = new StringReader(html))
                 {
-                    XmlSerializer Singelseries = new XmlSerializer(typeof(GetFeedSubmissionListResponse));
-                    fResonse = Singelseries.Deserialize(orderstream) as GetFeedSubmissionListResponse;
+                    XmlSerializer xmlSerializer = new XmlSerializer(typeof(GetFeedSubmissionListResponse));
+                    fResonse = xmlSerializer.Deserialize(stringReader) as GetFeedSubmissionListResponse;
 
                 }
             }
@@ -272,11 +272,11 @@ namespace Imp_Amazon
                 return "查询失败";
 
             }
-            foreach (var s in fResonse.GetFeedSubmissionListResult.FeedSubmissionInfo)
+            foreach (var info in fResonse.GetFeedSubmissionListResult.FeedSubmissionInfo)
             {
-                if (s.FeedSubmissionId == FeedSubmissionId)
+                if (info.FeedSubmissionId == FeedSubmissionId)
                 {
-                    return s.FeedProcessingStatus;
+                    return info.FeedProcessingStatus;
                 }
             }
             return "";
@@ -294,14 +294,14 @@ namespace Imp_Amazon
 
             string html = Gethtml(OP, "GetFeedSubmissionResult", "", "", "", "", FeedSubmissionId);
 
-            Cls_AmazonEnvelope AM = new Cls_AmazonEnvelope();
+            Cls_AmazonEnvelope Envelope = new Cls_AmazonEnvelope();
 
             try
             {
-                using (StringReader orderstream = new StringReader(html))
+                using (StringReader stringReader = new StringReader(html))
                 {
-                    XmlSerializer Singelseries = new XmlSerializer(typeof(Cls_AmazonEnvelope));
-                    AM = Singelseries.Deserialize(orderstream) as Cls_AmazonEnvelope;
+                    XmlSerializer xmlSerializer = new XmlSerializer(typeof(Cls_AmazonEnvelope));
+                    Envelope = xmlSerializer.Deserialize(stringReader) as Cls_AmazonEnvelope;
 
                 }
             }
@@ -314,20 +314,20 @@ namespace Imp_Amazon
             }
             outmessage = "";
             string Amazonsku = "";
-            if (AM.Message !=null && AM.Message.Count >0)
+            if (Envelope.Message !=null && Envelope.Message.Count >0)
             {
                 bool Noresult = true;
-                foreach (var s in AM.Message)
+                foreach (var message in Envelope.Message)
                 {
-                    if (s.ProcessingReport.Result != null && s.ProcessingReport.Result.Count > 0)
+                    if (message.ProcessingReport.Result != null && message.ProcessingReport.Result.Count > 0)
                     {
                         Noresult = false;
-                        foreach (var ss in s.ProcessingReport.Result)
+                        foreach (var result in message.ProcessingReport.Result)
                         {
-                           outmessage = outmessage+ss.ResultCode + "：MessageID:" + ss.MessageID +
-                                "\r\nResultDescription:" +ss.ResultDescription+ "\r\n";
+                           outmessage = outmessage+result.ResultCode + "：MessageID:" + result.MessageID +
+                                "\r\nResultDescription:" +result.ResultDescription+ "\r\n";
                             // A result without AdditionalInfo adds an empty SKU.
-                            Amazonsku = Amazonsku + "\"" + ss.AdditionalInfo?.SKU + "\",";
+                            Amazonsku = Amazonsku + "\"" + result.AdditionalInfo?.SKU + "\",";
 
                         }
                     }
@@ -562,13 +562,13 @@ namespace Imp_Amazon
             PostAddresssb.Append("\n");
             var Parameterssb = new System.Text.StringBuilder();
 
-            foreach (var s in SortList)
+            foreach (var pair in SortList)
             {
                 if (Parameterssb.Length > 0)
                 {
                     Parameterssb.Append('&');
                 }
-                Parameterssb.Append(s.Key + "=" + Sy.Text.Encode.Url_Encode(s.Value));
+                Parameterssb.Append(pair.Key + "=" + Sy.Text.Encode.Url_Encode(pair.Value));
             }
             PostAddresssb.Append(Parameterssb.ToString());
             var Sign = new System.Security.Cryptography.HMACSHA256(Sy.Text.Encoding.UTF8.GetBytes(SecretKey));
@@ -582,13 +582,13 @@ namespace Imp_Amazon
             SortList["Signature"] = Sy.Text.Encode.Base64_Encode(PostHex);
             //拼URl
             PostAddresssb.Length = 0;
-            foreach (var s in SortList)
+            foreach (var pair in SortList)
             {
                 if (PostAddresssb.Length > 0)
                 {
                     PostAddresssb.Append('&');
                 }
-                PostAddresssb.Append(s.Key + "=" + Sy.Text.Encode.Url_Encode(s.Value));
+                PostAddresssb.Append(pair.Key + "=" + Sy.Text.Encode.Url_Encode(pair.Value));
             }
 
 

@@ -75,7 +75,7 @@ namespace Imp_Amazon
         public DateTime Time { get; set; }
         public bool Update(LogSub Log,Func<string,int,bool> EditServerData)
         {
-            var i = result;
+            var entryResult = result;
             while (NeedUpdate)
             {
                 // Each handler polls or reads one stage and returns the next state; an unchanged
@@ -90,9 +90,9 @@ namespace Imp_Amazon
             }
             // The server is written only when the state moved, using the state it had on entry as
             // the baseline.
-            var r = i != result;
-            if (r) EditServerData(ToJson(),(int)result);
-            return r;
+            var changed = entryResult != result;
+            if (changed) EditServerData(ToJson(),(int)result);
+            return changed;
         }
     }
     
@@ -124,8 +124,8 @@ namespace Imp_Amazon
         }
         public INF_Mws.Result GetInvokeAmazonUpload(Report r)
         {
-            var s = string.Empty;
-            if (MWS.GetSubmitResult(FeedMissionId, out s, r.shop))
+            var message = string.Empty;
+            if (MWS.GetSubmitResult(FeedMissionId, out message, r.shop))
             {
                 IsSucceed = true;
                 // Adds this stage's weight to the overall progress shown for the listing.
