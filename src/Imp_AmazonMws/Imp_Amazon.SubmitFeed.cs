@@ -203,11 +203,11 @@ namespace Imp_Amazon
             INF_Mws.Result result = INF_Mws.Result.UploadBasicProFaile;
             FeedSubmissionId =null;
             OrderParameter OP = new OrderParameter(shop, DateTime.Now, DateTime.Now, true);
-            Sy.String html = (Sy.String)Gethtml(OP, "SubmitFeed", "", "", "", xml, FeedType);
+            string html = Gethtml(OP, "SubmitFeed", "", "", "", xml, FeedType);
             SubmitFeedResponse feedsubmit = new SubmitFeedResponse();
             try
             {
-                using (StringReader stringReader = new StringReader((string)html))
+                using (StringReader stringReader = new StringReader(html))
                 {
                     XmlSerializer xmlSerializer = new XmlSerializer(typeof(SubmitFeedResponse));
                     feedsubmit = xmlSerializer.Deserialize(stringReader) as SubmitFeedResponse;
@@ -226,7 +226,7 @@ namespace Imp_Amazon
             {
                 try
                 {
-                    using (StringReader stringReader = new StringReader((string)html))
+                    using (StringReader stringReader = new StringReader(html))
                     {
                         XmlSerializer xmlSerializer = new XmlSerializer(typeof(ErrorResponse));
                         ErrorResponse error = xmlSerializer.Deserialize(stringReader) as ErrorResponse;

@@ -528,7 +528,7 @@ namespace Imp_Amazon
                                 string VariationTheme = (string)Piece.Mid(VariationTheme1, VariationTheme2);
                                 if (!string.IsNullOrEmpty(VariationTheme.Trim()))
                                 {
-                                    Piece = Piece.Replace((Sy.String)VariationTheme, (Sy.String)"");
+                                    Piece = Piece.Replace(VariationTheme, "");
                                     if (ProdataData == "Jewelry")
                                     {
                                         int CloseTagIndex = Piece.IndexOf("</" + ProdataData + ">");
