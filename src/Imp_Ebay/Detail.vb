@@ -170,7 +170,7 @@ Public Class Detail
     Private Sub GetFitmentTask(Log As LogSub)
         Log = GetLoger(Log)
         ' This runs once, before the page loop, and not once per page.
-        Fitment.Del(0, Me)
+        Fitment.Del(Fitment.Key.Product, Me)
         Dim total As Integer = 0
         ' Each request asks for 20 rows per page (ct={3}). The loop stops early on the last
         ' page reported by the service, or on a short page. The upper bound is
@@ -1000,7 +1000,7 @@ Public Class Detail
             mUploadResult = Value
             ' As with CollectTime, assignments made before Inited only change the field.
             If Me.Inited Then
-                Me.Edt(2)
+                Me.Edt(SQLKey.UploadResult)
             End If
         End Set
     End Property
