@@ -597,8 +597,7 @@ Public Class Detail
         Dim priceText As String = GetPrice(html)
         Dim Sold As String = GetSold(html)
         Dim str_Price As String = String.Join(",", {priceText, Sold})
-        Dim linstr_Price As New List(Of String) From {str_Price}
-        Return linstr_Price
+        Return New List(Of String) From {str_Price}
     End Function
 
     Private Function GetPrice(html As String) As String
@@ -722,8 +721,7 @@ Public Class Detail
             strData = Split(html, "vi-qtyS-hot-red")(1)
             If strData.Contains("<a") Then
                 strData = Split(strData, "<a")(1)
-                Dim aa As String = Split(strData, ">")(1)
-                Sold = Split(aa, "<")(0)
+                Sold = Split(Split(strData, ">")(1), "<")(0)
 
             End If
 
@@ -798,8 +796,7 @@ Public Class Detail
     Private Function GetDetail_Owner(html As String) As String
         ' The owner is the text of the last "mbg-nw" span containing no quote character. It is
         ' "" when there is none.
-        Dim Item_owner = GetstrByRex(html, "<span[^>]*class\=""mbg-nw"">(?<owner>[^""]*)</span>", "owner")
-        Return Item_owner
+        Return GetstrByRex(html, "<span[^>]*class\=""mbg-nw"">(?<owner>[^""]*)</span>", "owner")
     End Function
 
     Public Property ExportSize As String Implements INF_Detail_Property.ExportSize
