@@ -243,9 +243,9 @@ Public Class Detail
         End If
 
 
-        Dim DescriptionAfter As String
-        Dim ReE As String = "data-toggle=""dropdown"""
-        Dim jk As Integer = 0
+        Dim DetailPage As String
+        Dim DropdownMark As String = "data-toggle=""dropdown"""
+        Dim Tries As Integer = 0
         ' Up to 5 fetches are made while the response still contains the
         ' data-toggle="dropdown" marker. After the fifth try, the last response is used as it
         ' is.
@@ -253,13 +253,13 @@ Public Class Detail
             ' This is reset to Nothing on every attempt before ConvertUrl fills it.
             Dim strPageUrl As String = Nothing
             Task.GetCollecte.ConvertUrl(Url, strPageUrl)
-            DescriptionAfter = Global_Fun.GetHtml(strPageUrl, Nothing, Nothing)
-            jk += 1
-        Loop Until jk >= 5 OrElse Not DescriptionAfter.Contains(ReE)
+            DetailPage = Global_Fun.GetHtml(strPageUrl, Nothing, Nothing)
+            Tries += 1
+        Loop Until Tries >= 5 OrElse Not DetailPage.Contains(DropdownMark)
         ' Only URLs containing ".ebay." are parsed. For any other URL, the fetched page is
         ' discarded and CollectTime stays unset.
         If Url.Contains(".ebay.") Then
-            Deal(DescriptionAfter)
+            Deal(DetailPage)
         End If
         ' This 500 ms pause follows every detail-page fetch. It is not reached on the DoPage =
         ' False path.
