@@ -365,9 +365,9 @@ Public Class Detail
                         Attributes.Add(New Inf_Collecting.Attribute(Attributes.Count, menu.name, values.ToArray))
                     Next
                     Dim ProductsT = New List(Of Inf_Collecting.VariantAttr)
-                    For Each Cls In ItemVariations_Object.itmVarModel.itemVariationsMap
-                        Dim variationName = Cls.Key
-                        Dim val = Cls.Value
+                    For Each variation In ItemVariations_Object.itmVarModel.itemVariationsMap
+                        Dim variationName = variation.Key
+                        Dim val = variation.Value
                         Dim variationPrice = val.price
                         Dim imgsKey As New List(Of String)
                         ' Without a picture menu, imgsKey stays an empty list rather than
@@ -381,10 +381,10 @@ Public Class Detail
                             End If
                         End If
                         Dim vals As New List(Of String)
-                        For Each va In ItemVariations_Object.itmVarModel.menuModels
+                        For Each menu In ItemVariations_Object.itmVarModel.menuModels
                             ' Every variation must carry a trait for every menu name. vals
                             ' follows menuModels order, so it lines up with Attributes.
-                            vals.Add(ItemVariations_Object.itmVarModel.menuItemMap(val.traitValuesMap(va.name)).displayName)
+                            vals.Add(ItemVariations_Object.itmVarModel.menuItemMap(val.traitValuesMap(menu.name)).displayName)
                         Next
                         ProductsT.Add(New Inf_Collecting.VariantAttr(variationName, vals, Me.Attributes, imgsKey, variationPrice))
                     Next
@@ -424,10 +424,10 @@ Public Class Detail
                 ' "Motors", "Parts", "Lights" give CategoryDetail "Motors>Parts>Lights" and
                 ' Category "Lights".
                 For i = 1 To str_Cates.Length - 1
-                    Dim e = "<"
-                    If str_Cates(i).Contains(e) Then
+                    Dim TagStart = "<"
+                    If str_Cates(i).Contains(TagStart) Then
 
-                        Dim str_TC = str_Cates(i).Split(e, StringSplitOptions.None)(0)
+                        Dim str_TC = str_Cates(i).Split(TagStart, StringSplitOptions.None)(0)
                         ' CategoryDetail is appended to here, not reset. A value already
                         ' present gets ">" and the new crumbs added after it.
                         If Not CategoryDetail Is Nothing AndAlso CategoryDetail.Length > 0 Then
