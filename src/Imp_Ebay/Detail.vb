@@ -518,18 +518,18 @@ Public Class Detail
     End Function
 
     ''' <summary>
-    ''' The parameters are untyped, so str is the input, str1 the pattern and str2 the group
-    ''' name. The last match wins, and any exception, including a bad pattern, returns "".
+    ''' The parameters are untyped: the input text, the pattern and the group name. The last
+    ''' match wins, and any exception, including a bad pattern, returns "".
     ''' </summary>
-    Public Function GetstrByRex(str, str1, str2)
+    Public Function GetstrByRex(input, pattern, groupName)
         Try
             Dim strResult As String
             strResult = ""
-            Dim rg As New Regex(str1)
-            Dim mc As MatchCollection = rg.Matches(str)
+            Dim rg As New Regex(pattern)
+            Dim mc As MatchCollection = rg.Matches(input)
             Dim M As Match
             For Each M In mc
-                strResult = M.Groups.Item(str2).Value
+                strResult = M.Groups.Item(groupName).Value
             Next
             Return strResult
         Catch exp As Exception
