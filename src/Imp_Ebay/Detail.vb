@@ -538,17 +538,17 @@ Public Class Detail
     End Function
     '商品详情
     Private Function GetDetail_DescQuick(html As Sy.String) As Dictionary(Of String, String)
-        Dim e As String() = {"viTabs_0_is"}
+        Dim SpecificsTab As String() = {"viTabs_0_is"}
         Dim Descs As New Dictionary(Of String, String)
-        Dim strp As List(Of KeyValuePair(Of String, String))
-        strp =
+        Dim Pairs As List(Of KeyValuePair(Of String, String))
+        Pairs =
             New List( _
                 Of KeyValuePair(Of String, String))
-        If html.ContainsOne(e) Then
+        If html.ContainsOne(SpecificsTab) Then
             ' The specifics table is split on "<td". Odd pieces are labels and even pieces are
             ' values, so cells 1/2 give one pair, 3/4 the next, and so on.
-            Dim str_Detailp = html.SplitEx(e, 1, StringSplitOptions.None).Mid("<table", "</table>").Split("<td", StringSplitOptions.None)
-            Dim p As String = Nothing
+            Dim str_Detailp = html.SplitEx(SpecificsTab, 1, StringSplitOptions.None).Mid("<table", "</table>").Split("<td", StringSplitOptions.None)
+            Dim Label As String = Nothing
             For i = 1 To str_Detailp.Length - 1
                 Dim str_Title = str_Detailp(i).ToString
                 Dim str_Detail = RemoveEscape_HTML(str_Detailp(i).SplitEx(">", 1, StringSplitOptions.None).SplitEx("<", 0, StringSplitOptions.None)).Trim
@@ -566,13 +566,13 @@ Public Class Detail
                             Next
                         End If
                     End If
-                    strp.Add(New KeyValuePair(Of String, String)(p, str_Detail))
+                    Pairs.Add(New KeyValuePair(Of String, String)(Label, str_Detail))
                 Else
-                    p = str_Detail
+                    Label = str_Detail
                 End If
             Next
-            If strp.Count() > 0 Then
-                For Each kv In strp
+            If Pairs.Count() > 0 Then
+                For Each kv In Pairs
                     ' Line feeds and tabs are dropped from values. Repeated labels are merged,
                     ' so "Color: Red" and "Color: Blue" become "Red,Blue".
                     Dim val As String = kv.Value.Replace(vbLf, "").Replace(vbTab, "")
