@@ -602,7 +602,7 @@ Public Class Detail
 
     Private Function GetPrice(html As String) As String
         Dim strData_Cut As String()
-        Dim ss1 As String = NotFound
+        Dim PriceText As String = NotFound
         Dim Start_F As String = ">"
         Dim Start_End As String = "<"
         Dim Price_list As List(Of String) = New List(Of String)
@@ -614,29 +614,29 @@ Public Class Detail
             ' RemoveEmptyEntries drops empty pieces, so index 1 is the first non-empty text
             ' between ">" marks after the id. That text is then cut at the next "<".
             If strData_Cut(1).Contains(Start_F) And strData_Cut(1).Contains(Start_End) Then
-                ss1 =
+                PriceText =
                     strData_Cut(1).Split(New String() {Start_F},
                                          StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {Start_End},
                                                                                          StringSplitOptions.None)(0) _
                         .Trim
             End If
-            ' The fallbacks run only when ss1 equals "" at this point. A missing ">" or "<"
-            ' above leaves ss1 as NotFound, and the fallbacks are skipped.
-            If ss1 = "" And html.Contains("id=""prcIsum""") Then
+            ' The fallbacks run only when PriceText equals "" at this point. A missing ">" or "<"
+            ' above leaves PriceText as NotFound, and the fallbacks are skipped.
+            If PriceText = "" And html.Contains("id=""prcIsum""") Then
                 strData_Cut = Split(html, "id=""prcIsum""")
                 If strData_Cut(1).Contains(Start_F) And strData_Cut(1).Contains(Start_End) Then
-                    ss1 =
+                    PriceText =
                         strData_Cut(1).Split(New String() {Start_F},
                                              StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {Start_End},
                                                                                              StringSplitOptions.None)(0)
                 End If
             End If
-            If ss1 = "" And html.Contains("id=""mm-saleOrgPrc""") Then
+            If PriceText = "" And html.Contains("id=""mm-saleOrgPrc""") Then
                 strData_Cut = Split(html, "id=""mm-saleOrgPrc""")
                 If strData_Cut(1).Contains(Start_F) And strData_Cut(1).Contains(Start_End) Then
                     ' This uses StringSplitOptions.None, so index 1 is exactly the text right
                     ' after the first ">" following the id.
-                    ss1 =
+                    PriceText =
                         strData_Cut(1).Split(New String() {Start_F},
                                              StringSplitOptions.None)(1).Split(New String() {Start_End},
                                                                                StringSplitOptions.None)(0)
@@ -645,7 +645,7 @@ Public Class Detail
         ElseIf html.Contains("id=""prcIsum_bidPrice""") Then
             strData_Cut = Split(html, "id=""prcIsum_bidPrice""")
             If strData_Cut(1).Contains(Start_F) And strData_Cut(1).Contains(Start_End) Then
-                ss1 =
+                PriceText =
                     strData_Cut(1).Split(New String() {Start_F},
                                          StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {Start_End},
                                                                                          StringSplitOptions.None)(0)
@@ -658,16 +658,16 @@ Public Class Detail
 
             strData_Cut = Split(strData, "</span>")
 
-            ss1 = strData_Cut(0)
+            PriceText = strData_Cut(0)
 
         Else
             ' The page is dumped together with Url so an unmatched layout can be inspected
             ' later. The result is NotFound.
             Sy.Debug.PrintHtmltoFile("GetPrice", html, Url)
-            ss1 = NotFound
+            PriceText = NotFound
         End If
-        System.Diagnostics.Debug.Print(ss1)
-        Return ss1
+        System.Diagnostics.Debug.Print(PriceText)
+        Return PriceText
     End Function
 
     '获取时间
