@@ -707,9 +707,9 @@ Public Class Detail
                     For i As Integer = 1 To pricearry.Length - 1
 
                         If pricearry(i).Contains(Start_F) And pricearry(i).Contains(Start_End) Then
-                            Dim bb As String = Split(pricearry(i), Start_F)(1)
-                            bb = Split(bb, Start_End)(0)
-                            bidPrice += bb
+                            Dim SpanText As String = Split(pricearry(i), Start_F)(1)
+                            SpanText = Split(SpanText, Start_End)(0)
+                            bidPrice += SpanText
                         End If
 
                     Next
@@ -727,9 +727,9 @@ Public Class Detail
 
         ElseIf html.Contains("id=""why2buy") Then
             Dim strWhy As Sy.String = Split(html, "id=""why2buy")(1)
-            Dim str_Arr3 As String = "w2b-sgl"
-            If strWhy.Contains(str_Arr3) Then
-                strWhy = strWhy.SplitEx(str_Arr3, 1, StringSplitOptions.None)
+            Dim W2bSingle As String = "w2b-sgl"
+            If strWhy.Contains(W2bSingle) Then
+                strWhy = strWhy.SplitEx(W2bSingle, 1, StringSplitOptions.None)
                 If strWhy.ContainsAll("<", ">") Then
                     Sold = strWhy.Mid(">", "<")
                 End If
