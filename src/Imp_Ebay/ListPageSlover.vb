@@ -54,20 +54,20 @@ Public Class ListPageSlover
     ''' <param name="Task"></param>
     ''' <param name="UILog"></param>
     ''' <param name="Process"></param>
-    ''' <param name="obj">传递一个List(Of Model_Info)值</param>
+    ''' <param name="lst">传递一个List(Of Model_Info)值</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function DealListPage(ByVal Task As Model_Task, ByVal UILog As Action(Of String), ByVal Process As Action(Of String), Optional ByVal obj As Object = Nothing) As Boolean Implements INF_ListPageSlover.DealListPage
+    Public Function DealListPage(ByVal Task As Model_Task, ByVal UILog As Action(Of String), ByVal Process As Action(Of String), Optional ByVal lst As Object = Nothing) As Boolean Implements INF_ListPageSlover.DealListPage
         ' Nothing stays Nothing. Any type other than List(Of Detail) throws
         ' InvalidCastException before any page is fetched.
-        Dim lst = CType(obj, List(Of Detail))
+        Dim details = CType(lst, List(Of Detail))
         ' Both ends are inclusive. With PageStart above PageEnd no page is fetched, and the
         ' function still returns True.
         For Page = Task.PageStart To Task.PageEnd
             Dim strPage = Mod_Global.DealPageUrl(Task.IsUrl, Page, "_pgn")
             MultiThread.SetSafePoint()
             Dim html = GetHtml(strPage, Nothing, Nothing)
-            DealListPage(Task, html, UILog, lst)
+            DealListPage(Task, html, UILog, details)
             ' Percentage of the page range done, computed as a Double by "/" and converted to
             ' text for Process. For pages 3 to 6, finishing page 4 gives (2)*100/4 = 50. A
             ' three-page range gives "33.3333333333333" after its first page.
