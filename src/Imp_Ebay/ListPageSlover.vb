@@ -108,10 +108,10 @@ Public Class ListPageSlover
         '
         'https://www.ebay.com.hk/sch/i.html?_from=R40&_nkw=%E9%9B%85%E6%AD%A5+%E7%94%B7&_sacat=0&_pgn=2
 
-        Dim KeyValue1 As String = "id=""ListViewInner"""
+        Dim ListViewId As String = "id=""ListViewInner"""
         'https://www.ebay.com.hk/sch/i.html?_from=R40&_nkw=%E9%9B%85%E6%AD%A5+%E7%94%B7&_sacat=0&_pgn=20
 
-        Dim KeyValue2 As String = "id=""GalleryViewInner"""
+        Dim GalleryViewId As String = "id=""GalleryViewInner"""
         ' Marks where the result list ends; text after it, such as pagination links, is never
         ' searched for items.
         Dim Key_Total As String = "id=""PaginationAndExpansionsContainer"""
@@ -121,8 +121,8 @@ Public Class ListPageSlover
         ' gallery view, whose items start at "gvtitle". Only the text after the container id
         ' and before the pagination block is searched, so a page without that block yields no
         ' items.
-        If html.Contains(KeyValue1) Then
-            Dim strSub = html.SplitEx(KeyValue1, 1, StringSplitOptions.None)
+        If html.Contains(ListViewId) Then
+            Dim strSub = html.SplitEx(ListViewId, 1, StringSplitOptions.None)
             If strSub.Contains(Key_Total) = False Then
                 Exit Sub
             Else
@@ -173,8 +173,8 @@ Public Class ListPageSlover
                     UILog("新增项:" & GetLogURL(link))
                 Next
             End If
-        ElseIf html.Contains(KeyValue2) Then
-            Dim strSub = html.SplitEx(KeyValue2, 1, StringSplitOptions.None)
+        ElseIf html.Contains(GalleryViewId) Then
+            Dim strSub = html.SplitEx(GalleryViewId, 1, StringSplitOptions.None)
             If strSub.Contains(Key_Total) = False Then
                 Exit Sub
             Else
