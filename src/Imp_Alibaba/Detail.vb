@@ -927,7 +927,7 @@ Public Class Detail
             If MyBase.Inited Then
                 ' As with CollectTime, the edit is recorded only once MyBase.Inited is true. A new
                 ' object starts as Nop.
-                Edt(2)
+                Edt(SQLKey.UploadResult)
             End If
         End Set
     End Property
