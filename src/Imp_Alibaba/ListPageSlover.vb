@@ -231,8 +231,8 @@ Public Class ListPageSlover : Inherits SingletonObject(Of ListPageSlover) : Impl
     End Sub
 
     '20180613 阿里巴巴按分页抓取
-    Public Function DealListPage(Task As Model_Task, UILog As Action(Of String), Process As Action(Of String), Optional obj As Object = Nothing) As Boolean Implements INF_ListPageSlover.DealListPage
-        Nop(obj)
+    Public Function DealListPage(Task As Model_Task, UILog As Action(Of String), Process As Action(Of String), Optional lst As Object = Nothing) As Boolean Implements INF_ListPageSlover.DealListPage
+        Nop(lst)
 
         Dim Suffix As String = "page"
 
