@@ -17,10 +17,10 @@ Public Class ListPageSlover : Inherits SingletonObject(Of ListPageSlover) : Impl
     ''' first item. Every Contains test guards the (1) index of the split that follows it.
     ''' </summary>
     Private Sub DealListPage(Task As Model_Task, html As String, UILog As Action(Of String))
-        Dim temp As New List(Of String), splitm As String = "item-img-inner", splitm1 = "app-productsGalleryView", splitm2 = "offer-image-box", hrefs = "href=""", hreft = """", _
-            Domain = "<div class=""util-valign img-wrap"">", imgs = "https:"
-        If html.Contains(splitm) Then
-            Dim allcontents As String() = html.Split(New String() {splitm}, StringSplitOptions.RemoveEmptyEntries)
+        Dim temp As New List(Of String), itemImgInner As String = "item-img-inner", galleryView = "app-productsGalleryView", offerImageBox = "offer-image-box", hrefs = "href=""", hreft = """", _
+            imgWrap = "<div class=""util-valign img-wrap"">", scheme = "https:"
+        If html.Contains(itemImgInner) Then
+            Dim allcontents As String() = html.Split(New String() {itemImgInner}, StringSplitOptions.RemoveEmptyEntries)
             For i = 1 To allcontents.Length - 1
                 Dim title = GetTitle_Alibaba(allcontents(i)), price = GetPrice_Alibaba(allcontents(i)),
                 sold = GetSold_Alibaba(allcontents(i)), company = GetCompany_Alibaba(allcontents(i)), favor = GetAdmiring_Alibaba(allcontents(i))
@@ -42,15 +42,15 @@ Public Class ListPageSlover : Inherits SingletonObject(Of ListPageSlover) : Impl
                     info.Add(favor)
                 End If
 
-                If allcontents(i).Contains(splitm2) Then
-                    Dim ContentArr As String() = allcontents(i).Split(New String() {splitm2}, StringSplitOptions.RemoveEmptyEntries)
+                If allcontents(i).Contains(offerImageBox) Then
+                    Dim ContentArr As String() = allcontents(i).Split(New String() {offerImageBox}, StringSplitOptions.RemoveEmptyEntries)
                     Dim ImageStart = ContentArr(0)
                     If ImageStart.Contains(hrefs) Then
                         Dim imagespit = ImageStart.Split(New String() {hrefs}, StringSplitOptions.RemoveEmptyEntries)
                         Dim imagend = imagespit(1)
                         If imagend.Contains(hreft) Then
                             imagend = imagend.Split(New String() {hreft}, StringSplitOptions.RemoveEmptyEntries)(0)
-                            If Not imagend.ToLower.StartsWith(imgs) Then imagend = imgs + imagend
+                            If Not imagend.ToLower.StartsWith(scheme) Then imagend = scheme + imagend
                             If imagend <> NotFound Then
                                 ' Building Detail with Task is the only hand-off of the link
                                 ' in this branch. The instance is not kept here.
@@ -90,7 +90,7 @@ Public Class ListPageSlover : Inherits SingletonObject(Of ListPageSlover) : Impl
                             allcontent1 = allcontent1.Split(New String() {"href="""}, StringSplitOptions.RemoveEmptyEntries)(1)
                             If allcontent1.Contains("""") Then
                                 detailurl = allcontent1.Split(New String() {""""}, StringSplitOptions.RemoveEmptyEntries)(0)
-                                If Not detailurl.ToLower.StartsWith(imgs) Then detailurl = imgs + detailurl
+                                If Not detailurl.ToLower.StartsWith(scheme) Then detailurl = scheme + detailurl
                             End If
                             If detailurl <> NotFound Then
                                 Dim Detail As New Detail(Task, detailurl, info, title)
@@ -100,20 +100,20 @@ Public Class ListPageSlover : Inherits SingletonObject(Of ListPageSlover) : Impl
                     Next
                 End If
             End If
-        ElseIf html.Contains(splitm1) Then
+        ElseIf html.Contains(galleryView) Then
             ' Relative links in this layout are joined to the scheme and host of the listing
             ' URL.
-            Dim allcontent As String = Split(html, splitm1)(1), allcontents1 As String()
+            Dim allcontent As String = Split(html, galleryView)(1), allcontents1 As String()
             System.Diagnostics.Debug.Print(Task.IsUrl)
-            Dim domainsplit = GetDomain(Task.IsUrl), domainstart As String = "id=""no-repeater-btn""" 'id="no-repeater-btn"
+            Dim domainsplit = GetDomain(Task.IsUrl), noRepeaterBtn As String = "id=""no-repeater-btn""" 'id="no-repeater-btn"
             ' Cut at the no-repeater button so markup after the item list is not read as
             ' items.
-            If allcontent.Contains(domainstart) Then
-                allcontent = allcontent.Split(New String() {domainstart}, StringSplitOptions.None)(0)
+            If allcontent.Contains(noRepeaterBtn) Then
+                allcontent = allcontent.Split(New String() {noRepeaterBtn}, StringSplitOptions.None)(0)
             End If
-            Dim divs1 As String = "data-promotion-listitem" '"data-promotion-listitem"
-            If allcontent.Contains(divs1) Then
-                allcontents1 = allcontent.Split(New String() {divs1}, StringSplitOptions.RemoveEmptyEntries)
+            Dim promotionListItem As String = "data-promotion-listitem" '"data-promotion-listitem"
+            If allcontent.Contains(promotionListItem) Then
+                allcontents1 = allcontent.Split(New String() {promotionListItem}, StringSplitOptions.RemoveEmptyEntries)
                 For i = 1 To allcontents1.Length - 1
                     Dim allcontent1 = allcontents1(i)
                     Dim title = GetTitle_Alibaba_2(allcontent1), price = GetPrice_Alibaba(allcontent1),
@@ -171,7 +171,7 @@ Public Class ListPageSlover : Inherits SingletonObject(Of ListPageSlover) : Impl
                         Dim imageend As String = allcontent(i).Split(New String() {"href="""}, StringSplitOptions.RemoveEmptyEntries)(1)
                         If imageend.Contains("""") Then
                             detailurl = imageend.Split(New String() {""""}, StringSplitOptions.RemoveEmptyEntries)(0)
-                            If Not detailurl.ToLower.StartsWith(imgs) Then detailurl = imgs + detailurl
+                            If Not detailurl.ToLower.StartsWith(scheme) Then detailurl = scheme + detailurl
                         End If
                         If detailurl <> NotFound Then
                             Dim Detail As New Detail(Task, detailurl, info, title)
@@ -183,8 +183,8 @@ Public Class ListPageSlover : Inherits SingletonObject(Of ListPageSlover) : Impl
         ElseIf html.Contains("id=""J-l-list-item-main-wrap""") Then
             ' This layout is left alone: nothing is collected and no error is logged.
             Return
-        ElseIf html.Contains(Domain) Then
-            temp = html.Split(New String() {Domain}, StringSplitOptions.None).ToList
+        ElseIf html.Contains(imgWrap) Then
+            temp = html.Split(New String() {imgWrap}, StringSplitOptions.None).ToList
             For i = 1 To temp.Count - 1
                 Dim title = GetValue(temp(i), "<img class=""util-valign-inner"" alt=""", """")
                 If title <> NotFound Then
@@ -205,12 +205,12 @@ Public Class ListPageSlover : Inherits SingletonObject(Of ListPageSlover) : Impl
                 If moq <> NotFound Then
                     info.Add(moq)
                 End If
-                Dim divs1 As String = GetValue(temp(i), "href=""", """")
-                If divs1 <> NotFound Then
+                Dim link As String = GetValue(temp(i), "href=""", """")
+                If link <> NotFound Then
                     ' This check is case-sensitive, unlike the other branches.
-                    If Not divs1.StartsWith("https:") Then divs1 = "https:" + divs1
-                    Dim Detail As New Detail(Task, divs1, info, title)
-                    UILog("新增项:" + GetLogURL(divs1))
+                    If Not link.StartsWith("https:") Then link = "https:" + link
+                    Dim Detail As New Detail(Task, link, info, title)
+                    UILog("新增项:" + GetLogURL(link))
                 End If
             Next
         Else
