@@ -419,40 +419,40 @@ Public Class Detail
                 splstr1 = splstr1.Split(New String() {mDesc_end}, StringSplitOptions.RemoveEmptyEntries)(0)
                 If splstr1.Contains(mDesc_end0) Then
 
-                    Dim splstr2_price As String()
-                    splstr2_price = splstr1.Split(New String() {mDesc_end0}, StringSplitOptions.RemoveEmptyEntries)
+                    Dim entries As String()
+                    entries = splstr1.Split(New String() {mDesc_end0}, StringSplitOptions.RemoveEmptyEntries)
                     ' Index 0 is the text before the first entry title and is skipped.
-                    For i As Integer = 1 To splstr2_price.Length - 1
-                        Dim Datei As String = splstr2_price(i)
-                        Dim pages As String = ""
+                    For i As Integer = 1 To entries.Length - 1
+                        Dim Datei As String = entries(i)
+                        Dim entryName As String = ""
                         If Datei.Contains(mDesc_end1) And Datei.Contains(mDesc_end2) Then
-                            pages = StrMid(Datei, mDesc_end1, mDesc_end2)
+                            entryName = StrMid(Datei, mDesc_end1, mDesc_end2)
                         End If
-                        If pages.Length > 0 Then
+                        If entryName.Length > 0 Then
                             If Datei.Contains(mDesc_end3) Then
-                                Dim splstr3_price As String()
-                                splstr3_price = Datei.Split(New String() {mDesc_end3}, StringSplitOptions.RemoveEmptyEntries)
+                                Dim titles As String()
+                                titles = Datei.Split(New String() {mDesc_end3}, StringSplitOptions.RemoveEmptyEntries)
                                 Dim Qualityi As String = String.Empty
                                 ' Title values alternate: odd j is a key and the following even j
                                 ' is its value. For example, title="Material" then title="Cotton"
                                 ' gives Material -> Cotton.
-                                For j As Integer = 1 To splstr3_price.Length - 1
-                                    Dim product As String = Sy.Text.Encode.RemoveEscape_HTML(splstr3_price(j).Split(New String() {mDesc_end4}, StringSplitOptions.None)(0))
+                                For j As Integer = 1 To titles.Length - 1
+                                    Dim titleText As String = Sy.Text.Encode.RemoveEscape_HTML(titles(j).Split(New String() {mDesc_end4}, StringSplitOptions.None)(0))
                                     ' An empty title inside the SupplyAbility entry is replaced by
                                     ' that word.
-                                    If product = "" And pages = "SupplyAbility" Then
-                                        product = "SupplyAbility"
+                                    If titleText = "" And entryName = "SupplyAbility" Then
+                                        titleText = "SupplyAbility"
                                     End If
                                     If j Mod 2 = 0 Then
                                         ' A repeated key gets the new value appended after a
                                         ' comma.
                                         If mDescDic.ContainsKey(Qualityi) Then
-                                            mDescDic(Qualityi) += String.Format(",{0}", product)
+                                            mDescDic(Qualityi) += String.Format(",{0}", titleText)
                                         Else
-                                            mDescDic.Add(Qualityi, product)
+                                            mDescDic.Add(Qualityi, titleText)
                                         End If
                                     Else
-                                        Qualityi = product
+                                        Qualityi = titleText
                                     End If
                                 Next
                             End If
@@ -465,15 +465,15 @@ Public Class Detail
             Dim splstr1 As String = StrMid(splstr0, "<table", "</table>")
             Dim attrNameTag As String = "J-attr-name"
             If splstr1.Contains("J-attr-name") Then
-                Dim splstr2_price As String() = splstr1.Split(New String() {attrNameTag}, StringSplitOptions.RemoveEmptyEntries)
+                Dim entries As String() = splstr1.Split(New String() {attrNameTag}, StringSplitOptions.RemoveEmptyEntries)
                 ' Older layout: each J-attr-name row gives the text of its first tag as the key
                 ' and its first title attribute as the value. Repeated keys are comma-joined.
-                For i As Integer = 1 To splstr2_price.Length - 1
-                    Dim Datei As String = splstr2_price(i)
+                For i As Integer = 1 To entries.Length - 1
+                    Dim Datei As String = entries(i)
 
-                    Dim pages As String = ""
+                    Dim entryName As String = ""
                     If Datei.Contains(mDesc_end1) And Datei.Contains(mDesc_end2) Then
-                        pages = StrMid(Datei, mDesc_end1, mDesc_end2)
+                        entryName = StrMid(Datei, mDesc_end1, mDesc_end2)
                     End If
 
                     Dim titlestr As String = "title="""
@@ -482,10 +482,10 @@ Public Class Detail
                         Quality = Split(Datei, titlestr)(1).Split(New String() {""""}, StringSplitOptions.None)(0)
                     End If
 
-                    If mDescDic.ContainsKey(pages) Then
-                        mDescDic(pages) += String.Format(",{0}", Quality)
+                    If mDescDic.ContainsKey(entryName) Then
+                        mDescDic(entryName) += String.Format(",{0}", Quality)
                     Else
-                        mDescDic.Add(pages, Quality)
+                        mDescDic.Add(entryName, Quality)
                     End If
 
                 Next
