@@ -41,8 +41,8 @@ namespace Imp_Flipkart
 
         public string GetDomainFromCountry(Sy.Enum.Item item)
         {
-            var e = item as Sy.Enum.Item<Country>;
-            return @"https://" + e.Enum.ToString().Replace("_", ".") + "/";
+            var countryItem = item as Sy.Enum.Item<Country>;
+            return @"https://" + countryItem.Enum.ToString().Replace("_", ".") + "/";
         }
 
         /// <summary>
@@ -51,8 +51,8 @@ namespace Imp_Flipkart
         /// </summary>
         public PageType GetPageTypeFormUrl(string URL)
         {
-            var listpage = @"/p/";
-            if (URL.Contains(listpage))
+            var detailMarker = @"/p/";
+            if (URL.Contains(detailMarker))
             {
                 return PageType.Detail;
             }
@@ -84,8 +84,8 @@ namespace Imp_Flipkart
         }
         public PageType GetPageTypeTaskMode(Sy.Enum.Item item)
         {
-            var e = (TaskMode)(item as Sy.Enum.Item<TaskMode>);
-            switch (e)
+            var taskMode = (TaskMode)(item as Sy.Enum.Item<TaskMode>);
+            switch (taskMode)
             {
                 case TaskMode.Detail:
                     return PageType.Detail;

@@ -345,7 +345,7 @@ namespace Imp_Flipkart
 
             #region 图片
             var ImageStarter = "<div class=\"_2_AcLJ";
-            var PageImagesdic = new List<string>();
+            var PageImageslst = new List<string>();
             if (html.Contains(ImageStarter))
             {
 
@@ -365,11 +365,11 @@ namespace Imp_Flipkart
                         if (ImageExplain.Contains("?q="))
                             ImageExplain = ImageExplain.Split(new string[] { "?q=" }, StringSplitOptions.None)[0];
 
-                        PageImagesdic.Add(ImageExplain);
+                        PageImageslst.Add(ImageExplain);
                     }
                 }
             }
-            PageImages = PageImagesdic;
+            PageImages = PageImageslst;
 
             #endregion
 

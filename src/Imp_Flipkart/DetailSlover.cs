@@ -13,9 +13,9 @@ namespace Imp_Flipkart
         /// </summary>
         public INF_Detail_Function GetDetailFromHtml(Model_Task Task, string URL, string Html, string DomHtml, Action<string> UILog = null)
         {
-            var v = new Detail(Task, URL);
-            v.Deal(Html, DomHtml);
-            return v;
+            var detail = new Detail(Task, URL);
+            detail.Deal(Html, DomHtml);
+            return detail;
         }
     }
 }

@@ -15,27 +15,27 @@ namespace Imp_Flipkart
     {
         public void DealListPage(Model_Task Task, string Html, string DomHtml, Action<string> UILog)
         {
-            int i = GetProductsFromListPage(Task, Html, DomHtml, UILog);
-            if (i > 0)
-                UILog(string.Format("{0}共采集了{1}个产品", Task.Name, i));
+            int count = GetProductsFromListPage(Task, Html, DomHtml, UILog);
+            if (count > 0)
+                UILog(string.Format("{0}共采集了{1}个产品", Task.Name, count));
         }
 
         /// <summary>
         /// Walks PageStart..PageEnd inclusive and rewrites the task URL in place for each page.
         /// </summary>
-        public bool DealListPage(Model_Task task, Action<string> UILog, Action<string> Process, object obj)
+        public bool DealListPage(Model_Task task, Action<string> UILog, Action<string> Process, object lst)
         {
-            var Knownlst = obj as List<Detail>;
+            var Knownlst = lst as List<Detail>;
             for (int i = task.PageStart; i <= task.PageEnd; i++)
             {
                 // Everything from "page=" onward is dropped before the new page number is
                 // appended, so parameters after it are lost. For example, "?q=x&page=2&s=y"
                 // becomes "?q=x&page=3"; a URL without a query gets "?page=".
-                var str = "page=";
-                if (task.IsUrl.Contains(str))
+                var pageParam = "page=";
+                if (task.IsUrl.Contains(pageParam))
                 {
-                    var dd = task.IsUrl.Split(new string[] { str }, System.StringSplitOptions.None);
-                    task.IsUrl = string.Format("{0}page={1}", dd[0], i);
+                    var parts = task.IsUrl.Split(new string[] { pageParam }, System.StringSplitOptions.None);
+                    task.IsUrl = string.Format("{0}page={1}", parts[0], i);
                 }
                 else
                     task.IsUrl = string.Format("{0}{1}page={2}", task.IsUrl, task.IsUrl.Contains("?") ? "&" : "?", i);
@@ -51,9 +51,9 @@ namespace Imp_Flipkart
                     return false;
                 }
 
-                int j = GetProductsFromListPage(task, html, "", UILog);
-                if (j > 0)
-                    UILog(string.Format("{0}第{1}页共采集了{2}个产品", task.Name, i, j));
+                int count = GetProductsFromListPage(task, html, "", UILog);
+                if (count > 0)
+                    UILog(string.Format("{0}第{1}页共采集了{2}个产品", task.Name, i, count));
 
                 // Integer percentage of pages done. With start 1, end 4 and i=2, this gives
                 // 2*100/4 = 50.
