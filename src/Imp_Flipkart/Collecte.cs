@@ -35,8 +35,7 @@ namespace Imp_Flipkart
 
         public Sy.Enum.Item[] GetAllCountry()
         {
-            Sy.Enum.Item[] items = Sy.Enum.GetItems<Country>();
-            return items;
+            return Sy.Enum.GetItems<Country>();
         }
 
         public string GetDomainFromCountry(Sy.Enum.Item item)
@@ -79,8 +78,7 @@ namespace Imp_Flipkart
 
         public Sy.Enum.Item[] GetSupportedTaskMode()
         {
-            var Items = Sy.Enum.GetItems<TaskMode>();
-            return Items;
+            return Sy.Enum.GetItems<TaskMode>();
         }
         public PageType GetPageTypeTaskMode(Sy.Enum.Item item)
         {

@@ -120,8 +120,7 @@ namespace Imp_Flipkart
                     ProUrl = Encode.RemoveEscape_HTML(ProUrl);
                     ProOffValue = Encode.RemoveEscape_HTML(ProOffValue);
                     ProTitle = Encode.RemoveEscape_HTML(ProTitle);
-                    var p = new DetailSimple(ProUrl, ProTitle, ProCategory, ProOffValue, ProPayValue);
-                    Products.Add(p);
+                    Products.Add(new DetailSimple(ProUrl, ProTitle, ProCategory, ProOffValue, ProPayValue));
                     UILog(string.Format("新增商品：PID={0}", ProPID));
                 }
             }
@@ -139,7 +138,7 @@ namespace Imp_Flipkart
                 {
                     // Passing a null list makes the constructor store each product straight to the
                     // database.
-                    var v = new Detail(task, item, null);
+                    new Detail(task, item, null);
                 }
             }
             return Products.Count;
