@@ -66,13 +66,13 @@ namespace Imp_Flipkart
                     return "-1";
                 }
                 else
-                    return (((UnitEnum)this.Unit).ToString() + " " + this.PriceValue);
+                    return (this.Unit.ToString() + " " + this.PriceValue);
             }
         }
         [NonSQL]
         public string Unit_Str => Unit.ToString();
         [NonSQL]
-        public string Unit_Symbol => ((UnitEnum)this.Unit).GetDescription();
+        public string Unit_Symbol => this.Unit.GetDescription();
         public UnitEnum Unit { get; set; }
         public string PriceValue { get; set; }
         [UIAdapter("产品ID", Width = 135)]
@@ -430,7 +430,7 @@ namespace Imp_Flipkart
                 var itemListElementHead = "itemListElement";
                 if (CatgoryHtml.Contains(itemListElementHead))
                 {
-                    CatgoryHtml = (Sy.String)CatgoryHtml.After(itemListElementHead);
+                    CatgoryHtml = CatgoryHtml.After(itemListElementHead);
                 }
 
                 var items = "item";
@@ -448,7 +448,7 @@ namespace Imp_Flipkart
                             {
                                 CategoryDetail += ">";
                             }
-                            var CatgoryItemValue = ((Sy.String)CatgoryItem).Mid(CatgoryItemStarter, CatgoryItemEnd);
+                            var CatgoryItemValue = CatgoryItem.Mid(CatgoryItemStarter, CatgoryItemEnd);
                             CategoryDetail += CatgoryItemValue;
                             Category = CatgoryItemValue;
                         }
