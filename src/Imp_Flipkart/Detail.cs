@@ -51,7 +51,7 @@ namespace Imp_Flipkart
             : this(task, p.URL, p.Price, p.Title, lst)
         { }
 
-        [SQLEnumKey(0)]
+        [SQLEnumKey(SQLKey.Task)]
         public Model_Task Task { get; set; }
         [NonSQL]
         [UIAdapter("价格", Width = 80)]
