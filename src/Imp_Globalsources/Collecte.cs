@@ -39,10 +39,10 @@ namespace Imp_Globalsources
 
         public string GetDomainFromCountry(Item item)
         {
-            Item<Country> item2 = item as Item<Country>;
+            Item<Country> countryItem = item as Item<Country>;
             // The country enum name becomes the host by turning underscores into dots, so each
             // member must be spelled as its domain with "_" for ".".
-            return "https://" + item2.Enum.ToString().Replace("_", ".") + "/";
+            return "https://" + countryItem.Enum.ToString().Replace("_", ".") + "/";
         }
 
         public PageType GetPageTypeFormUrl(string URL)

@@ -215,9 +215,9 @@ namespace Imp_Globalsources
         /// <summary>
         /// 获取图片保存路径
         /// </summary>
-        public string GetImageSavePath(ImageInfo url, bool LocalDownloadSuccess, bool NetDownloadSuccess, bool UploadSuccess, bool CopyToClipBoard)
+        public string GetImageSavePath(ImageInfo url, bool p, bool t, bool i, bool m)
         {
-            return SingletonOtherObject<Cls_DefaultProperty>.Instance.GetImageSavePath(this, url, LocalDownloadSuccess, NetDownloadSuccess, UploadSuccess, CopyToClipBoard);
+            return SingletonOtherObject<Cls_DefaultProperty>.Instance.GetImageSavePath(this, url, p, t, i, m);
         }
         public void Deal(string Page, Action<string> UILog = null)
         {
@@ -490,24 +490,24 @@ namespace Imp_Globalsources
         private List<string> GetAttri(string[] List, Dictionary<string, string> DescriptionValue)
         {
             var AttriValue = new List<string>();
-            var temlist3 = DescriptionValue.Keys.ToList();
-            foreach (var item in temlist3)
+            var keys = DescriptionValue.Keys.ToList();
+            foreach (var item in keys)
             {
                 Sy.String itemU = (Sy.String)item;
                 // Keys match by substring after lowercasing, so "Colour Options" or "Size Range"
                 // also count.
                 if (itemU.ToLower().ContainsOne(List))
                 {
-                    var value3 = DescriptionValue[item];
-                    if (!value3.Contains(','))
+                    var value = DescriptionValue[item];
+                    if (!value.Contains(','))
                     {
-                        AttriValue.Add(value3);
+                        AttriValue.Add(value);
                     }
                     else
                     {
                         // A comma-separated value replaces everything gathered so far for this
                         // attribute instead of appending, so the last comma-bearing key wins.
-                        AttriValue = value3.Split(',').ToList();
+                        AttriValue = value.Split(',').ToList();
                     }
                 }
             }

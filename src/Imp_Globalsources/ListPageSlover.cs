@@ -14,14 +14,14 @@ namespace Imp_Globalsources
     {
         public void DealListPage(Model_Task Task, string Html, string DomHtml, Action<string> UILog)
         {
-            var products = GetProductsFromListPage(Task, Html, DomHtml, UILog);
-            if (products > 0)
-                UILog(string.Format("{0}共采集了{1}个产品", Task.Name, products));
+            var count = GetProductsFromListPage(Task, Html, DomHtml, UILog);
+            if (count > 0)
+                UILog(string.Format("{0}共采集了{1}个产品", Task.Name, count));
         }
 
-        public bool DealListPage(Model_Task task, Action<string> UILog, Action<string> Process,object obj)
+        public bool DealListPage(Model_Task task, Action<string> UILog, Action<string> Process,object lst)
         {
-            List<Detail> items = obj as List<Detail>;
+            List<Detail> items = lst as List<Detail>;
             // PageStart and PageEnd are both inclusive; each page's offset is 80 * i, so page 2
             // asks for prodNo=160.
             for (int i = task.PageStart; i <= task.PageEnd; i++)
@@ -58,9 +58,9 @@ namespace Imp_Globalsources
                 }
                 else
                 {
-                    int i2 = GetProductsFromListPage(task, Html, "", UILog);
-                    if (i2 > 0)
-                        UILog(string.Format("{0}第{1}页共采集了{2}个产品", task.Name, i, i2));
+                    int count = GetProductsFromListPage(task, Html, "", UILog);
+                    if (count > 0)
+                        UILog(string.Format("{0}第{1}页共采集了{2}个产品", task.Name, i, count));
                 }
                 // Progress is the percentage of pages done. With pages 1 to 4, after page 2 it is
                 // (2*100)/4 = 50.
@@ -137,19 +137,19 @@ namespace Imp_Globalsources
                     // "US$3.2". A missing "US$" prefix is added.
                     if (!str.StartsWith("US$"))
                     {
-                        char sportYear = '-';
-                        if (!str.Contains(sportYear))
+                        char rangeSeparator = '-';
+                        if (!str.Contains(rangeSeparator))
                             detail.Price = "US$" + str;
                         else
-                            detail.Price = "US$" + str.Split(sportYear)[1];
+                            detail.Price = "US$" + str.Split(rangeSeparator)[1];
                     }
                     else
                     {
-                        char sportYear = '-';
-                        if (!str.Contains(sportYear))
+                        char rangeSeparator = '-';
+                        if (!str.Contains(rangeSeparator))
                             detail.Price = str;
                         else
-                            detail.Price = "US$" + str.Split(sportYear)[1];
+                            detail.Price = "US$" + str.Split(rangeSeparator)[1];
                     }
                 }
                 Price = "<p class=\"image_info_item\"><em class=\"image_MOQ\" title=\"";
@@ -161,11 +161,11 @@ namespace Imp_Globalsources
                     detail.MinOrder = ProductItem.Split(new string[] { Price }, StringSplitOptions.None)[1].Split('"')[0];
                 
                 string PID = "";
-                Sy.String str2 = (Sy.String)detail.URL;
+                Sy.String detailUrl = (Sy.String)detail.URL;
                 // PID is the text between "/sm/" and ".htm", and it is only used in the log line.
                 // When either marker is missing, an empty PID is logged.
-                if (str2.ContainsAll(new string[] { "/sm/", ".htm" }))
-                { PID = (string)str2.Mid("/sm/", ".htm"); }
+                if (detailUrl.ContainsAll(new string[] { "/sm/", ".htm" }))
+                { PID = (string)detailUrl.Mid("/sm/", ".htm"); }
                 UILog("新增商品：PID=" + PID);
                 return detail;
             }
