@@ -84,7 +84,7 @@ namespace Imp_Globalsources
                 return false;
             }
             // Construction alone records the detail; the instance is not kept.
-            Detail detail = new Detail(task, str);
+            new Detail(task, str);
             return true;
 
         }

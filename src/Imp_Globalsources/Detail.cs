@@ -98,8 +98,7 @@ namespace Imp_Globalsources
                     string value = url.Mid(startstr, endstr);
                     // The rebuilt address uses the segment between "/I/" and "/p/" and the product
                     // ID; if that segment is missing the result is "NotFound".
-                    string url2 = "https://" + key + ".globalsources.com/gsol/I/" + value + "/p/sm/" + PID + ".html?";
-                    return url2;
+                    return "https://" + key + ".globalsources.com/gsol/I/" + value + "/p/sm/" + PID + ".html?";
                 }
                 return "NotFound";
             }
