@@ -152,7 +152,7 @@ namespace Imp_Globalsources
         public List<string> Keyword { get; set; }
         [NonSQL]
         public UploadResult UploadResult { get; set; }
-        [SQLEnumKey(0)]
+        [SQLEnumKey(SQLKey.Task)]
         public Model_Task Task { get; set; }
         /// <summary>
         /// 包含图片来源
