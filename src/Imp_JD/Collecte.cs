@@ -53,17 +53,17 @@ namespace Imp_JD
 
         public string GetDomainFromCountry(Item item)
         {
-            Item<Country> c = item as Item<Country>;
-            return "https://" + c.Enum.ToString().Replace("_", ".") + "/";
+            Item<Country> countryItem = item as Item<Country>;
+            return "https://" + countryItem.Enum.ToString().Replace("_", ".") + "/";
         }
 
         public PageType GetPageTypeFormUrl(string URL)
         {
-            string iscurl = "item.";
+            string detailMarker = "item.";
 
             // Any URL containing "item." is treated as a product page; everything else is assumed
             // to be a search-result page.
-            if (URL.Contains(iscurl))
+            if (URL.Contains(detailMarker))
                 return PageType.Detail;
             else
                 return PageType.List;

@@ -112,10 +112,10 @@ namespace Imp_JD
             get
             {
                 // https://item.jd.com/1958566.html
-                Sy.String s = DetailUrl.ToLower();
+                Sy.String url = DetailUrl.ToLower();
                 string com = "com/", url_mark = ".html";
-                if (s.ContainsAll(com, url_mark))
-                    return s.Mid(com, url_mark);
+                if (url.ContainsAll(com, url_mark))
+                    return url.Mid(com, url_mark);
                 return "NotFound";
             }
         }
@@ -348,27 +348,27 @@ namespace Imp_JD
                 string colorSize_fir = "colorSize:", warestatus_sec = "warestatus";
                 if (pageConfig.ContainsAll(colorSize_fir, warestatus_sec))
                 {
-                    Sy.String lst = pageConfig.Mid(colorSize_fir, warestatus_sec);
+                    Sy.String colorSizeBlock = pageConfig.Mid(colorSize_fir, warestatus_sec);
                     // A "{}," inside the colorSize block indicates no usable variant entries, so
                     // variant parsing is skipped.
-                    if (!lst.Contains("{},"))
+                    if (!colorSizeBlock.Contains("{},"))
                     {
-                        lst = pageConfig.Mid(colorSize_fir, "],");
-                        if (lst.Contains("},{"))
+                        colorSizeBlock = pageConfig.Mid(colorSize_fir, "],");
+                        if (colorSizeBlock.Contains("},{"))
                         {
                             // Each "},{" separates one SKU object; the first and last pieces keep
                             // their brackets, which are stripped below.
-                            List<Sy.String> lst2 = lst.Split("},{", StringSplitOptions.None).ToList();
+                            List<Sy.String> skuEntries = colorSizeBlock.Split("},{", StringSplitOptions.None).ToList();
 
-                            foreach (var item2 in lst2)
+                            foreach (var skuEntry in skuEntries)
                             {
                                 // Quotes and brackets are removed so that each entry reads as
                                 // plain "key:value" pairs separated by commas.
-                                Sy.String item = item2.Replace("\"", "").Replace("[", "").Replace("{", "").Replace("}", "").Trim();
+                                Sy.String item = skuEntry.Replace("\"", "").Replace("[", "").Replace("{", "").Replace("}", "").Trim();
                                 List<Sy.String> att = item.Split(",", StringSplitOptions.None).ToList();
 
                                 string skuId = "";
-                                List<string> l = new List<string>();
+                                List<string> values = new List<string>();
                                 foreach (var item_att in att)
                                 {
                                     if (item_att.Contains(":"))
@@ -394,7 +394,7 @@ namespace Imp_JD
 
                                             // Keeps one ordered value list per SKU, which later
                                             // becomes that variant's attribute combination.
-                                            l.Add(v);
+                                            values.Add(v);
                                         }
                                         else
                                         {
@@ -402,15 +402,15 @@ namespace Imp_JD
                                         }
                                     }
                                 }
-                                if (!Skus.Keys.Any(k => k.SequenceEqual(l)))
+                                if (!Skus.Keys.Any(k => k.SequenceEqual(values)))
                                 {
                                     if (skuId.NotEmpty())
                                     {
                                         // A SKU is kept only if it has both an ID and at least one
                                         // attribute value.
-                                        if (l.Count > 0)
+                                        if (values.Count > 0)
                                         {
-                                            Skus.Add(l, skuId);
+                                            Skus.Add(values, skuId);
                                         }
                                     }
                                 }
@@ -436,10 +436,10 @@ namespace Imp_JD
                     // "choose-attr-2" gives "2".
                     if (Page.Contains("data-type=\"" + item.Key + "\""))
                     {
-                        var temp1 = Page.Split("data-type=\"" + item.Key + "\"")[0];
-                        if (temp1.Contains("<div id=\"choose-attr-"))
+                        var textBefore = Page.Split("data-type=\"" + item.Key + "\"")[0];
+                        if (textBefore.Contains("<div id=\"choose-attr-"))
                         {
-                            string tempAttrID = temp1.Split("<div id=\"choose-attr-").Last();
+                            string tempAttrID = textBefore.Split("<div id=\"choose-attr-").Last();
 
                             string AttrID = tempAttrID.Split('"')[0];
                             // The attribute index is its position in the list, so the order of the
@@ -482,51 +482,51 @@ namespace Imp_JD
             #endregion
             //< div class="name goods-name">
             string first1 = "<div class=\"name\">", first2 = "<div class=\"mt\">";
-            Sy.String shop2 = "";
+            Sy.String shopBlock = "";
             if (Page.Contains(first1))
             {
                 // The shop block is found via the "name" div first and the "mt" div second; the
                 // shop name is its title attribute.
-                shop2 = Page.Mid(first1, "</div>"); ;
+                shopBlock = Page.Mid(first1, "</div>"); ;
             }
             else if (Page.Contains(first2))
             {
-                shop2 = Page.Mid(first2, "</div>");
+                shopBlock = Page.Mid(first2, "</div>");
             }
             var shopnametemp = "title=\"";
-            if (shop2.Contains(shopnametemp))
+            if (shopBlock.Contains(shopnametemp))
             {
-                Shopname = shop2.Mid(shopnametemp, "\"");
+                Shopname = shopBlock.Mid(shopnametemp, "\"");
             }
 
             //< ul class="p-parameter-list">
             Sketch = "";
             string first = "=\"parameter2";
-            Dictionary<string, string> dic6 = new Dictionary<string, string>();
+            Dictionary<string, string> descriptionKv = new Dictionary<string, string>();
             if (html.Contains(first))
             {
                 // Parameter items are split on "<li", and each key and value are divided by a
                 // full-width colon. Only the first occurrence of a key is kept.
-                Sy.String shutast = Page.Mid(first, "</ul>");
+                Sy.String parameterBlock = Page.Mid(first, "</ul>");
                 var baseinfo = "<li";
-                if (shutast.Contains(baseinfo))
+                if (parameterBlock.Contains(baseinfo))
                 {
-                    List<Sy.String> items = shutast.Split(baseinfo).ToList();
-                    foreach (var item1 in items)
+                    List<Sy.String> items = parameterBlock.Split(baseinfo).ToList();
+                    foreach (var parameterItem in items)
                     {
                         string left = ">", right = "</li>";
-                        if (item1.ContainsAll(left, right))
+                        if (parameterItem.ContainsAll(left, right))
                         {
-                            var tempkv = item1.Mid(left, right);
+                            var tempkv = parameterItem.Mid(left, right);
                             if (tempkv.Contains("："))
                             {
                                 string k = tempkv.Split("：")[0];
                                 Sy.String v = tempkv.Split("：")[1];
                                 if (v.Contains(">") && v.Contains("<"))
                                     v = v.Mid(">", "<");
-                                if (!dic6.Keys.Contains(k))
+                                if (!descriptionKv.Keys.Contains(k))
                                 {
-                                    dic6.Add(k, v);
+                                    descriptionKv.Add(k, v);
                                 }
                             }
                         }
@@ -555,7 +555,7 @@ namespace Imp_JD
             {
                 Products = null;
             }
-            Description_Kv = dic6;
+            Description_Kv = descriptionKv;
 
             // Assigned on every call, so values from an earlier Deal are replaced.
             Keyword = VELVERO.Imp_Common.Instance.GetKeywordsFromHtmlPage(html);
@@ -583,18 +583,18 @@ namespace Imp_JD
                         var geshi2 = "</a>";
                         if (item.ContainsAll(geshi1, geshi2))
                         {
-                            Sy.String temp1 = item.Mid(geshi1, geshi2);
+                            Sy.String segment = item.Mid(geshi1, geshi2);
                             string q = ">";
 
-                            if (temp1.Contains(q))
+                            if (segment.Contains(q))
                             {
-                                temp1 = temp1.After(q);
+                                segment = segment.After(q);
                             }
 
                             if (CategoryDetail != null && CategoryDetail.Length > 0)
                                 CategoryDetail += ">";
-                            CategoryDetail += temp1;
-                            Category = temp1;
+                            CategoryDetail += segment;
+                            Category = segment;
                         }
                     }
                 }

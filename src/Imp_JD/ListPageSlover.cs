@@ -22,16 +22,16 @@ namespace Imp_JD
             if (count > 0) UILog(string.Format("{0}共采集了{1}个产品", Task.Name, count));
         }
 
-        public bool DealListPage(Model_Task task, Action<string> UILog, Action<string> Process, object obj = null)
+        public bool DealListPage(Model_Task task, Action<string> UILog, Action<string> Process, object lst = null)
         {
-            List<Detail> lstProducts_All_Convert = obj as List<Detail>;
+            List<Detail> lstProducts_All_Convert = lst as List<Detail>;
             for (int i = task.PageStart; i <= task.PageEnd; i++)
             {
-                string iscurl = "&page=";
+                string pageParam = "&page=";
 
-                if (task.IsUrl.Contains(iscurl))
+                if (task.IsUrl.Contains(pageParam))
                 {
-                    string[] Key_Value = task.IsUrl.Split(new string[] { iscurl }, StringSplitOptions.None);
+                    string[] Key_Value = task.IsUrl.Split(new string[] { pageParam }, StringSplitOptions.None);
                     // Pages on the site use odd numbers only, so task page i maps to URL page
                     // 2i-1, e.g. pages 1, 2, 3 become 1, 3, 5. Any existing "&page=" part and
                     // everything after it is replaced.
@@ -82,22 +82,22 @@ namespace Imp_JD
             }
             List<Inf_JD.INF_DetailSimple> lst = new List<Inf_JD.INF_DetailSimple>();
 
-            Sy.String Html1 = Html;
+            Sy.String page = Html;
             string geshi_fir = "<div class=\"gl-i-wrap";
             string geshi_fir_2 = "<div class=\"p-img\">";
-            if (!Html1.Contains(geshi_fir))
+            if (!page.Contains(geshi_fir))
             {
                 // Falls back to the "p-img" block marker when the "gl-i-wrap" card marker is
                 // absent.
                 geshi_fir = geshi_fir_2;
             }
-            if (Html1.Contains(geshi_fir))
+            if (page.Contains(geshi_fir))
             {
-                List<Sy.String> lst2 = Html1.Split(geshi_fir).ToList();
+                List<Sy.String> cards = page.Split(geshi_fir).ToList();
                 // Starts at 1 because piece 0 is the page text before the first product card.
-                for (int j = 1; j < lst2.Count; j++)//jdstock.goods.1.html?keyname=创意&amp;key=
+                for (int j = 1; j < cards.Count; j++)//jdstock.goods.1.html?keyname=创意&amp;key=
                 {
-                    Sy.String item = lst2[j];
+                    Sy.String item = cards[j];
 
                     #region Title
                     #region 标题
@@ -168,40 +168,40 @@ namespace Imp_JD
                         }
                     }
 
-                    var level = "<div class=\"p-commit\"";
+                    var commitStarter = "<div class=\"p-commit\"";
 
-                    var temp1 = SpliterPara(item, level, "</div>");
+                    var commitBlock = SpliterPara(item, commitStarter, "</div>");
                     //<div class="p-commit"><strong><a href="//item.jd.com/1586016.html#comment" target="_blank" 
-                    var LevelStr = "";
+                    var ProductUrl = "";
                     //<div class="p-img"><a href="//item.jd.com/11114660444.html" target="_blank" clstag="pageclick|keycount|230104a|18">
-                    if (temp1 != null)
+                    if (commitBlock != null)
                     {
-                        LevelStr = SpliterPara(temp1.ToString(), "href=\"", "\"");
-                        if (LevelStr != null)
+                        ProductUrl = SpliterPara(commitBlock.ToString(), "href=\"", "\"");
+                        if (ProductUrl != null)
                         {
-                            LevelStr = LevelStr.Replace("#comment", "");
+                            ProductUrl = ProductUrl.Replace("#comment", "");
                         }
                     }
 
-                    if (string.IsNullOrEmpty(LevelStr))
+                    if (string.IsNullOrEmpty(ProductUrl))
                     {
                         if (!string.IsNullOrEmpty(TitleBlock))
                         {
                             // The product link comes from the comment link, then from the title
                             // block with single quotes, then with double quotes.
-                            LevelStr = SpliterPara(TitleBlock, "href='", "'");
-                            if (string.IsNullOrEmpty(LevelStr))
+                            ProductUrl = SpliterPara(TitleBlock, "href='", "'");
+                            if (string.IsNullOrEmpty(ProductUrl))
                             {
-                                LevelStr = SpliterPara(TitleBlock, "href=\"", "\"");
+                                ProductUrl = SpliterPara(TitleBlock, "href=\"", "\"");
                             }
                         }
                     }
 
                     var PID = "";
-                    Sy.String LevelStr1 = LevelStr;
-                    if (!string.IsNullOrEmpty(LevelStr) && LevelStr1.ContainsAll(".com/", ".html"))
+                    Sy.String ProductUrlText = ProductUrl;
+                    if (!string.IsNullOrEmpty(ProductUrl) && ProductUrlText.ContainsAll(".com/", ".html"))
                     {
-                        PID = LevelStr1.Mid(".com/", ".html");
+                        PID = ProductUrlText.Mid(".com/", ".html");
                     }
 
                     #endregion
@@ -209,7 +209,7 @@ namespace Imp_JD
                     #region 返回列表
                     // A card is kept only with a title, a link and a product ID; the price and
                     // shop may be empty.
-                    if (!string.IsNullOrEmpty(Title) && !string.IsNullOrEmpty(LevelStr) && !string.IsNullOrEmpty(PID))
+                    if (!string.IsNullOrEmpty(Title) && !string.IsNullOrEmpty(ProductUrl) && !string.IsNullOrEmpty(PID))
                     {
 
                         if (string.IsNullOrEmpty(Price))
@@ -223,15 +223,15 @@ namespace Imp_JD
                         {
                             Name = "";
                         }
-                        if (!LevelStr.Contains("https:"))
+                        if (!ProductUrl.Contains("https:"))
                         {
                             // Protocol-relative links such as "//item.jd.com/1.html" get "https:"
                             // prepended.
-                            LevelStr = "https:" + LevelStr;
+                            ProductUrl = "https:" + ProductUrl;
                         }
 
                         UILog("新增商品：PID=" + PID);
-                        DetailSimple model = new DetailSimple(Price, Title, Name, LevelStr);
+                        DetailSimple model = new DetailSimple(Price, Title, Name, ProductUrl);
                         lst.Add(model);
                     }
                     #endregion
