@@ -47,8 +47,7 @@ namespace Imp_JD
 
         public Item[] GetAllCountry()
         {
-            Item[] types = Sy.Enum.GetItems<Country>();
-            return types;
+            return Sy.Enum.GetItems<Country>();
         }
 
         public string GetDomainFromCountry(Item item)
@@ -100,7 +99,7 @@ namespace Imp_JD
                 return false;
             }
             // The constructor saves the record itself, so the object needs no further use here.
-            Detail model = new Detail(task, str);
+            new Detail(task, str);
             return true;
         }
 

@@ -231,8 +231,7 @@ namespace Imp_JD
                         }
 
                         UILog("新增商品：PID=" + PID);
-                        DetailSimple model = new DetailSimple(Price, Title, Name, ProductUrl);
-                        lst.Add(model);
+                        lst.Add(new DetailSimple(Price, Title, Name, ProductUrl));
                     }
                     #endregion
                 }
@@ -249,7 +248,7 @@ namespace Imp_JD
                 foreach (var simple in lst)
                 {
                     // A null list makes each Detail save itself in its constructor.
-                    Detail detail = new Detail(task, simple, null);
+                    new Detail(task, simple, null);
                 }
             }
 
