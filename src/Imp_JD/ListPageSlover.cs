@@ -176,7 +176,7 @@ namespace Imp_JD
                     //<div class="p-img"><a href="//item.jd.com/11114660444.html" target="_blank" clstag="pageclick|keycount|230104a|18">
                     if (commitBlock != null)
                     {
-                        ProductUrl = SpliterPara(commitBlock.ToString(), "href=\"", "\"");
+                        ProductUrl = SpliterPara(commitBlock, "href=\"", "\"");
                         if (ProductUrl != null)
                         {
                             ProductUrl = ProductUrl.Replace("#comment", "");
