@@ -392,7 +392,7 @@ namespace Imp_Flipkart
                         {
                             // Only the first attribute seeds fresh variants; later attributes
                             // extend clones of the previous round.
-                            lstAt2.Add(new VariantAttr(this.PID.ToString(), new List<string>() { value }, Attributes, PageImages, PriceValueStr));
+                            lstAt2.Add(new VariantAttr(this.PID, new List<string>() { value }, Attributes, PageImages, PriceValueStr));
                         }
                         else
                         {
