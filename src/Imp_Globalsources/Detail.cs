@@ -399,7 +399,7 @@ namespace Imp_Globalsources
                                 // Each first-level variant starts with one value of the first
                                 // attribute and carries the page images and the formatted Price
                                 // string, so variants inherit "-1" when the price is unknown.
-                                NowProductsInfo.Add(new VariantAttr(PID.ToString(), new List<string>() { one }, Attributes, PageImages, Price));
+                                NowProductsInfo.Add(new VariantAttr(PID, new List<string>() { one }, Attributes, PageImages, Price));
                             }
                             else
                             {
