@@ -546,7 +546,7 @@ namespace Imp_JD
                 {
                     // Each variant receives the current Price string, so the unit and value must
                     // be set before this loop runs.
-                    variantAttrs.Add(new VariantAttr(PID.ToString(), item.Key, Attributes, PageImages, Price));
+                    variantAttrs.Add(new VariantAttr(PID, item.Key, Attributes, PageImages, Price));
                 }
                 Products = variantAttrs;
                 Products.ForEach(Product => Product.CalcID(Attributes));
