@@ -123,7 +123,7 @@ namespace Imp_Flipkart
         /// </summary>
         public bool ConvertUrl(Sy.String targetUrl, ref string tempURL)
         {
-            tempURL = (string)targetUrl;
+            tempURL = targetUrl;
             return false;
         }
     }
