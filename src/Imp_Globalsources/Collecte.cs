@@ -92,7 +92,7 @@ namespace Imp_Globalsources
 
         public bool ConvertUrl(Sy.String targetUrl, ref string tempURL)
         {
-            tempURL = (string)targetUrl;
+            tempURL = targetUrl;
             // Returns false with the URL passed through unchanged, so no conversion is done here.
             return false;
         }

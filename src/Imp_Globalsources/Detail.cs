@@ -66,7 +66,7 @@ namespace Imp_Globalsources
             {
                 // The ID is cut from the lowercased URL between "sm/" and ".htm", so it comes back
                 // lowercase; the presence test runs on the same lowercased URL.
-                Sy.String url = (Sy.String)DetailUrl.ToLower();
+                Sy.String url = DetailUrl.ToLower();
                 string startstr = "sm/";
                 string endstr = ".htm";
                 if (url.Contains(startstr) && url.Contains(endstr))
@@ -84,7 +84,7 @@ namespace Imp_Globalsources
                     return DetailUrl;
                 }
                 string key = "www";
-                Sy.String url = (Sy.String)DetailUrl;
+                Sy.String url = DetailUrl;
                 string startKey = "//";
                 string endKey = ".";
                 // The subdomain before the first dot after "//" is kept, defaulting to "www" when
@@ -226,7 +226,7 @@ namespace Imp_Globalsources
                 Debug.PrintHtmltoFile("Globalsources:GetDetail_HtmlIsNullError", Page);
                 return;
             }
-            Sy.String pageU = (Sy.String)Page;
+            Sy.String pageU = Page;
             string spliterScript_Start = "<script type=\"application/ld+json\">";
             string spliterScript_End = "</script>";
             if (Page.Contains(spliterScript_Start) && Page.Contains(spliterScript_End))
@@ -234,7 +234,7 @@ namespace Imp_Globalsources
                 string JsonStr = pageU.Mid(spliterScript_Start, spliterScript_End);
                 var value1 = "\"description\": \"";
                 var value2 = "\",";
-                Sy.String jsonsU = (Sy.String)JsonStr;
+                Sy.String jsonsU = JsonStr;
                 if (jsonsU.ContainsAll(value1, value2))
                 {
                     string des = jsonsU.Mid(value1, value2);
@@ -286,7 +286,7 @@ namespace Imp_Globalsources
                     List<string> HtmlList = Page.Split(new string[] { spliterDescriptionStr }, StringSplitOptions.None).ToList();
                     foreach (string DetailHtml in HtmlList)
                     {
-                        Sy.String DetailHtmlU = (Sy.String)DetailHtml;
+                        Sy.String DetailHtmlU = DetailHtml;
                         string SpliterDetailTypeStart1 = @"<div class=""pp_secCon"">";
                         string SpliterDetailTypeStart4 = @"</div>";
                         if (DetailHtmlU.ContainsAll(SpliterDetailTypeStart1, SpliterDetailTypeStart4))
@@ -319,7 +319,7 @@ namespace Imp_Globalsources
                         {
                             // HTML entities are decoded before cutting the table so escaped tags
                             // still split into rows.
-                            Sy.String DetailHtmlU2 = (Sy.String)Encode.RemoveEscape_HTML(DetailHtml);
+                            Sy.String DetailHtmlU2 = Encode.RemoveEscape_HTML(DetailHtml);
                             string CutHtml = DetailHtmlU2.Mid(SpliterInDetailReferenceDetailStart2, SpliterInDetailReferenceDetailEnd2);
                             string SpliterDetailItemStart = "<tr>";
                             if (CutHtml.Contains(SpliterDetailItemStart))
@@ -492,7 +492,7 @@ namespace Imp_Globalsources
             var keys = DescriptionValue.Keys.ToList();
             foreach (var item in keys)
             {
-                Sy.String itemU = (Sy.String)item;
+                Sy.String itemU = item;
                 // Keys match by substring after lowercasing, so "Colour Options" or "Size Range"
                 // also count.
                 if (itemU.ToLower().ContainsOne(List))
@@ -520,7 +520,7 @@ namespace Imp_Globalsources
                 var temlist = CutHtml.Split(new string[] { SpliterStr }, StringSplitOptions.None).ToList();
                 foreach (string item in temlist)
                 {
-                    Sy.String itemU = (Sy.String)item;
+                    Sy.String itemU = item;
                     string SpliterKeyStart = "pp_infoTag\">";
                     string SpliterValueStart = "pp_infoCon\">";
                     string SpliterEnd = "<";

@@ -31,8 +31,8 @@ namespace Imp_Globalsources
                 // An existing prodNo value is replaced in place. Mid reads the text between
                 // "&prodNo=" and the next "&", so the parameter must be followed by "&".
                 if (task.IsUrl.Contains(prodNo)) {
-                    Sy.String str = (Sy.String)task.IsUrl;
-                    string _prodNo = (string)str.Mid(prodNo, end);
+                    Sy.String str = task.IsUrl;
+                    string _prodNo = str.Mid(prodNo, end);
                     task.IsUrl = task.IsUrl.Replace(prodNo + _prodNo + end, string.Format("{0}{1}{2}", prodNo, 80 * i, end));
                 }
                 else
@@ -161,11 +161,11 @@ namespace Imp_Globalsources
                     detail.MinOrder = ProductItem.Split(new string[] { Price }, StringSplitOptions.None)[1].Split('"')[0];
                 
                 string PID = "";
-                Sy.String detailUrl = (Sy.String)detail.URL;
+                Sy.String detailUrl = detail.URL;
                 // PID is the text between "/sm/" and ".htm", and it is only used in the log line.
                 // When either marker is missing, an empty PID is logged.
                 if (detailUrl.ContainsAll(new string[] { "/sm/", ".htm" }))
-                { PID = (string)detailUrl.Mid("/sm/", ".htm"); }
+                { PID = detailUrl.Mid("/sm/", ".htm"); }
                 UILog("新增商品：PID=" + PID);
                 return detail;
             }
