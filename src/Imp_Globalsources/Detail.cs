@@ -206,10 +206,10 @@ namespace Imp_Globalsources
                 CollectTime = DataTimeFormat.Default();
             }
         }
-        /// <param name="Str">创建图片文件名的来源</param>
-        public string GetImageName(string Str)
+        /// <param name="url">创建图片文件名的来源</param>
+        public string GetImageName(string url)
         {
-            return SingletonOtherObject<Cls_DefaultProperty>.Instance.GetImageName(this, Str);
+            return SingletonOtherObject<Cls_DefaultProperty>.Instance.GetImageName(this, url);
         }
         /// <summary>
         /// 获取图片保存路径
