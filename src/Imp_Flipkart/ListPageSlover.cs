@@ -103,24 +103,24 @@ namespace Imp_Flipkart
                 {
                     ProPID = ((Sy.String)ProUrl).Mid(ProUrlHead, ProUrlTail);
                 }
-                var ProPayValue = SpliterPara(ProItem, @"<div class=""VGWI6T""><span>", @"</span>");
-                if (string.IsNullOrEmpty(ProPayValue))
+                var ProOffValue = SpliterPara(ProItem, @"<div class=""VGWI6T""><span>", @"</span>");
+                if (string.IsNullOrEmpty(ProOffValue))
                 {
-                    ProPayValue = SpliterPara(ProItem, @"<div class=""VGWI6T""><span>", @"</span>");
+                    ProOffValue = SpliterPara(ProItem, @"<div class=""VGWI6T""><span>", @"</span>");
                 }
-                var ProOffValue = SpliterPara(ProItem, @"<div class=""_2B_pmu"">", @"</div>");
-                var ProCategory = SpliterPara(ProItem, @"<div class=""_1vC4OE"">", @"</div>");
-                // Cards missing a title or a category block are skipped silently.
-                if (!string.IsNullOrEmpty(ProTitle) && !string.IsNullOrEmpty(ProUrl) && !string.IsNullOrEmpty(ProCategory))
+                var ProCategory = SpliterPara(ProItem, @"<div class=""_2B_pmu"">", @"</div>");
+                var ProPrice = SpliterPara(ProItem, @"<div class=""_1vC4OE"">", @"</div>");
+                // Cards missing a title or a price block are skipped silently.
+                if (!string.IsNullOrEmpty(ProTitle) && !string.IsNullOrEmpty(ProUrl) && !string.IsNullOrEmpty(ProPrice))
                 {
-                    if (string.IsNullOrEmpty(ProOffValue))
+                    if (string.IsNullOrEmpty(ProCategory))
                     {
-                        ProOffValue = "";
+                        ProCategory = "";
                     }
                     ProUrl = Encode.RemoveEscape_HTML(ProUrl);
-                    ProOffValue = Encode.RemoveEscape_HTML(ProOffValue);
+                    ProCategory = Encode.RemoveEscape_HTML(ProCategory);
                     ProTitle = Encode.RemoveEscape_HTML(ProTitle);
-                    Products.Add(new DetailSimple(ProUrl, ProTitle, ProCategory, ProOffValue, ProPayValue));
+                    Products.Add(new DetailSimple(ProUrl, ProTitle, ProPrice, ProCategory, ProOffValue));
                     UILog(string.Format("新增商品：PID={0}", ProPID));
                 }
             }
