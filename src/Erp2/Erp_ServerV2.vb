@@ -36,7 +36,7 @@ Public Class ServerProduct
         ''' the i-th attribute's option list from Parent.Attribute and picks entry Values(i).
         ''' Example: Attribute {Color: [Red, Blue], Size: [S, M]} with Values [1, 0] gives "Blue,S".
         ''' </summary>
-        Private Readonly Property values__1 As String Implements Inf_Amazon.IVaritantProduct.Values
+        Private Readonly Property IVaritantProduct_Values As String Implements Inf_Amazon.IVaritantProduct.Values
             Get
                 Try
                     Return String.Join(",", Values?.Select(
@@ -60,7 +60,7 @@ Public Class ServerProduct
         ''' A SalePrice of zero counts as no sale. Example: Price 20 with SalePrice 0 gives 20, and
         ''' SalePrice 15 gives 15.
         ''' </summary>
-        Private ReadOnly Property Price__1 As Double Implements Inf_Amazon.IVaritantProduct.Price
+        Private ReadOnly Property IVaritantProduct_Price As Double Implements Inf_Amazon.IVaritantProduct.Price
             Get
                 Return If(SalePrice = 0, Price, SalePrice)
             End Get
@@ -89,7 +89,7 @@ Public Class ServerProduct
         ''' key maps to. Keys missing from AllImgs are dropped, and if AllImgs is Nothing every key
         ''' is dropped.
         ''' </summary>
-        Private Readonly Property images__1 As List(Of Inf_Amazon.IImage) Implements Inf_Amazon.IVaritantProduct.Images
+        Private Readonly Property IVaritantProduct_Images As List(Of Inf_Amazon.IImage) Implements Inf_Amazon.IVaritantProduct.Images
             Get
                 Return Images?.Distinct.Where(Function(o)
                                                   Return Parent.AllImgs?.ContainsKey(o)
@@ -117,7 +117,7 @@ Public Class ServerProduct
     ''' <summary>
     ''' Same rule as the variant price: a zero saleprice falls back to price.
     ''' </summary>
-    Private ReadOnly Property price__1 As Double Implements Inf_Amazon.IServerProduct.Price
+    Private ReadOnly Property IServerProduct_Price As Double Implements Inf_Amazon.IServerProduct.Price
         Get
             Return If(saleprice = 0, price, saleprice)
         End Get
@@ -178,7 +178,7 @@ Public Class ServerProduct
     Public Property Quantity As Integer Implements Inf_Amazon.IServerProduct.Quantity
 
     Public Property BulletPoint As List(Of String)
-    Private Readonly Property BulletPoint__1 As List(Of String) Implements Inf_Amazon.IServerProduct.BulletPoint
+    Private Readonly Property IServerProduct_BulletPoint As List(Of String) Implements Inf_Amazon.IServerProduct.BulletPoint
         Get
             Return BulletPoint?.Where(Function(o)
                                           Return Not String.IsNullOrWhiteSpace(o)
@@ -239,7 +239,7 @@ Public Class ServerProduct
     ''' Keeps the distinct image keys found in AllImgs and wraps the URL each key maps to, as the
     ''' variants do.
     ''' </summary>
-    Private Readonly Property Images__1 As List(Of Inf_Amazon.IImage) Implements Inf_Amazon.IServerProduct.Images
+    Private Readonly Property IServerProduct_Images As List(Of Inf_Amazon.IImage) Implements Inf_Amazon.IServerProduct.Images
         Get
             Return Images?.Distinct.Where(Function(o)
                                               Return AllImgs?.ContainsKey(o)
@@ -273,7 +273,7 @@ Public Class ServerProduct
     ''' attribute text and image lookups need. Later reads return the same variants as the interface
     ''' type without setting Parent again.
     ''' </summary>
-    Private ReadOnly Property Products__1 As List(Of Inf_Amazon.IVaritantProduct) Implements Inf_Amazon.IServerProduct.Products
+    Private ReadOnly Property IServerProduct_Products As List(Of Inf_Amazon.IVaritantProduct) Implements Inf_Amazon.IServerProduct.Products
         Get
             ExecuteOnce(Sub()
                             Products?.ForEach(Sub(o) o.Parent = Me)
