@@ -329,9 +329,9 @@ Public Class Erp_ServerV2
         Dim json = If(JsonObject Is Nothing, "null", JsonObject.ToJson)
         ' The JSON is URL-encoded and sent as a single form field named by FieldName, giving a
         ' body such as data=%7B...%7D.
-        Dim __json As String = $"{FieldName}={Sy.Text.Encode.Url_Encode(json, Nothing)}"
+        Dim body As String = $"{FieldName}={Sy.Text.Encode.Url_Encode(json, Nothing)}"
         ' Returns whatever text TryGetHtml returns for the posted request.
-        Return Sy.Net.Mod_HTTP.TryGetHtml(url, Sy.Net.Data.Factory.Get_PostDataBuilder().Add(__json),
+        Return Sy.Net.Mod_HTTP.TryGetHtml(url, Sy.Net.Data.Factory.Get_PostDataBuilder().Add(body),
                         Nothing,
                         Nothing,
                         "Mozilla/5.0 (Windows NT 10.0; WOW64) AppleWebKit/537.36 (KHTML, like Gecko) Chrome/70.0.3538.25 Safari/537.36 Core/1.70.3676.400 QQBrowser/10.4.3505.400",
