@@ -142,8 +142,7 @@ Public Class ServerProduct
     ReadOnly Property AllAttributeText As String Implements Inf_Amazon.IServerProduct.AllAttributeText
         Get
             If Attribute Is Nothing Then Return String.Empty
-            Dim d = Attribute.Keys
-            Return String.Join(",", d.ToArray)
+            Return String.Join(",", Attribute.Keys.ToArray)
         End Get
     End Property
     Public Property Description As String Implements Inf_Amazon.IServerProduct.Description
