@@ -248,15 +248,15 @@ Partial Public Class Erp_ServerV1
         Dim rsp = Response.Analysis(html)
         ' The first indexer read parses and caches the state, and it also updates HasSize on this
         ' instance.
-        Dim en = rsp(Me)
+        Dim state = rsp(Me)
         Dim flag = rsp.Success(Me)
-        Select Case en
+        Select Case state
             Case Response.ResultEnum.UnVersion
                 GoOnVersion = False
             Case Response.ResultEnum.UnUser
                 GoOnUser = False
         End Select
-        Return Tuple.Create(flag, en.GetDescription)
+        Return Tuple.Create(flag, state.GetDescription)
     End Function
     ''' <summary>
     ''' Fetches stored upload reports using a body that holds only the version. The list is filled
@@ -268,10 +268,10 @@ Partial Public Class Erp_ServerV1
         Dim p = String.Format("{0}={1}", FieldName, Encode.Url_Encode(req.ToJson))
         Dim html = Mod_HTTP.TryGetHtml(Uri_Report.ToString(), Factory.Get_PostDataBuilder.Add(p))
         Dim rsp = Response.Analysis(html)
-        Dim en = rsp(Me)
+        Dim state = rsp(Me)
         Dim flag = rsp.SuccessUploadLog(Me)
         Dim ret As List(Of Report) = Nothing
-        Select Case en
+        Select Case state
             Case Response.ResultEnum.UploadLog
                 ' Content is itself JSON text inside the outer reply, so it is deserialised a
                 ' second time into the report list.
@@ -281,7 +281,7 @@ Partial Public Class Erp_ServerV1
             Case Response.ResultEnum.UnUser
                 GoOnUser = False
         End Select
-        Return Tuple.Create(flag, en.GetDescription, ret)
+        Return Tuple.Create(flag, state.GetDescription, ret)
     End Function
     ''' <summary>
     ''' Updates one report by id with a new status and JSON text; flag and description follow the
@@ -293,15 +293,15 @@ Partial Public Class Erp_ServerV1
         Dim p = String.Format("{0}={1}", FieldName, Encode.Url_Encode(j))
         Dim html = Mod_HTTP.TryGetHtml(Uri_EdtReport.ToString(), Factory.Get_PostDataBuilder.Add(p))
         Dim rsp = Response.Analysis(html)
-        Dim en = rsp(Me)
+        Dim state = rsp(Me)
         Dim flag = rsp.Success(Me)
-        Select Case en
+        Select Case state
             Case Response.ResultEnum.UnVersion
                 GoOnVersion = False
             Case Response.ResultEnum.UnUser
                 GoOnUser = False
         End Select
-        Return Tuple.Create(flag, en.GetDescription)
+        Return Tuple.Create(flag, state.GetDescription)
     End Function
     ''' <summary>
     ''' Body of the title check: only the title and the version are sent, never the rest of the
@@ -329,15 +329,15 @@ Partial Public Class Erp_ServerV1
         Dim p = String.Format("{0}={1}", FieldName, Encode.Url_Encode(req.ToJson))
         Dim html = Mod_HTTP.TryGetHtml(Uri_DelReport.ToString(), Factory.Get_PostDataBuilder.Add(p))
         Dim rsp = Response.Analysis(html)
-        Dim en = rsp(Me)
+        Dim state = rsp(Me)
         Dim flag = rsp.Success(Me)
-        Select Case en
+        Select Case state
             Case Response.ResultEnum.UnVersion
                 GoOnVersion = False
             Case Response.ResultEnum.UnUser
                 GoOnUser = False
         End Select
-        Return Tuple.Create(flag, en.GetDescription)
+        Return Tuple.Create(flag, state.GetDescription)
     End Function
 #End Region
     ''' <summary>
@@ -349,10 +349,10 @@ Partial Public Class Erp_ServerV1
         Dim p = String.Format("{0}={1}", FieldName, Encode.Url_Encode(req.ToJson))
         Dim html = Mod_HTTP.TryGetHtml(Uri_GetUploadProduce.ToString(), Factory.Get_PostDataBuilder.Add(p))
         Dim rsp = Response.Analysis(html)
-        Dim en = rsp(Me)
+        Dim state = rsp(Me)
         Dim flag = rsp.SuccessUploadProduce(Me)
         Dim ret As ServerProduct = Nothing
-        Select Case en
+        Select Case state
             Case Response.ResultEnum.UploadProduce
                 ret = JsonObject.DeserializeSafety(Of ServerProduct)(rsp.Content)
             Case Response.ResultEnum.UnVersion
@@ -360,7 +360,7 @@ Partial Public Class Erp_ServerV1
             Case Response.ResultEnum.UnUser
                 GoOnUser = False
         End Select
-        Return Tuple.Create(flag, en.GetDescription, ret)
+        Return Tuple.Create(flag, state.GetDescription, ret)
     End Function
     ''' <summary>
     ''' Product as returned by the server and bound from JSON by member name. The IServerProduct
@@ -1025,10 +1025,10 @@ Partial Public Class Erp_ServerV1
         Dim p = String.Format("{0}={1}", FieldName, Encode.Url_Encode(req.ToJson))
         Dim html = Mod_HTTP.TryGetHtml(Uri_GetUploadStore.ToString(), Factory.Get_PostDataBuilder.Add(p))
         Dim rsp = Response.Analysis(html)
-        Dim en = rsp(Me)
+        Dim state = rsp(Me)
         Dim flag = rsp.SuccessUploadStore(Me)
         Dim ret As List(Of Shop) = Nothing
-        Select Case en
+        Select Case state
             Case Response.ResultEnum.UploadStore
                 ' Content is converted to Sy.String and back before deserialising.
                 Dim str = CType(rsp.Content, Sy.String)
@@ -1038,7 +1038,7 @@ Partial Public Class Erp_ServerV1
             Case Response.ResultEnum.UnUser
                 GoOnUser = False
         End Select
-        Return Tuple.Create(flag, en.GetDescription, ret)
+        Return Tuple.Create(flag, state.GetDescription, ret)
     End Function
     ''' <summary>
     ''' Shop record from the server exposed as INF_ShopInfo; the marketplace is resolved from the
@@ -1274,10 +1274,10 @@ Partial Public Class Erp_ServerV1
         Dim p = String.Format("{0}={1}", FieldName, Encode.Url_Encode(req.ToJson))
         Dim html = Mod_HTTP.TryGetHtml(Uri_GetTranslateProduce.ToString(), Factory.Get_PostDataBuilder.Add(p))
         Dim rsp = Response.Analysis(html)
-        Dim en = rsp(Me)
+        Dim state = rsp(Me)
         Dim flag = rsp.SuccessTranslateProduce(Me)
         Dim ret As TranslateProduce = Nothing
-        Select Case en
+        Select Case state
             Case Response.ResultEnum.TranslateProduce
                 Dim str = CType(rsp.Content, Sy.String)
                 ' Cuts the nested JSON at the first ,"lang": and closes the brace, dropping lang
@@ -1295,7 +1295,7 @@ Partial Public Class Erp_ServerV1
             Case Response.ResultEnum.UnUser
                 GoOnUser = False
         End Select
-        Return Tuple.Create(flag, en.GetDescription, ret)
+        Return Tuple.Create(flag, state.GetDescription, ret)
     End Function
     Private ReadOnly Uri_SetTranslateProduce As Uri
     ''' <summary>
@@ -1306,17 +1306,17 @@ Partial Public Class Erp_ServerV1
         Dim p = String.Format("{0}={1}", FieldName, Encode.Url_Encode(TranslateProduce.ToJson))
         Dim html = Mod_HTTP.TryGetHtml(Uri_SetTranslateProduce.ToString(), Factory.Get_PostDataBuilder.Add(p))
         Dim rsp = Response.Analysis(html)
-        Dim en = rsp(Me)
+        Dim state = rsp(Me)
         Dim flag = rsp.SuccessTranslate(Me)
         Dim ret As TranslateProduce = Nothing
-        Select Case en
+        Select Case state
             Case Response.ResultEnum.TranslateOK
             Case Response.ResultEnum.UnVersion
                 GoOnVersion = False
             Case Response.ResultEnum.UnUser
                 GoOnUser = False
         End Select
-        Return en.GetDescription
+        Return state.GetDescription
     End Function
     ''' <summary>
     ''' Translation payload sent back by SetTranslateProduce; lang is the instance language set
@@ -1374,16 +1374,16 @@ Partial Public Class Erp_ServerV1
         Dim p = String.Format("{0}={1}", FieldName, Encode.Url_Encode(j))
         Dim html = Mod_HTTP.TryGetHtml(Uri_UpLoadOrder.ToString(), Factory.Get_PostDataBuilder.Add(p))
         Dim rsp = Response.Analysis(html)
-        Dim en = rsp(Me)
+        Dim state = rsp(Me)
         Dim flag = rsp.Success(Me)
 
-        Select Case en
+        Select Case state
             Case Response.ResultEnum.UnVersion
                 GoOnVersion = False
             Case Response.ResultEnum.UnUser
                 GoOnUser = False
         End Select
-        Return Tuple.Create(flag, en.GetDescription)
+        Return Tuple.Create(flag, state.GetDescription)
     End Function
     ''' <summary>
     ''' Set only by the language constructor, like the report URIs below; on instances from the
