@@ -798,24 +798,24 @@ Partial Public Class Erp_ServerV1
                         ' The field name here is always "data", independent of the instance's
                         ' FieldName.
                         Dim pstr = String.Format("data={0}", Encode.Url_Encode(json))
-                        Dim chtml As Integer = 0
+                        Dim attempt As Integer = 0
                         Dim rsp As Response = Nothing
                         ' Posts up to five times and stops early on ImgOK. UnVersion turns off the
                         ' owner's HasSize and leaves the loop at once, and UnSize throws, which
                         ' ends the whole product.
                         Do
-                            chtml += 1
-                            Log?.Invoke($"正在{If(chtml = 1, "", $"重试第{chtml}次")}上传图片数据:{fn}")
+                            attempt += 1
+                            Log?.Invoke($"正在{If(attempt = 1, "", $"重试第{attempt}次")}上传图片数据:{fn}")
                             Dim html = Mod_HTTP.GetHtml(Uri_Product.ToString(), Factory.Get_PostDataBuilder.Add(pstr))
                             rsp = Response.Analysis(html)
                             Select Case rsp(Prirezo)
                                 Case Response.ResultEnum.ImgOK
-                                    Log?.Invoke($"{If(chtml = 1, "", $"重试第{chtml}次")}上传图片数据成功")
+                                    Log?.Invoke($"{If(attempt = 1, "", $"重试第{attempt}次")}上传图片数据成功")
                                 Case Response.ResultEnum.UnVersion
                                     Prirezo.HasSize = False
                                     Exit Do
                                 Case Else
-                                    Log?.Invoke($"{If(chtml = 1, "", $"重试第{chtml}次")}上传图片数据失败:[{rsp(Prirezo).GetDescription}]")
+                                    Log?.Invoke($"{If(attempt = 1, "", $"重试第{attempt}次")}上传图片数据失败:[{rsp(Prirezo).GetDescription}]")
                             End Select
                             ' Reading the state here has already set HasSize to False through
                             ' Result, so the next Upload call returns False before this exception
@@ -823,7 +823,7 @@ Partial Public Class Erp_ServerV1
                             If rsp(Prirezo) = Response.ResultEnum.UnSize Then
                                 Throw New Exception("用户空间不足,请删除无用资源或者升级配置")
                             End If
-                        Loop Until rsp.SuccessImg(Prirezo) Or chtml >= 5
+                        Loop Until rsp.SuccessImg(Prirezo) Or attempt >= 5
                         ' Reached after five tries without ImgOK, or at once on UnVersion; the
                         ' image is then not recorded. Example: failures on attempts one to four
                         ' and ImgOK on the fifth end the loop through SuccessImg, so this test is
@@ -852,26 +852,26 @@ Partial Public Class Erp_ServerV1
                     Dim req = New Request_ImageUrl(Item.Url, TaskName, ImgType)
                     Dim json = req.ToJson
                     Dim pstr = String.Format("data={0}", Encode.Url_Encode(json))
-                    Dim chtml As Integer = 0
+                    Dim attempt As Integer = 0
                     Dim rsp As Response = Nothing
                     Do
-                        chtml += 1
-                        Log?.Invoke($"正在{If(chtml = 1, "", $"重试第{chtml}次")}上传图片URL:{Item}")
+                        attempt += 1
+                        Log?.Invoke($"正在{If(attempt = 1, "", $"重试第{attempt}次")}上传图片URL:{Item}")
                         Dim html = Mod_HTTP.GetHtml(Uri_Product.ToString(), Factory.Get_PostDataBuilder.Add(pstr))
                         rsp = Response.Analysis(html)
                         Select Case rsp(Prirezo)
                             Case Response.ResultEnum.ImgOK
-                                Log?.Invoke($"{If(chtml = 1, "", $"重试第{chtml}次")}上传图片URL成功")
+                                Log?.Invoke($"{If(attempt = 1, "", $"重试第{attempt}次")}上传图片URL成功")
                             Case Response.ResultEnum.UnVersion
                                 Prirezo.HasSize = False
                                 Exit Do
                             Case Else
-                                Log?.Invoke($"{If(chtml = 1, "", $"重试第{chtml}次")}上传图片URL失败:[{rsp(Prirezo).GetDescription}]")
+                                Log?.Invoke($"{If(attempt = 1, "", $"重试第{attempt}次")}上传图片URL失败:[{rsp(Prirezo).GetDescription}]")
                         End Select
                         If rsp(Prirezo) = Response.ResultEnum.UnSize Then
                             Throw New Exception("用户空间不足,请删除无用资源或者升级配置")
                         End If
-                    Loop Until rsp.SuccessImg(Prirezo) Or chtml >= 5
+                    Loop Until rsp.SuccessImg(Prirezo) Or attempt >= 5
                     If rsp.SuccessImg(Prirezo) = False Then
                         Log.Invoke($"上传图片URL失败:{rsp(Prirezo).GetDescription}")
                         Return False
