@@ -732,7 +732,7 @@ Partial Public Class Erp_ServerV1
         ''' optionally rescales it to JPEG, posts it as base64 with up to five attempts, and records
         ''' the returned Content. It returns False when five attempts fail on one image, or on UnVersion.
         ''' </summary>
-        Private Function UploadImagesBase64(TaskName As String, ImgType As ImgType, Source As List(Of ImageInfo), Uri_Product As Uri) As Boolean
+        Private Function UploadImagesBase64(TaskName As String, ImgType As ImgType, Source As List(Of ImageInfo), Uri_Image As Uri) As Boolean
             ' UpSetting is never Nothing here, because the base64 uploader is chosen only when
             ' settings were given.
             Dim sizeMax As Integer = UpSetting.TargetSize
@@ -806,7 +806,7 @@ Partial Public Class Erp_ServerV1
                         Do
                             attempt += 1
                             Log?.Invoke($"正在{If(attempt = 1, "", $"重试第{attempt}次")}上传图片数据:{fn}")
-                            Dim html = Mod_HTTP.GetHtml(Uri_Product.ToString(), Factory.Get_PostDataBuilder.Add(pstr))
+                            Dim html = Mod_HTTP.GetHtml(Uri_Image.ToString(), Factory.Get_PostDataBuilder.Add(pstr))
                             rsp = Response.Analysis(html)
                             Select Case rsp(Prirezo)
                                 Case Response.ResultEnum.ImgOK
@@ -846,7 +846,7 @@ Partial Public Class Erp_ServerV1
         ''' Same retry loop and bookkeeping as the base64 uploader, but it sends only the source URL
         ''' and needs no local file.
         ''' </summary>
-        Private Function UploadImagesUrl(TaskName As String, ImgType As ImgType, Source As List(Of ImageInfo), Uri_Product As Uri) As Boolean
+        Private Function UploadImagesUrl(TaskName As String, ImgType As ImgType, Source As List(Of ImageInfo), Uri_Image As Uri) As Boolean
             For Each Item In Source
                 If AlreadUpLoadUrl.ContainsKey(Item.Url) = False Then
                     Dim req = New Request_ImageUrl(Item.Url, TaskName, ImgType)
@@ -857,7 +857,7 @@ Partial Public Class Erp_ServerV1
                     Do
                         attempt += 1
                         Log?.Invoke($"正在{If(attempt = 1, "", $"重试第{attempt}次")}上传图片URL:{Item}")
-                        Dim html = Mod_HTTP.GetHtml(Uri_Product.ToString(), Factory.Get_PostDataBuilder.Add(pstr))
+                        Dim html = Mod_HTTP.GetHtml(Uri_Image.ToString(), Factory.Get_PostDataBuilder.Add(pstr))
                         rsp = Response.Analysis(html)
                         Select Case rsp(Prirezo)
                             Case Response.ResultEnum.ImgOK

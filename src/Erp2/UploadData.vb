@@ -118,16 +118,16 @@ Public Class UploadProductData
     ''' </summary>
     Friend Function UploadImage(ubase As Uri, uurl As Uri, UpSetting As Frm_UploadParameter.Settings) As Boolean
         Dim [Function] As Func(Of String, List(Of ImageInfo), Uri, Frm_UploadParameter.Settings, Boolean)
-        Dim uri_Product As Uri
+        Dim uri_Image As Uri
         If NeedUploadImage Then
-            uri_Product = ubase
+            uri_Image = ubase
             [Function] = AddressOf UploadImagesBase64
         Else
-            uri_Product = uurl
+            uri_Image = uurl
             [Function] = AddressOf UploadImagesUrl
         End If
 
-        If Not [Function].Invoke(Inf.TaskName, Inf.AllImagesWithInfo, uri_Product, UpSetting) Then
+        If Not [Function].Invoke(Inf.TaskName, Inf.AllImagesWithInfo, uri_Image, UpSetting) Then
             Return False
         Else
             Return True
@@ -135,13 +135,13 @@ Public Class UploadProductData
 
     End Function
 
-    Private Function UploadImagesBase64(TaskName As String, Source As List(Of ImageInfo), Uri_Product As Uri, UpSetting As Frm_UploadParameter.Settings) As Boolean
+    Private Function UploadImagesBase64(TaskName As String, Source As List(Of ImageInfo), Uri_Image As Uri, UpSetting As Frm_UploadParameter.Settings) As Boolean
 
         Return True
     End Function
 
 
-    Private Function UploadImagesUrl(TaskName As String, Source As List(Of ImageInfo), Uri_Product As Uri, UpSetting As Frm_UploadParameter.Settings) As Boolean
+    Private Function UploadImagesUrl(TaskName As String, Source As List(Of ImageInfo), Uri_Image As Uri, UpSetting As Frm_UploadParameter.Settings) As Boolean
         Return True
     End Function
 
