@@ -153,8 +153,7 @@ Partial Public Class Erp_ServerV1
                     ' Must run before ToJson, because it swaps the image URLs in Products and
                     ' Images for the values the server returned for each uploaded image.
                     If reqp.UploadImage(Uri_ImageBase64, Uri_ImageUrl) Then
-                        Dim j = reqp.ToJson
-                        Dim s = String.Format("{0}={1}", FieldName, Encode.Url_Encode(j))
+                        Dim s = String.Format("{0}={1}", FieldName, Encode.Url_Encode(reqp.ToJson))
                         html = Mod_HTTP.GetHtml(Uri_Product.ToString(), Factory.Get_PostDataBuilder.Add(s))
                         Dim rsp = Response.Analysis(html)
                         Log?.Invoke(String.Format("提交结果:{0}", rsp(Me).GetDescription))
@@ -289,8 +288,7 @@ Partial Public Class Erp_ServerV1
     ''' </summary>
     Public Function EdtReport(id As Integer, states As Integer, json As String) As Tuple(Of Boolean, String)
         Dim req = New Request_EdtReport(id, states, json)
-        Dim j = req.ToJson
-        Dim p = String.Format("{0}={1}", FieldName, Encode.Url_Encode(j))
+        Dim p = String.Format("{0}={1}", FieldName, Encode.Url_Encode(req.ToJson))
         Dim html = Mod_HTTP.TryGetHtml(Uri_EdtReport.ToString(), Factory.Get_PostDataBuilder.Add(p))
         Dim rsp = Response.Analysis(html)
         Dim state = rsp(Me)
@@ -794,10 +792,9 @@ Partial Public Class Erp_ServerV1
                         Dim base64 = Convert.ToBase64String(bytes)
                         '上传图片基于Base64编码
                         Dim req = New Request_ImageBase64(Item.Url, TaskName, ImgType, base64)
-                        Dim json = req.ToJson
                         ' The field name here is always "data", independent of the instance's
                         ' FieldName.
-                        Dim pstr = String.Format("data={0}", Encode.Url_Encode(json))
+                        Dim pstr = String.Format("data={0}", Encode.Url_Encode(req.ToJson))
                         Dim attempt As Integer = 0
                         Dim rsp As Response = Nothing
                         ' Posts up to five times and stops early on ImgOK. UnVersion turns off the
@@ -850,8 +847,7 @@ Partial Public Class Erp_ServerV1
             For Each Item In Source
                 If AlreadUpLoadUrl.ContainsKey(Item.Url) = False Then
                     Dim req = New Request_ImageUrl(Item.Url, TaskName, ImgType)
-                    Dim json = req.ToJson
-                    Dim pstr = String.Format("data={0}", Encode.Url_Encode(json))
+                    Dim pstr = String.Format("data={0}", Encode.Url_Encode(req.ToJson))
                     Dim attempt As Integer = 0
                     Dim rsp As Response = Nothing
                     Do
@@ -1370,8 +1366,7 @@ Partial Public Class Erp_ServerV1
     ''' </summary>
     Public Function UploadOrder(sp As Shop, msg As String) As Tuple(Of Boolean, String)
         Dim req = New Request_Order(sp, msg)
-        Dim j = req.ToJson
-        Dim p = String.Format("{0}={1}", FieldName, Encode.Url_Encode(j))
+        Dim p = String.Format("{0}={1}", FieldName, Encode.Url_Encode(req.ToJson))
         Dim html = Mod_HTTP.TryGetHtml(Uri_UpLoadOrder.ToString(), Factory.Get_PostDataBuilder.Add(p))
         Dim rsp = Response.Analysis(html)
         Dim state = rsp(Me)
