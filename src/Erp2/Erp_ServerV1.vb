@@ -1304,7 +1304,6 @@ Partial Public Class Erp_ServerV1
         Dim rsp = Response.Analysis(html)
         Dim state = rsp(Me)
         Dim flag = rsp.SuccessTranslate(Me)
-        Dim ret As TranslateProduce = Nothing
         Select Case state
             Case Response.ResultEnum.TranslateOK
             Case Response.ResultEnum.UnVersion
