@@ -171,9 +171,9 @@ Public Class Response
     ''' returned, so callers must not modify it.
     ''' </summary>
     Public Shared Function Analysis(rsp As String) As Response
-        Dim R As Response = JsonOtherObject(Of Response).DeserializeSafety(rsp)
-        If R Is Nothing Then Return Response.Empty
-        Return R
+        Dim ret As Response = JsonOtherObject(Of Response).DeserializeSafety(rsp)
+        If ret Is Nothing Then Return Response.Empty
+        Return ret
     End Function
 
 
