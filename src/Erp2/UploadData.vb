@@ -161,10 +161,10 @@ Public Class Response
     Public Data As String
 
     ''' <summary>
-    ''' Result 100 is the fallback code for a reply that could not be read. The string constructor
-    ''' turns the 100 back into an integer.
+    ''' Result 100 (StateCode.Analysis) is the fallback code for a reply that could not be read.
+    ''' The string constructor turns the 100 back into an integer.
     ''' </summary>
-    Private Shared ReadOnly Empty As New Response(100)
+    Private Shared ReadOnly Empty As New Response(StateCode.Analysis)
 
     ''' <summary>
     ''' Never returns Nothing. When deserialization fails, the one shared fallback instance is
