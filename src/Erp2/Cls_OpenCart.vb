@@ -142,7 +142,7 @@ Partial Public Class Cls_OpenCart
         If detail.PageImages IsNot Nothing Then
             ' A refused image upload ends here, so no product is posted with images that never
             ' arrived.
-            Dim res = UpLoadPic(detail, CType(detail, Inf_Collecting.INF_ExportProperty).AllImagesWithInfo)
+            Dim res = UpLoadPic(detail, detail.AllImagesWithInfo)
             If res <> Result.Success Then Return res
         End If
         Log("构建商品数据")
