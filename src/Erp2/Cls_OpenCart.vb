@@ -133,10 +133,10 @@ Partial Public Class Cls_OpenCart
     ''' form. Only the name, description, price, categories and image paths come from the product;
     ''' the other fields are fixed values.
     ''' </summary>
-    Public Function Upload(obj As Object) As Result
+    Public Function Upload(product As Object) As Result
         If Login() = False Then Return Result.LoginFail
-        ' obj must be an INF_Detail_Property, otherwise the cast throws.
-        Dim detail = CType(obj, Inf_Collecting.INF_Detail_Property)
+        ' product must be an INF_Detail_Property, otherwise the cast throws.
+        Dim detail = CType(product, Inf_Collecting.INF_Detail_Property)
         CreatPicDir($"Pid_{detail.PID}")
 
         If detail.PageImages IsNot Nothing Then
