@@ -96,13 +96,13 @@ Public Class OrderInfoData
     Public ReadOnly Property OrderProducts As IList(Of IOrderProduct) Implements IOrderInfo.OrderProducts
         Get
             ' Reading Products once means the null test and the Cast work on the same list.
-            Dim a = Products
-            If a Is Nothing Then
+            Dim list = Products
+            If list Is Nothing Then
                 ' Returns Nothing here, not an empty list, which matches the -1 case in Count
                 ' rather than the 0 case.
                 Return Nothing
             Else
-                Return a.Cast(Of IOrderProduct).ToList
+                Return list.Cast(Of IOrderProduct).ToList
             End If
 
         End Get
