@@ -78,7 +78,7 @@ Public Class UploadProductData
         If If(UpSetting?.NeedSyncPrice, False) AndAlso Products IsNot Nothing Then
             Products.ForEach(Sub(p) p.Price = Price)
         End If
-        ' A unit of None falls back to USD. For example, Inf.Unit = None sends "USD", and any
+        ' A unit of Unknow falls back to USD. For example, Inf.Unit = Unknow sends "USD", and any
         ' other unit sends its own enum name.
         Currency = If(Inf.Unit = UnitEnum.Unknow, UnitEnum.USD, Inf.Unit).ToString
         Me.Attributes = Inf.Attributes
