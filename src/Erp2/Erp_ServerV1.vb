@@ -474,7 +474,7 @@ Partial Public Class Erp_ServerV1
         Public ReadOnly Property ProduceCodeType As CodeType Implements IServerProduct.ProduceCodeType
             Get
                 ' UPC wins over EAN. Example: upc "" and ean "400" gives EAN; upc "012" and ean
-                ' "400" gives UPC; both empty gives Null.
+                ' "400" gives UPC; both empty gives NullType.
                 If String.IsNullOrEmpty(upc) = False Then Return CodeType.UPC
                 If String.IsNullOrEmpty(ean) = False Then Return CodeType.EAN13or14
                 Return CodeType.NullType
