@@ -232,24 +232,24 @@ namespace Imp_Globalsources
             if (Page.Contains(spliterScript_Start) && Page.Contains(spliterScript_End))
             {
                 string JsonStr = pageU.Mid(spliterScript_Start, spliterScript_End);
-                var value1 = "\"description\": \"";
-                var value2 = "\",";
+                var valueStart = "\"description\": \"";
+                var valueEnd = "\",";
                 Sy.String jsonsU = JsonStr;
-                if (jsonsU.ContainsAll(value1, value2))
+                if (jsonsU.ContainsAll(valueStart, valueEnd))
                 {
-                    string des = jsonsU.Mid(value1, value2);
+                    string des = jsonsU.Mid(valueStart, valueEnd);
                     var des2 = des.Replace("\"", "").Replace("\\", "");
                     // Quotes and backslashes inside the description value are stripped before
                     // deserializing, because unescaped quotes there would break the JSON parse.
                     JsonStr = JsonStr.Replace(des, des2);
                 }
-                value1 = "\"name\": \"";
-                value2 = "\",";
+                valueStart = "\"name\": \"";
+                valueEnd = "\",";
                 // This tests jsonsU, which still holds the text before the description edit, so
                 // the name is located in the unmodified JSON.
-                if (jsonsU.ContainsAll(value1, value2))
+                if (jsonsU.ContainsAll(valueStart, valueEnd))
                 {
-                    string des = jsonsU.Mid(value1, value2);
+                    string des = jsonsU.Mid(valueStart, valueEnd);
                     var des2 = des.Replace("\\", "");
                     JsonStr = JsonStr.Replace(des, des2);
                 }
@@ -460,19 +460,19 @@ namespace Imp_Globalsources
                     // Only the first colon separates key from value; later pieces are rejoined
                     // without their colons, so "Time: 10:30" gives "1030".
                     var temvalue = value.Split(SpliterDetailItemStart2.ToCharArray()).ToList();
-                    var value0 = Html.RemoveTag(temvalue[0], Html.RemoveType.Both);
-                    string value1 = "";
+                    var itemKey = Html.RemoveTag(temvalue[0], Html.RemoveType.Both);
+                    string itemValue = "";
                     for (int i = 1; i < temvalue.Count; i++)
                     {
-                        value1 += temvalue[i];
+                        itemValue += temvalue[i];
                     }
-                    value1 = Html.RemoveTag(value1, Html.RemoveType.Both).Replace("\n", "").Replace("\t", "");
-                    if (!string.IsNullOrEmpty(value0) && !string.IsNullOrEmpty(value1))
+                    itemValue = Html.RemoveTag(itemValue, Html.RemoveType.Both).Replace("\n", "").Replace("\t", "");
+                    if (!string.IsNullOrEmpty(itemKey) && !string.IsNullOrEmpty(itemValue))
                     {
-                        value1 = Encode.RemoveEscape_HTML(value1);
-                        if (!DescriptionValue.Keys.Contains(value0))
+                        itemValue = Encode.RemoveEscape_HTML(itemValue);
+                        if (!DescriptionValue.Keys.Contains(itemKey))
                         {
-                            DescriptionValue.Add(value0, value1);
+                            DescriptionValue.Add(itemKey, itemValue);
                         }
                     }
                 }
