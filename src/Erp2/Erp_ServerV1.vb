@@ -1026,9 +1026,7 @@ Partial Public Class Erp_ServerV1
         Dim ret As List(Of Shop) = Nothing
         Select Case state
             Case Response.ResultEnum.UploadStore
-                ' Content is converted to Sy.String and back before deserialising.
-                Dim str = CType(rsp.Content, Sy.String)
-                ret = JsonObject.DeserializeSafety(Of List(Of Shop))(CStr(str))
+                ret = JsonObject.DeserializeSafety(Of List(Of Shop))(rsp.Content)
             Case Response.ResultEnum.UnVersion
                 GoOnVersion = False
             Case Response.ResultEnum.UnUser
