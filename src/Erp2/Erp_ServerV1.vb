@@ -1278,9 +1278,9 @@ Partial Public Class Erp_ServerV1
                 ' and every key after it. Example:
                 ' {"guid":"g","proname":"p","lang":"en","sketch":"s"} becomes
                 ' {"guid":"g","proname":"p"}.
-                Dim x = ",""lang"":"
-                If str.Contains(x) Then
-                    str = str.BeforeFirst(x) & "}"
+                Dim langKey = ",""lang"":"
+                If str.Contains(langKey) Then
+                    str = str.BeforeFirst(langKey) & "}"
                 End If
                 ret = JsonOtherObject(Of TranslateProduce).DeserializeSafety(CStr(str))
                 ret?.Setlange(lang)
