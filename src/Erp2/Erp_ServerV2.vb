@@ -422,16 +422,16 @@ Public MustInherit Class AbsApi
     Public Function Send() As Boolean
         Dim rsp = Response.Analysis(Erp_ServerV2.Instance.PostData(Action, Data))
         State = rsp.Result
-        Dim result = Me.GetType.GetProperty("Response")
+        Dim responseProperty = Me.GetType.GetProperty("Response")
         Dim value As Object = Nothing
-        If State = StateCode.Success AndAlso result IsNot Nothing Then
+        If State = StateCode.Success AndAlso responseProperty IsNot Nothing Then
             Try
-                value = Sy.Data.JsonObject.Deserialize(rsp.Data, result.PropertyType)
+                value = Sy.Data.JsonObject.Deserialize(rsp.Data, responseProperty.PropertyType)
             Catch ex As Exception
             End Try
             If value Is Nothing Then State = StateCode.Analysis
         End If
-        result?.SetValue(Me, value)
+        responseProperty?.SetValue(Me, value)
         Return State = StateCode.Success
     End Function
 
