@@ -43,10 +43,10 @@ Partial Public Class Cls_OpenCart
         builer.Add("password", Pass)
         builer.Add("redirect", Url)
         Dim html = Sy.Net.Mod_HTTP.GetHtml(Url, builer, Url, Nothing, "Mozilla/5.0 (Windows NT 10.0; WOW64) AppleWebKit/537.36 (KHTML, like Gecko) Chrome/70.0.3538.25 Safari/537.36 Core/1.70.3676.400 QQBrowser/10.4.3505.400", Nothing, "text/html,application/xhtml+xml,application/xml;q=0.9,image/webp,image/apng,*/*;q=0.8", cookies:=Cookies)
-        Dim key = "img-circle"
-        Dim key1 = "user_token="
-        If html.ContainsAll({key, key1}) Then
-            user_token = html.Mid(key1, """")
+        Dim avatarMark = "img-circle"
+        Dim tokenKey = "user_token="
+        If html.ContainsAll({avatarMark, tokenKey}) Then
+            user_token = html.Mid(tokenKey, """")
             Logined = True
             Return True
         End If
