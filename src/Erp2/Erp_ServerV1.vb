@@ -737,11 +737,11 @@ Partial Public Class Erp_ServerV1
             Dim sizeMin As Integer = UpSetting.MinSize
             For Each Item In Source
                 If AlreadUpLoadUrl.ContainsKey(Item.Url) = False Then
-                    Dim cfg_pp = SingletonSqlObject(Of Config_PicPath).Instance
-                    Dim p = Inf.GetImageSavePath(Item, cfg_pp.Platform, cfg_pp.TaskName, cfg_pp.Pid, cfg_pp.Main)
-                    Dim fn = IO.Path.GetFileName(p)
-                    Log?.Invoke($"正在处理图片:{fn}")
-                    If IO.File.Exists(p) Then
+                    Dim picConfig = SingletonSqlObject(Of Config_PicPath).Instance
+                    Dim localPath = Inf.GetImageSavePath(Item, picConfig.Platform, picConfig.TaskName, picConfig.Pid, picConfig.Main)
+                    Dim fileName = IO.Path.GetFileName(localPath)
+                    Log?.Invoke($"正在处理图片:{fileName}")
+                    If IO.File.Exists(localPath) Then
                         Dim bytes As Byte()
                         If UpSetting.NeedChangeImage Then
                             Dim image As Drawing.Image
@@ -749,7 +749,7 @@ Partial Public Class Erp_ServerV1
                                 ' GDI+ reports an unreadable or unsupported image file as
                                 ' OutOfMemoryException; it is rethrown as a plain exception, which
                                 ' Upload logs as a skip.
-                                image = Drawing.Image.FromFile(p)
+                                image = Drawing.Image.FromFile(localPath)
                             Catch ex As OutOfMemoryException
                                 Throw New Exception("图片损坏")
                             End Try
@@ -784,7 +784,7 @@ Partial Public Class Erp_ServerV1
                             Try
                                 ' Without resizing, the file's bytes are sent unchanged, whatever
                                 ' their format.
-                                bytes = IO.File.ReadAllBytes(p)
+                                bytes = IO.File.ReadAllBytes(localPath)
                             Catch ex As Exception
                                 Throw New Exception($"本地图片数据异常:{ex.Message}")
                             End Try
@@ -802,7 +802,7 @@ Partial Public Class Erp_ServerV1
                         ' ends the whole product.
                         Do
                             attempt += 1
-                            Log?.Invoke($"正在{If(attempt = 1, "", $"重试第{attempt}次")}上传图片数据:{fn}")
+                            Log?.Invoke($"正在{If(attempt = 1, "", $"重试第{attempt}次")}上传图片数据:{fileName}")
                             Dim html = Mod_HTTP.GetHtml(Uri_Image.ToString(), Factory.Get_PostDataBuilder.Add(pstr))
                             rsp = Response.Analysis(html)
                             Select Case rsp(Prirezo)
