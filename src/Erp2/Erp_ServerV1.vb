@@ -710,15 +710,15 @@ Partial Public Class Erp_ServerV1
                                                                                 Return ret
                                                                             End Function)
             If Products IsNot Nothing Then
-                Dim vas As New List(Of VariantAttr)
+                Dim variants As New List(Of VariantAttr)
                 For Each Item In Products
                     ' Rewrites each variant's images on a clone and then swaps in the new list,
                     ' rather than assigning into the items taken from the Inf.
-                    Dim p = Item.Clone
-                    p.Images = deal(p.Images)
-                    vas.Add(p)
+                    Dim copy = Item.Clone
+                    copy.Images = deal(copy.Images)
+                    variants.Add(copy)
                 Next
-                Products = vas
+                Products = variants
             End If
             If Images IsNot Nothing Then
                 Images = deal(Images.ToList).ToArray
