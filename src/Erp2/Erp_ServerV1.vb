@@ -440,10 +440,10 @@ Partial Public Class Erp_ServerV1
         Public ReadOnly Property BulletPoint As List(Of String) Implements IServerProduct.BulletPoint
             Get
                 If sketch Is Nothing Then Return Nothing
-                Dim cs = CType(sketch, Sy.String)
-                Dim t() As String = {"<br>", Environment.NewLine, "<br/>"}
-                If cs.ContainsOne(t) Then
-                    Return cs.Split(t).ToOtherList
+                Dim sketchText = CType(sketch, Sy.String)
+                Dim separators() As String = {"<br>", Environment.NewLine, "<br/>"}
+                If sketchText.ContainsOne(separators) Then
+                    Return sketchText.Split(separators).ToOtherList
                 End If
                 Return {sketch}.ToList
             End Get
