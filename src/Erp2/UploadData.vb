@@ -117,17 +117,17 @@ Public Class UploadProductData
     ''' listing's task name and image info, and its result is passed straight back to the caller.
     ''' </summary>
     Friend Function UploadImage(ubase As Uri, uurl As Uri, UpSetting As Frm_UploadParameter.Settings) As Boolean
-        Dim [Function] As Func(Of String, List(Of ImageInfo), Uri, Frm_UploadParameter.Settings, Boolean)
+        Dim uploader As Func(Of String, List(Of ImageInfo), Uri, Frm_UploadParameter.Settings, Boolean)
         Dim uri_Image As Uri
         If NeedUploadImage Then
             uri_Image = ubase
-            [Function] = AddressOf UploadImagesBase64
+            uploader = AddressOf UploadImagesBase64
         Else
             uri_Image = uurl
-            [Function] = AddressOf UploadImagesUrl
+            uploader = AddressOf UploadImagesUrl
         End If
 
-        If Not [Function].Invoke(Inf.TaskName, Inf.AllImagesWithInfo, uri_Image, UpSetting) Then
+        If Not uploader.Invoke(Inf.TaskName, Inf.AllImagesWithInfo, uri_Image, UpSetting) Then
             Return False
         Else
             Return True
