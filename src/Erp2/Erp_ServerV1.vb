@@ -1361,8 +1361,8 @@ Partial Public Class Erp_ServerV1
     ''' Submits an order for a shop. It returns whether the state was Ok plus the state's
     ''' description, and latches GoOn off on UnVersion or UnUser.
     ''' </summary>
-    Public Function UploadOrder(sp As Shop, msg As String) As Tuple(Of Boolean, String)
-        Dim req = New Request_Order(sp, msg)
+    Public Function UploadOrder(orderShop As Shop, orderInfo As String) As Tuple(Of Boolean, String)
+        Dim req = New Request_Order(orderShop, orderInfo)
         Dim p = String.Format("{0}={1}", FieldName, Encode.Url_Encode(req.ToJson))
         Dim html = Mod_HTTP.TryGetHtml(Uri_UpLoadOrder.ToString(), Factory.Get_PostDataBuilder.Add(p))
         Dim rsp = Response.Analysis(html)

@@ -9,10 +9,10 @@ Partial Public Class UploadOrder
     ''' <summary>
     ''' 上传订单
     ''' </summary>
-    ''' <param name="sp"></param>
-    ''' <param name="msg"></param>
-    Sub New(sp As ShopData_Response, msg As String)
-        ' Only the shop's id is read from sp, so a Nothing sp throws NullReferenceException here.
-        Data = New OrderData(sp.id, msg)
+    ''' <param name="shop"></param>
+    ''' <param name="orderInfo"></param>
+    Sub New(shop As ShopData_Response, orderInfo As String)
+        ' Only the shop's id is read, so a Nothing shop throws NullReferenceException here.
+        Data = New OrderData(shop.id, orderInfo)
     End Sub
 End Class
