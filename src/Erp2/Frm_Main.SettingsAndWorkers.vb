@@ -145,7 +145,7 @@ Partial Public Class Frm_Main
     End Sub
 
     ''' <summary>
-    ''' Does nothing until InitUIed is True; afterwards, proxy type value 0 unlocks the two text
+    ''' Does nothing until InitUIed is True; afterwards, ProxyType.None unlocks the two text
     ''' boxes, and any other type first asks for confirmation.
     ''' </summary>
     Private Sub Cmb_Proxy_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Cmb_Proxy.SelectedIndexChanged
