@@ -407,7 +407,7 @@ Finish:
                     ' row rather than the last one.
                     Dim ListItem = Lst_Task.CheckedItems(ItemIndex)
 
-                    ' Column 7 is the progress column laid out in LoadTaskView.
+                    ' UITaskCol.Progress is the progress column laid out in LoadTaskView.
                     ListItem.SubItems(UITaskCol.Progress).Text = "待执行"
                     ' Tag is called late-bound; it is the Model_Task set by LoadTaskView, and
                     ' Start receives the row so it can report progress.
