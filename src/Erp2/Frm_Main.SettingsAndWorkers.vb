@@ -699,11 +699,11 @@ Partial Public Class Frm_Main
         Public Index As Integer
         Public Name As String
         Public Handler As QueryButtonContext
-        Public Logger As NameAction(Of String)
+        Public Worker As NameAction(Of String)
         Public Starter As ParameterizedThreadStart
 
         ''' <summary>
-        ''' The copy constructor carries over only Index and Name; Handler, Logger and Starter must
+        ''' The copy constructor carries over only Index and Name; Handler, Worker and Starter must
         ''' be set again.
         ''' </summary>
         Public Sub New(other As QueryThreadContext)
@@ -714,12 +714,12 @@ Partial Public Class Frm_Main
         End Sub
 
         ''' <summary>
-        ''' The logger is built on the first call and reused; the thread argument is converted with
-        ''' CStr before it is passed on.
+        ''' The worker (QueryRanks) is built on the first call and reused; the thread argument is
+        ''' converted with CStr before it is passed on.
         ''' </summary>
         Friend Sub Run(threadName As Object)
-            If Logger Is Nothing Then Logger = New NameAction(Of String)(AddressOf QueryRanks)
-            Logger.Invoke(CStr(threadName))
+            If Worker Is Nothing Then Worker = New NameAction(Of String)(AddressOf QueryRanks)
+            Worker.Invoke(CStr(threadName))
         End Sub
     End Class
 End Class
