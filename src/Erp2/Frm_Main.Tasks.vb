@@ -172,18 +172,18 @@ Finish:
         InitUIed = True
     End Sub
 
-    Private Sub AddTask_Mode_Country_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Cmb_Country.SelectedIndexChanged
+    Private Sub Cmb_Country_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Cmb_Country.SelectedIndexChanged
         Dim cb As ComboBox = DirectCast(sender, ComboBox)
-        ' Tag holds the delegate stored by AddTask_Mode_SelectedIndexChanged for the current
+        ' Tag holds the delegate stored by Cmb_TaskMode_SelectedIndexChanged for the current
         ' platform; it turns the chosen country into the URL text.
         AddTask_Mode_0_url.Text = DirectCast(cb.Tag, GetUrlDel)(cb.SelectedItem)
     End Sub
 
-    Private Sub GTD_AddTask_Comment_CheckedChanged(sender As CheckBox, e As EventArgs) Handles Chk_ExtensionTask.CheckedChanged
+    Private Sub Chk_ExtensionTask_CheckedChanged(sender As CheckBox, e As EventArgs) Handles Chk_ExtensionTask.CheckedChanged
         GTD_ExtTask.Enabled = sender.Checked
     End Sub
 
-    Private Sub AddTask_Mode_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Cmb_TaskMode.SelectedIndexChanged
+    Private Sub Cmb_TaskMode_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Cmb_TaskMode.SelectedIndexChanged
         Dim cb As ComboBox = DirectCast(sender, ComboBox)
         Dim itm = DirectCast(cb.SelectedItem, Sy.Enum.Item)
 
@@ -302,7 +302,7 @@ Finish:
         DB = Nothing
     End Sub
 
-    Private Sub GTD_AddTask_Comment__EnabledChanged(sender As Panel, e As EventArgs) Handles GTD_ExtTask.EnabledChanged
+    Private Sub GTD_ExtTask_EnabledChanged(sender As Panel, e As EventArgs) Handles GTD_ExtTask.EnabledChanged
         If sender.Enabled Then
             ' When enabled, Value is set to 2 first, and raising Minimum to 1 then leaves it at 2.
             ' When disabled, Minimum drops to 0 before Value becomes 0, since a value below the
@@ -465,7 +465,7 @@ Finish:
                    Item.SubItems(Col).Text = Str
                End Sub)
     End Sub
-    Private Sub But_Show_Click(sender As Object, e As EventArgs) Handles But_ShowTaskData.Click
+    Private Sub But_ShowTaskData_Click(sender As Object, e As EventArgs) Handles But_ShowTaskData.Click
         ' Opens a modal data view for the Model_Task of the selected row.
         Sy.UI.Common.ListViewHelper.SelectedItemExecuter(Lst_Task,
                                                 Sub(item)
