@@ -23,11 +23,11 @@ Public Class ExcelProcess
 
         For j As Integer = 0 To models.Count - 1
             Dim model = models(j)
-            Dim li As New List(Of String)
+            Dim values As New List(Of String)
             For l As Integer = 0 To Cols.Length - 1
-                li.Add(If(Cols(l).GetValue(model), "").Trim)
+                values.Add(If(Cols(l).GetValue(model), "").Trim)
             Next
-            dt.Rows.Add(li.ToArray)
+            dt.Rows.Add(values.ToArray)
         Next
 
         Return dt
@@ -189,9 +189,9 @@ Public Class ExcelProcess
     ''' <summary>
     ''' Products passed to the constructor; ExportToExcel turns them into rows.
     ''' </summary>
-    Private ReadOnly ps() As Inf_Collecting.INF_Detail_Property
-    Public Sub New(ByVal ps() As Inf_Collecting.INF_Detail_Property, options() As Cls_Field, ByVal filePath As String)
-        Me.ps = ps
+    Private ReadOnly products() As Inf_Collecting.INF_Detail_Property
+    Public Sub New(ByVal products() As Inf_Collecting.INF_Detail_Property, options() As Cls_Field, ByVal filePath As String)
+        Me.products = products
         Me.Cols = options
         SaveFilePath = filePath
     End Sub
@@ -201,7 +201,7 @@ Public Class ExcelProcess
     ''' when nothing was written.
     ''' </summary>
     Public Function ExportToExcel() As Boolean
-        Return DataTableToExcel(GetDataTable(ps))
+        Return DataTableToExcel(GetDataTable(products))
     End Function
 
     ''' <summary>
