@@ -32,7 +32,7 @@ Module Mod_OutPut
 
         Dim rs As SQLite.SQLiteDataReader = DB.Execute(StrSQL, args)
         Try
-            Dim icou As Integer = 0
+            Dim rowCount As Integer = 0
             While rs.Read
                 For i As Integer = 0 To rs.FieldCount - 1
                     ' Each field is quoted, inner quotes are doubled, and a comma follows every field,
@@ -44,23 +44,23 @@ Module Mod_OutPut
                     ' without a trailing semicolon is left out.
                     If i = 10 AndAlso rs(10).ToString.IndexOf(";") <> -1 Then
                         Dim imgs As String() = rs(10).ToString.Split(";")
-                        Dim strsbigImg As String = ""
+                        Dim localImgs As String = ""
                         For j As Integer = 0 To UBound(imgs) - 1
                             Dim pathParts As String() = imgs(j).Split({"/", "\"}, StringSplitOptions.None)
-                            strsbigImg &= "Pic\" & rs(3).ToString & "\" & pathParts(UBound(pathParts)) & ";"
+                            localImgs &= "Pic\" & rs(3).ToString & "\" & pathParts(UBound(pathParts)) & ";"
                         Next
-                        sb.Append("""" & strsbigImg & """,")
+                        sb.Append("""" & localImgs & """,")
                     End If
                 Next
                 sb.AppendLine()
-                icou += 1
-                If icou > 500 Then
+                rowCount += 1
+                If rowCount > 500 Then
                     Yield sb.ToString
                     sb.Clear()
-                    icou = 0
+                    rowCount = 0
                 End If
             End While
-            If icou <> 0 Then
+            If rowCount <> 0 Then
                 Yield sb.ToString
             End If
         Finally
