@@ -62,8 +62,8 @@ Public Class Frm_DataView
     End Function
 
     Private Sub Btn_Excel_Click(sender As Object, e As EventArgs) Handles Btn_Excel.Click
-        Dim ps = Products()
-        If ps.Length = 0 Then
+        Dim items = Products()
+        If items.Length = 0 Then
             Sy.UI.Form.MsgBox.Show("没有可导出的数据")
             Return
         End If
@@ -74,7 +74,7 @@ Public Class Frm_DataView
             Select(Function(a) New Cls_Field With {.Name = a.Feild, .NoApi = a.Feild, .IsApi = True, .Api = a.Tag}).ToArray
         ' An existing file is removed first.
         If IO.File.Exists(file) Then IO.File.Delete(file)
-        Sy.UI.Form.MsgBox.Show(If(New ExcelProcess(ps, fields, file).ExportToExcel(), "导出完成", "导出失败"))
+        Sy.UI.Form.MsgBox.Show(If(New ExcelProcess(items, fields, file).ExportToExcel(), "导出完成", "导出失败"))
     End Sub
 
     Private Sub Btn_Csv_Click(sender As Object, e As EventArgs) Handles Btn_Csv.Click
