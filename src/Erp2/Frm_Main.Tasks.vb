@@ -601,15 +601,15 @@ Finish:
             Button3.Enabled = False
             Button4.Enabled = False
             Dim Name As String = Txt_Store.Text
-            Dim inum As Decimal = threadsNum.Value
+            Dim threadTotal As Decimal = threadsNum.Value
             Dim Handler = New QueryButtonContext(Nothing) With {.Button = sender, .Form = Me}
 
             ' Starts one thread per unit of threadsNum, stored under its number, which also serves
             ' as its name and start argument.
-            For tempi As Decimal = 1 To inum
+            For threadNo As Decimal = 1 To threadTotal
                 Dim NewThread = New Threading.Thread(AddressOf New QueryThreadContext(Nothing) With {.Handler = Handler}.Run)
-                Threads.Add(NewThread, tempi)
-                NewThread.Name = tempi
+                Threads.Add(NewThread, threadNo)
+                NewThread.Name = threadNo
                 NewThread.Start(NewThread.Name)
             Next
         Else
