@@ -600,7 +600,6 @@ Finish:
             Button1.Enabled = False
             Button3.Enabled = False
             Button4.Enabled = False
-            Dim Name As String = Txt_Store.Text
             Dim threadTotal As Decimal = threadsNum.Value
             Dim Handler = New QueryButtonContext(Nothing) With {.Button = sender, .Form = Me}
 
