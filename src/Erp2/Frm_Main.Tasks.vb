@@ -635,30 +635,30 @@ Finish:
         ' Each non-empty line becomes one keyword row keyed by its text, so lines already in the
         ' list are skipped.
         Dim Lines() As String = TextBox3.Text.Split({vbNewLine, vbLf}, StringSplitOptions.None)
-        For in1 = 0 To UBound(Lines)
-            If Lines(in1).Length = 0 OrElse Ltv_SortTask.Items.ContainsKey(Lines(in1)) Then Continue For
-            Dim Item = Ltv_SortTask.Items.Add(Lines(in1), Lines(in1), -1)
+        For i = 0 To UBound(Lines)
+            If Lines(i).Length = 0 OrElse Ltv_SortTask.Items.ContainsKey(Lines(i)) Then Continue For
+            Dim Item = Ltv_SortTask.Items.Add(Lines(i), Lines(i), -1)
             Item.SubItems.AddRange({"未开始", "0", "等待执行"})
-            Item.Tag = "https://www.amazon." & ComboBox1.Text & "/s/?keywords=" & Lines(in1)
+            Item.Tag = "https://www.amazon." & ComboBox1.Text & "/s/?keywords=" & Lines(i)
             ' Lets the window repaint while a long input is added.
             Application.DoEvents()
         Next
     End Sub
 
     Private Sub CheckBox2_CheckedChanged(sender As CheckBox, e As EventArgs) Handles CheckBox2.CheckedChanged
-        For in1 = 0 To Ltv_SortTask.Items.Count - 1
+        For i = 0 To Ltv_SortTask.Items.Count - 1
             ' Checks or unchecks every keyword row to match the box.
-            Ltv_SortTask.Items(in1).Checked = sender.Checked
+            Ltv_SortTask.Items(i).Checked = sender.Checked
         Next
     End Sub
 
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
         If MsgBox("确定删除选中任务吗?", vbYesNo, "提示") = vbNo Then Return
-        Dim cou = Ltv_SortTask.CheckedItems.Count - 1
+        Dim lastIndex = Ltv_SortTask.CheckedItems.Count - 1
         ' Walks backwards because each removal shrinks CheckedItems; walking forwards would skip
         ' rows.
-        For inD = cou To 0 Step -1
-            Ltv_SortTask.CheckedItems(inD).Remove()
+        For i = lastIndex To 0 Step -1
+            Ltv_SortTask.CheckedItems(i).Remove()
         Next
         Button4.Enabled = False
     End Sub
@@ -672,13 +672,13 @@ Finish:
         If Not OpenFileDialog1.ShowDialog = vbOK Then Return
         ' Only lines containing "keywords=" are imported; the whole line becomes the Tag URL.
         Dim sLines() As String = File.ReadAllText(OpenFileDialog1.FileName).Split({vbNewLine}, StringSplitOptions.None)
-        For in1 = 0 To UBound(sLines)
-            If (Not sLines(in1).Length = 0) And (sLines(in1).Contains("keywords=")) Then
+        For i = 0 To UBound(sLines)
+            If (Not sLines(i).Length = 0) And (sLines(i).Contains("keywords=")) Then
                 ' The row text is the part after the first "keywords=", up to any second one.
                 ' These rows have no key, so ReViewClear's ContainsKey check does not match them.
-                Dim Item = Ltv_SortTask.Items.Add(sLines(in1).Split({"keywords="}, StringSplitOptions.None)(1))
+                Dim Item = Ltv_SortTask.Items.Add(sLines(i).Split({"keywords="}, StringSplitOptions.None)(1))
                 Item.SubItems.AddRange({"未开始", "0", "等待执行"})
-                Item.Tag = sLines(in1)
+                Item.Tag = sLines(i)
                 Application.DoEvents()
             End If
         Next
