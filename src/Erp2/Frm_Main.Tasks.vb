@@ -562,30 +562,30 @@ Finish:
     ''' trailing comma.
     ''' </summary>
     Public Function GetStrBySql(StrSQL As String) As String
-        Dim tmpstr As String = ""
+        Dim csv As String = ""
         Dim Reader As DbDataReader = DB.Query(StrSQL)
         While Reader.Read()
             For i As Integer = 0 To Reader.FieldCount - 1
-                tmpstr = tmpstr + """" + Reader.Item(i).ToString.Replace("""", """""") + ""","
+                csv = csv + """" + Reader.Item(i).ToString.Replace("""", """""") + ""","
                 ' When column 9 contains ";", one extra field of local image paths follows it,
                 ' built from column 3 and each URL's file name, so the later columns shift by one
                 ' in that row.
                 If i = 9 Then
                     If Reader.Item(9).ToString.IndexOf(";") <> -1 Then
                         Dim Imgs() As String = Reader.Item(9).ToString.Split(";")
-                        Dim tmpImgs As String = ""
+                        Dim localImgs As String = ""
                         For j = 0 To UBound(Imgs) - 1
                             Dim PathParts() As String = Imgs(j).Split({"/", "\"}, StringSplitOptions.None)
-                            tmpImgs += "Pic\" + Reader.Item(3).ToString + "\" + PathParts(UBound(PathParts)) + ";"
+                            localImgs += "Pic\" + Reader.Item(3).ToString + "\" + PathParts(UBound(PathParts)) + ";"
                         Next
-                        tmpstr = tmpstr + """" + tmpImgs + ""","
+                        csv = csv + """" + localImgs + ""","
                     End If
                 End If
             Next
-            tmpstr = tmpstr + vbNewLine
+            csv = csv + vbNewLine
         End While
         Reader.Close()
-        Return tmpstr
+        Return csv
     End Function
 
     Private Sub Button5_Click(sender As Button, e As EventArgs) Handles Button5.Click
