@@ -458,11 +458,11 @@ Finish:
         SyMulThread = Nothing
     End Sub
 
-    Public Sub UpdateView(Item As ListViewItem, Col As UITaskCol, Str As String, Optional isCls As Boolean = False)
+    Public Sub UpdateView(Item As ListViewItem, Col As UITaskCol, text As String, Optional clearSelection As Boolean = False)
         ' Called from worker tasks, so the cell update is marshalled to the UI thread; Col serves
         ' as the sub-item index and follows LoadTaskView's column order.
         Invoke(Sub()
-                   Item.SubItems(Col).Text = Str
+                   Item.SubItems(Col).Text = text
                End Sub)
     End Sub
     Private Sub But_ShowTaskData_Click(sender As Object, e As EventArgs) Handles But_ShowTaskData.Click
