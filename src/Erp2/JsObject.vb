@@ -123,12 +123,12 @@ Public Class JsObject
             Dim jsonXml = CType(JsonData(xml), Object())
 
             Dim r As String = String.Empty
-            For Each n In jsonXml
+            For Each entry In jsonXml
                 Dim vals As New Dictionary(Of String, String)
-                For Each m As KeyValuePair(Of String, Object) In n
+                For Each pair As KeyValuePair(Of String, Object) In entry
                     ' CStr turns every value into a string, so numbers such as the quantity arrive
                     ' as text.
-                    vals.Add(m.Key, CStr(m.Value))
+                    vals.Add(pair.Key, CStr(pair.Value))
                 Next
                 ' The same parameter object is reused for every entry, and each pass overwrites
                 ' all of its fields.
