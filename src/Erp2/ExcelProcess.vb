@@ -150,11 +150,11 @@ Public Class ExcelProcess
     ''' </summary>
     Public Function SetColumCellStyle(workbook As IWorkbook) As ICellStyle
         Dim cellStyle As ICellStyle = workbook.CreateCellStyle()
-        cellStyle.FillBackgroundColor = 51
-        cellStyle.FillForegroundColor = 8
+        cellStyle.FillBackgroundColor = NPOI.HSSF.Util.HSSFColor.Gold.Index
+        cellStyle.FillForegroundColor = NPOI.HSSF.Util.HSSFColor.Black.Index
         cellStyle.Alignment = HorizontalAlignment.Center
 
-        cellStyle.FillBackgroundColor = 13
+        cellStyle.FillBackgroundColor = NPOI.HSSF.Util.HSSFColor.Yellow.Index
         Dim font As IFont = workbook.CreateFont()
 
         font.FontHeightInPoints = 9
@@ -179,7 +179,7 @@ Public Class ExcelProcess
         Dim font As IFont = workbook.CreateFont()
 
         font.FontHeightInPoints = 9
-        font.Boldweight = 400
+        font.Boldweight = FontBoldWeight.Normal
         font.FontName = "微软雅黑"
         cellStyle.SetFont(font)
 
