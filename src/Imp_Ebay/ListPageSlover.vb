@@ -54,7 +54,7 @@ Public Class ListPageSlover
     ''' <param name="Task"></param>
     ''' <param name="UILog"></param>
     ''' <param name="Process"></param>
-    ''' <param name="lst">传递一个List(Of Model_Info)值</param>
+    ''' <param name="lst">传递一个List(Of Detail)值</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function DealListPage(ByVal Task As Model_Task, ByVal UILog As Action(Of String), ByVal Process As Action(Of String), Optional ByVal lst As Object = Nothing) As Boolean Implements INF_ListPageSlover.DealListPage
