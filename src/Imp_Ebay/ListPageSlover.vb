@@ -637,9 +637,9 @@ Public Class ListPageSlover
             End If
         ElseIf html.Contains(Key1) Then
             Dim Current = Split(html, Key1)(1)
-            Dim Keyhref = "title="""
-            If Current.Contains(Keyhref) Then
-                Current = Split(Current, Keyhref)(1)
+            Dim TitleKey = "title="""
+            If Current.Contains(TitleKey) Then
+                Current = Split(Current, TitleKey)(1)
                 If Current.Contains("""") Then
                     Return Encode.RemoveEscape_HTML(Split(Current, """")(0))
                 End If
