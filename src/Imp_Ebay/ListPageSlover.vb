@@ -368,7 +368,7 @@ Public Class ListPageSlover
     ''' </summary>
     Private Sub Deal_Ebay_EngLish(ByVal task As Model_Task, ByVal html As Sy.String, ByVal UILog As Action(Of String), ByVal lst As List(Of Detail))
         'http://www.ebay.co.uk/ctg/Mens-Tank-Tops-Q5Console-PC-/57802835/i.html?_ipg=200&_pgn=2
-        Dim ListViewInner As String = "id=""srp-river-results"""
+        Dim RiverResultsId As String = "id=""srp-river-results"""
         Dim EndContent As String = "s-pagination"
         Dim ImageKey = "imgWr2"
 
@@ -380,8 +380,8 @@ Public Class ListPageSlover
 
         Dim KeyItem = "s-item__wrapper"
 
-        If html.Contains(ListViewInner) Then
-            Dim strSub = html.SplitEx(ListViewInner, 1, StringSplitOptions.None)
+        If html.Contains(RiverResultsId) Then
+            Dim strSub = html.SplitEx(RiverResultsId, 1, StringSplitOptions.None)
             If strSub.Contains(EndContent) = False Then
                 Exit Sub
             Else
