@@ -252,9 +252,9 @@ Public Class ListPageSlover
             ' single space goes to the next branches instead. This branch leaves HTML entities
             ' such as "&#xA5;" unconverted.
             Dim arrINfo = str.Split(New String() {"<span  class=""bold"}, StringSplitOptions.RemoveEmptyEntries)
-            For Page = 1 To arrINfo.Length - 1
-                If arrINfo(Page).Contains("</li>") Then
-                    Dim One = Split(arrINfo(Page), "</li>")(0).Replace("<b>", "").Replace("</b>", "").Replace("<span>", "").Replace("</span>", "").Replace(""">", "").Trim
+            For i = 1 To arrINfo.Length - 1
+                If arrINfo(i).Contains("</li>") Then
+                    Dim One = Split(arrINfo(i), "</li>")(0).Replace("<b>", "").Replace("</b>", "").Replace("<span>", "").Replace("</span>", "").Replace(""">", "").Trim
                     One = One.Replace("<span class=""prRange"">", "").Replace("class=", "").Replace("prRange", "").Replace("""", "").Replace("bold", "")
                     '"<span class="prRange">&#x202A;&#xA3;11.51&#x202C;</span>                <li class="vat">"
                     Result &= One
@@ -265,9 +265,9 @@ Public Class ListPageSlover
         ElseIf str.Contains("<span class="" bold") Then
             Dim arrINfo = str.Split(New String() {"<span class="" bold"}, StringSplitOptions.RemoveEmptyEntries)
             Dim strDetail As String = ""
-            For Page = 1 To arrINfo.Length - 1
-                If arrINfo(Page).Contains("logoBin") Then
-                    Result = Split(arrINfo(Page), "logoBin")(0).Replace("<b>", "").Replace("</b>", "").Replace("<span", "").Replace("</span", "").Replace(">", "").Replace("<", "").Replace("class=", "").Replace("prRange", "").Replace("""", "").Replace("bold", "").Trim
+            For i = 1 To arrINfo.Length - 1
+                If arrINfo(i).Contains("logoBin") Then
+                    Result = Split(arrINfo(i), "logoBin")(0).Replace("<b>", "").Replace("</b>", "").Replace("<span", "").Replace("</span", "").Replace(">", "").Replace("<", "").Replace("class=", "").Replace("prRange", "").Replace("""", "").Replace("bold", "").Trim
                     '"<span class="prRange">&#x202A;&#xA3;11.51&#x202C;</span>                <li class="vat">"
                     Result = Encode.RemoveEscape_HTML(Result)
                     Result &= strDetail
@@ -276,9 +276,9 @@ Public Class ListPageSlover
         ElseIf str.Contains("<span class=""amt bold") Then
             Dim arrINfo = str.Split(New String() {"<span class=""amt bold"}, StringSplitOptions.RemoveEmptyEntries)
             Dim strDetail As String = ""
-            For Page = 1 To arrINfo.Length - 1
-                If arrINfo(Page).Contains("logoBinBo") Then
-                    Result = Split(arrINfo(Page), "logoBinBo")(0)
+            For i = 1 To arrINfo.Length - 1
+                If arrINfo(i).Contains("logoBinBo") Then
+                    Result = Split(arrINfo(i), "logoBinBo")(0)
                     If Result.Contains("<span") Then
                         Result = Split(Result, "<span")(0)
                         Result = Result.Replace("<b>", "").Replace("</b>", "").Replace("</span>", "").Replace(""">", "").Trim
@@ -658,22 +658,22 @@ Public Class ListPageSlover
         'http://www.ebay.co.uk/ctg/Accessories-E-cig-Tank-Drip-Tip-2308/91518974/i.html?_ipg=200&_pgn=2
         If html.Contains("ITALIC") Then
             Dim arrINfo = html.Split(New String() {"ITALIC"}, StringSplitOptions.RemoveEmptyEntries)
-            For Page = 1 To arrINfo.Length - 1
-                If arrINfo(Page).Contains(">") And arrINfo(Page).Contains("<") Then
+            For i = 1 To arrINfo.Length - 1
+                If arrINfo(i).Contains(">") And arrINfo(i).Contains("<") Then
                     ' With RemoveEmptyEntries, index 1 is the text after the first ">". For
                     ' example, `">$5.00</span>` splits into `"` and `$5.00</span`, which gives
                     ' "$5.00". If the chunk begins with ">", the empty first piece is dropped
                     ' and the text after the second ">" is taken instead.
-                    Dim One = arrINfo(Page).Split(New String() {">"}, StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {"<"}, StringSplitOptions.None)(0)
+                    Dim One = arrINfo(i).Split(New String() {">"}, StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {"<"}, StringSplitOptions.None)(0)
                     Result &= One
                 End If
             Next
             Return Result
         ElseIf html.Contains("s-item__price") Then
             Dim arrINfo = html.Split(New String() {"s-item__price"}, StringSplitOptions.RemoveEmptyEntries)
-            For Page = 1 To arrINfo.Length - 1
-                If arrINfo(Page).Contains(">") And arrINfo(Page).Contains("<") Then
-                    Dim One = arrINfo(Page).Split(New String() {">"}, StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {"<"}, StringSplitOptions.None)(0)
+            For i = 1 To arrINfo.Length - 1
+                If arrINfo(i).Contains(">") And arrINfo(i).Contains("<") Then
+                    Dim One = arrINfo(i).Split(New String() {">"}, StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {"<"}, StringSplitOptions.None)(0)
                     Result &= One
                 End If
             Next
