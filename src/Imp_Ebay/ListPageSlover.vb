@@ -622,7 +622,7 @@ Public Class ListPageSlover
     ''' </summary>
     Private Function GetTitle_Ebay_English(ByVal html As String) As String
 
-        Dim Key1 = "itemprop=""name"
+        Dim NameKey = "itemprop=""name"
         If html.Contains("<h3 class=""s-item__title") Then
             Dim Current = Split(html, "<h3 class=""s-item__title")(1)
             If Current.Contains("</h3>") Then
@@ -635,8 +635,8 @@ Public Class ListPageSlover
                 Current = Split(Current, ">")(1)
                 Return Encode.RemoveEscape_HTML(Split(Current, "<")(0).Trim())
             End If
-        ElseIf html.Contains(Key1) Then
-            Dim Current = Split(html, Key1)(1)
+        ElseIf html.Contains(NameKey) Then
+            Dim Current = Split(html, NameKey)(1)
             Dim TitleKey = "title="""
             If Current.Contains(TitleKey) Then
                 Current = Split(Current, TitleKey)(1)
@@ -679,9 +679,9 @@ Public Class ListPageSlover
             Next
             Return Result
         Else
-            Dim Key1 = "itemprop=""price"""
-            If html.Contains(Key1) Then
-                Dim Current = Split(html, Key1)(1)
+            Dim PriceKey = "itemprop=""price"""
+            If html.Contains(PriceKey) Then
+                Dim Current = Split(html, PriceKey)(1)
                 If Current.Contains(">") And Current.Contains("<") Then
                     Return Split(Current, ">")(1).Split(New String() {"<"}, StringSplitOptions.None)(0).Trim()
                 End If
@@ -696,9 +696,9 @@ Public Class ListPageSlover
     ''' or tag text is missing.
     ''' </summary>
     Private Function GetSold_Ebay_English(ByVal html As String) As String
-        Dim Key1 = "BOLD NEGATIVE"
-        If html.Contains(Key1) Then
-            Dim Current = Split(html, Key1)(1)
+        Dim SoldKey = "BOLD NEGATIVE"
+        If html.Contains(SoldKey) Then
+            Dim Current = Split(html, SoldKey)(1)
             If Current.Contains(">") And Current.Contains("<") Then
                 Return Current.Split(New String() {">"}, StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {"<"}, StringSplitOptions.None)(0)
             End If
