@@ -503,21 +503,21 @@ Public Class ListPageSlover
                 Dim ListviewKey = "lvtitle"
                 If page.Contains(GridviewKey) Then
                     'http://www.ebay.com/ctg/Accent-Cuffs-15-CD-/38306139/i.html?_ipg=200&_pgn=2&_sid=2266599072&_trksid=p2047675.c47029.m2376
-                    Dim sub1 As Sy.String = Split(page, GridviewKey)(1)
-                    If sub1.Contains(Key_URL) = True Then
-                        sub1 = sub1.SplitEx(Key_URL, 1, StringSplitOptions.None)
-                        If sub1.Contains(">") And sub1.Contains("<") Then
-                            lvtitle = Encode.RemoveEscape_HTML(sub1.Mid(">", "<").Trim())
+                    Dim rest As Sy.String = Split(page, GridviewKey)(1)
+                    If rest.Contains(Key_URL) = True Then
+                        rest = rest.SplitEx(Key_URL, 1, StringSplitOptions.None)
+                        If rest.Contains(">") And rest.Contains("<") Then
+                            lvtitle = Encode.RemoveEscape_HTML(rest.Mid(">", "<").Trim())
                         End If
                     End If
                 ElseIf page.Contains(ListviewKey) Then
-                    Dim Sub1 As Sy.String = Split(page, ListviewKey)(1)
+                    Dim rest As Sy.String = Split(page, ListviewKey)(1)
                     Dim TitleKey As String = "title="""
                     Dim SubKey As String = "<a"
-                    If Sub1.Contains(SubKey) = True Then
-                        Sub1 = Sub1.SplitEx(SubKey, 1, StringSplitOptions.None)
-                        If Sub1.Contains(TitleKey) Then
-                            lvtitle = CStr(Sub1.Mid(">", "<"))
+                    If rest.Contains(SubKey) = True Then
+                        rest = rest.SplitEx(SubKey, 1, StringSplitOptions.None)
+                        If rest.Contains(TitleKey) Then
+                            lvtitle = CStr(rest.Mid(">", "<"))
                         End If
                     End If
                 End If
@@ -526,11 +526,11 @@ Public Class ListPageSlover
                 Dim PriceKey1 = "lvprice prc"
                 If page.Contains(PriceKey) Then
                     'http://www.ebay.com/ctg/Accent-Cuffs-15-CD-/38306139/i.html?_ipg=200&_pgn=2&_sid=2266599072&_trksid=p2047675.c47029.m2376
-                    Dim sub1 As Sy.String = Split(page, PriceKey)(1)
-                    If sub1.Contains("logoBin") Then
-                        sub1 = sub1.SplitEx("logoBin", 0, StringSplitOptions.None)
-                        If sub1.Contains("<span") Then
-                            Dim arrSub = sub1.Split("<span", StringSplitOptions.None)
+                    Dim rest As Sy.String = Split(page, PriceKey)(1)
+                    If rest.Contains("logoBin") Then
+                        rest = rest.SplitEx("logoBin", 0, StringSplitOptions.None)
+                        If rest.Contains("<span") Then
+                            Dim arrSub = rest.Split("<span", StringSplitOptions.None)
                             Dim AllCurrent As String = ""
                             For Cnt2 = 1 To arrSub.Length - 1
                                 Dim CurrentSub = arrSub(Cnt2)
@@ -552,13 +552,13 @@ Public Class ListPageSlover
                     End If
                 ElseIf page.Contains(PriceKey1) Then
                     'http://www.ebay.com/ctg/Accent-Cuffs-15-CD-/38306139/i.html?_ipg=200&_pgn=2&_sid=2266599072&_trksid=p2047675.c47029.m2376
-                    Dim sub1 As Sy.String = Split(page, PriceKey1)(1)
+                    Dim rest As Sy.String = Split(page, PriceKey1)(1)
                     Dim SubKey As String = "<span"
                     Dim SubKeyEnd As String = "</span>"
-                    If sub1.Contains(SubKey) = True Then
-                        sub1 = sub1.SplitEx(SubKey, 1, StringSplitOptions.None).SplitEx(SubKeyEnd, 0, StringSplitOptions.None).Replace(vbTab, "").Replace(vbLf, "")
-                        If sub1.Contains(">") Then
-                            Dim arrPrice = sub1.Split({">"}, StringSplitOptions.RemoveEmptyEntries)
+                    If rest.Contains(SubKey) = True Then
+                        rest = rest.SplitEx(SubKey, 1, StringSplitOptions.None).SplitEx(SubKeyEnd, 0, StringSplitOptions.None).Replace(vbTab, "").Replace(vbLf, "")
+                        If rest.Contains(">") Then
+                            Dim arrPrice = rest.Split({">"}, StringSplitOptions.RemoveEmptyEntries)
                             Dim Current As String = ""
                             For Cnt1 = 1 To arrPrice.Length - 1
                                 If arrPrice(Cnt1).Contains("<") Then
@@ -575,9 +575,9 @@ Public Class ListPageSlover
                 Dim hotKey = "hotness-signal red"
                 If page.Contains(hotKey) = True Then
                     'http://www.ebay.com/ctg/Accent-Cuffs-15-CD-/38306139/i.html?_ipg=200&_pgn=2&_sid=2266599072&_trksid=p2047675.c47029.m2376
-                    Dim sub1 As Sy.String = Split(page, hotKey)(1)
-                    If sub1.ContainsOne({">", "<"}) Then
-                        hotk = Encode.RemoveEscape_HTML(sub1.Mid(">", "<").Trim())
+                    Dim rest As Sy.String = Split(page, hotKey)(1)
+                    If rest.ContainsOne({">", "<"}) Then
+                        hotk = Encode.RemoveEscape_HTML(rest.Mid(">", "<").Trim())
                     End If
                 End If
                 If lvprice <> NotFound Then lst_info.Add(lvprice)
