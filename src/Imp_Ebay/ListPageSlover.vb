@@ -522,11 +522,11 @@ Public Class ListPageSlover
                     End If
                 End If
                 Dim lvprice = NotFound
-                Dim PriceKey = "gvprices"
-                Dim PriceKey1 = "lvprice prc"
-                If page.Contains(PriceKey) Then
+                Dim GalleryPriceKey = "gvprices"
+                Dim ListPriceKey = "lvprice prc"
+                If page.Contains(GalleryPriceKey) Then
                     'http://www.ebay.com/ctg/Accent-Cuffs-15-CD-/38306139/i.html?_ipg=200&_pgn=2&_sid=2266599072&_trksid=p2047675.c47029.m2376
-                    Dim rest As Sy.String = Split(page, PriceKey)(1)
+                    Dim rest As Sy.String = Split(page, GalleryPriceKey)(1)
                     If rest.Contains("logoBin") Then
                         rest = rest.SplitEx("logoBin", 0, StringSplitOptions.None)
                         If rest.Contains("<span") Then
@@ -550,9 +550,9 @@ Public Class ListPageSlover
                             System.Diagnostics.Debug.Assert(lvprice <> "")
                         End If
                     End If
-                ElseIf page.Contains(PriceKey1) Then
+                ElseIf page.Contains(ListPriceKey) Then
                     'http://www.ebay.com/ctg/Accent-Cuffs-15-CD-/38306139/i.html?_ipg=200&_pgn=2&_sid=2266599072&_trksid=p2047675.c47029.m2376
-                    Dim rest As Sy.String = Split(page, PriceKey1)(1)
+                    Dim rest As Sy.String = Split(page, ListPriceKey)(1)
                     Dim SubKey As String = "<span"
                     Dim SubKeyEnd As String = "</span>"
                     If rest.Contains(SubKey) = True Then
