@@ -138,8 +138,8 @@ Public Class ListPageSlover
                 ' to that item's title.
                 For Cnt = 1 To arr.Length - 1
                     Dim link As String = ""
-                    Dim strKey_URL1 As String = "href="""
-                    Dim strKey_URL2 As String = """"
+                    Dim HrefStart As String = "href="""
+                    Dim HrefEnd As String = """"
 
                     Dim lst_info As New List(Of String)
                     Dim title = GetHK_Title_Ebay(arr(Cnt))
@@ -160,8 +160,8 @@ Public Class ListPageSlover
                     End If
                     ' Without an href, the item is still recorded with an empty link. A
                     ' protocol-relative "//host/..." link gets "https:" prefixed.
-                    If arr(Cnt).Contains(strKey_URL1) = True And arr(Cnt).Contains(strKey_URL2) = True Then
-                        link = arr(Cnt).Mid(strKey_URL1, strKey_URL2)
+                    If arr(Cnt).Contains(HrefStart) = True And arr(Cnt).Contains(HrefEnd) = True Then
+                        link = arr(Cnt).Mid(HrefStart, HrefEnd)
                         If link.StartsWith("http") = False Then
                             link = "https:" & link
                         End If
@@ -188,8 +188,8 @@ Public Class ListPageSlover
                 Dim arr = strSub.Split(New String() {strKey}, StringSplitOptions.RemoveEmptyEntries)
                 For Cnt = 1 To arr.Length - 1
                     Dim link As String = ""
-                    Dim strKey_URL1 As String = "href="""
-                    Dim strKey_URL2 As String = """"
+                    Dim HrefStart As String = "href="""
+                    Dim HrefEnd As String = """"
 
                     ' Gallery items carry no shipping text; only price and popularity are
                     ' collected.
@@ -203,8 +203,8 @@ Public Class ListPageSlover
                     If Hot <> NotFound And Hot.Length > 0 Then
                         lst_info.Add(Hot)
                     End If
-                    If arr(Cnt).Contains(strKey_URL1) = True And arr(Cnt).Contains(strKey_URL2) = True Then
-                        link = arr(Cnt).Mid(strKey_URL1, strKey_URL2)
+                    If arr(Cnt).Contains(HrefStart) = True And arr(Cnt).Contains(HrefEnd) = True Then
+                        link = arr(Cnt).Mid(HrefStart, HrefEnd)
                         If link.StartsWith("http") = False Then
                             link = "https:" & link
                         End If
@@ -393,8 +393,8 @@ Public Class ListPageSlover
             Else
                 Dim arr = strSub.Split(New String() {ImageViewKey}, StringSplitOptions.RemoveEmptyEntries)
                 For Cnt = 1 To arr.Length - 1
-                    Dim strKey_URL1 As String = "href="""
-                    Dim strKey_URL2 As String = """"
+                    Dim HrefStart As String = "href="""
+                    Dim HrefEnd As String = """"
                     Dim lst_info As New List(Of String)
                     Dim Link As String = ""
                     Dim title = GetTitle_Ebay_English(arr(Cnt))
@@ -409,16 +409,16 @@ Public Class ListPageSlover
                     If Sold <> NotFound Then
                         lst_info.Add(Sold)
                     End If
-                    If arr(Cnt).Contains(strKey_URL1) And arr(Cnt).Contains(strKey_URL2) Then
+                    If arr(Cnt).Contains(HrefStart) And arr(Cnt).Contains(HrefEnd) Then
                         ' Takes the first href after the image wrapper. Only when its value is
                         ' empty is the href following "s-item__link" used.
-                        Link = arr(Cnt).Split(New String() {strKey_URL1}, StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {strKey_URL2}, StringSplitOptions.None)(0)
+                        Link = arr(Cnt).Split(New String() {HrefStart}, StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {HrefEnd}, StringSplitOptions.None)(0)
                         Dim strKey_item_link = "s-item__link"
                         If Link.Length = 0 And arr(Cnt).Contains(strKey_item_link) Then
                             '<h3 class="s-item__title
                             Link = Split(arr(Cnt), strKey_item_link)(1)
-                            If Link.Contains(strKey_URL1) Then
-                                Link = Split(Link, strKey_URL1)(1)
+                            If Link.Contains(HrefStart) Then
+                                Link = Split(Link, HrefStart)(1)
                                 Link = Split(Link, """")(0)
                             End If
                         End If
@@ -443,8 +443,8 @@ Public Class ListPageSlover
             Dim arr = KeySub.Split(KeyItem, StringSplitOptions.None)
             For Cnt = 1 To arr.Length - 1
                 Dim arrItem = arr(Cnt)
-                Dim strKey_URL1 As String = "href="""
-                Dim strKey_URL2 As String = """"
+                Dim HrefStart As String = "href="""
+                Dim HrefEnd As String = """"
                 Dim lst_info As New List(Of String)
                 Dim Link As String = ""
                 Dim title = GetTitle_Ebay_English(arrItem)
@@ -456,14 +456,14 @@ Public Class ListPageSlover
                 If Sold <> NotFound Then
                     lst_info.Add(Sold)
                 End If
-                If arrItem.Contains(strKey_URL1) And arrItem.Contains(strKey_URL2) Then
-                    Link = arrItem.Split(New String() {strKey_URL1}, StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {strKey_URL2}, StringSplitOptions.None)(0)
+                If arrItem.Contains(HrefStart) And arrItem.Contains(HrefEnd) Then
+                    Link = arrItem.Split(New String() {HrefStart}, StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {HrefEnd}, StringSplitOptions.None)(0)
                     Dim strKey_item_link = "s-item__link"
                     If Link.Length = 0 And arrItem.Contains(strKey_item_link) Then
                         '<h3 class="s-item__title
                         Link = Split(arrItem, strKey_item_link)(1)
-                        If Link.Contains(strKey_URL1) Then
-                            Link = Split(Link, strKey_URL1)(1)
+                        If Link.Contains(HrefStart) Then
+                            Link = Split(Link, HrefStart)(1)
                             Link = Split(Link, """")(0)
                         End If
                     End If
