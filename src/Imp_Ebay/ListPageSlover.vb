@@ -224,13 +224,13 @@ Public Class ListPageSlover
     ''' Returns NotFound when the phrase is absent. The title is the text of the tag that
     ''' carries the phrase; if no tag text follows, the raw remainder is returned as is.
     ''' </summary>
-    Private Shared Function GetHK_Title_Ebay(ByVal str As String) As String
+    Private Shared Function GetHK_Title_Ebay(ByVal item As String) As String
         Dim result = NotFound
-        If str.Contains("title=""按一下圖片以檢視") Then
+        If item.Contains("title=""按一下圖片以檢視") Then
             ' Split(...)(1) is the text between the first and second occurrence of the marker,
             ' so text after a repeated marker is not seen. The same holds for every Split(x,
             ' marker)(1) in this class.
-            result = Split(str, "title=""按一下圖片以檢視")(1)
+            result = Split(item, "title=""按一下圖片以檢視")(1)
             If result.Contains(">") AndAlso result.Contains("<") Then
                 Return Encode.RemoveEscape_HTML(Split(Split(result, ">")(1), "<")(0).Trim())
             End If
@@ -242,16 +242,16 @@ Public Class ListPageSlover
     ''' Returns "" when no price markup matches. The first layout joins every matching span. The
     ''' other two reassign Result, so the last match that has its end marker wins.
     ''' </summary>
-    Private Function GetHK_Price_Ebay(ByVal str As String) As String
+    Private Function GetHK_Price_Ebay(ByVal item As String) As String
         Dim Result As String = ""
         'https://www.ebay.com.hk/sch/i.html?_nkw=JUICY+COUTURE+%E5%8C%85&_sacat=0&_pgn=1&ul=%E6%8F%99%E7%B4%85
         'JUICY+COUTURE 包
         'https://www.ebay.com.hk/itm/JUICY-COUTURE-%E5%8C%85-/252995024769
-        If str.Contains("<span  class=""bold") Then
+        If item.Contains("<span  class=""bold") Then
             ' The literal has two spaces after "<span", matching the markup shown above; a
             ' single space goes to the next branches instead. This branch leaves HTML entities
             ' such as "&#xA5;" unconverted.
-            Dim arrINfo = str.Split(New String() {"<span  class=""bold"}, StringSplitOptions.RemoveEmptyEntries)
+            Dim arrINfo = item.Split(New String() {"<span  class=""bold"}, StringSplitOptions.RemoveEmptyEntries)
             For i = 1 To arrINfo.Length - 1
                 If arrINfo(i).Contains("</li>") Then
                     Dim One = Split(arrINfo(i), "</li>")(0).Replace("<b>", "").Replace("</b>", "").Replace("<span>", "").Replace("</span>", "").Replace(""">", "").Trim
@@ -262,8 +262,8 @@ Public Class ListPageSlover
             Next
 
 
-        ElseIf str.Contains("<span class="" bold") Then
-            Dim arrINfo = str.Split(New String() {"<span class="" bold"}, StringSplitOptions.RemoveEmptyEntries)
+        ElseIf item.Contains("<span class="" bold") Then
+            Dim arrINfo = item.Split(New String() {"<span class="" bold"}, StringSplitOptions.RemoveEmptyEntries)
             Dim strDetail As String = ""
             For i = 1 To arrINfo.Length - 1
                 If arrINfo(i).Contains("logoBin") Then
@@ -273,8 +273,8 @@ Public Class ListPageSlover
                     Result &= strDetail
                 End If
             Next
-        ElseIf str.Contains("<span class=""amt bold") Then
-            Dim arrINfo = str.Split(New String() {"<span class=""amt bold"}, StringSplitOptions.RemoveEmptyEntries)
+        ElseIf item.Contains("<span class=""amt bold") Then
+            Dim arrINfo = item.Split(New String() {"<span class=""amt bold"}, StringSplitOptions.RemoveEmptyEntries)
             Dim strDetail As String = ""
             For i = 1 To arrINfo.Length - 1
                 If arrINfo(i).Contains("logoBinBo") Then
@@ -293,11 +293,11 @@ Public Class ListPageSlover
         Return Result
     End Function
 
-    Private Function GetHK_Hot_Ebay(ByVal str As String) As String
+    Private Function GetHK_Hot_Ebay(ByVal item As String) As String
         Dim Result As String = ""
         ' <span  class="hotness-signal">非常搶手</span>
-        If str.Contains("hotness-signal") Then
-            Result = Split(str, "hotness-signal")(1)
+        If item.Contains("hotness-signal") Then
+            Result = Split(item, "hotness-signal")(1)
             If Result.Contains(">") And Result.Contains("<") Then
                 ' Example: `hotness-signal">非常搶手</span>` leaves `">非常搶手</span>`, and the piece
                 ' after the first ">", cut at "<", is "非常搶手".
@@ -312,11 +312,11 @@ Public Class ListPageSlover
     ''' Returns "" unless "lvdetails" is present. Only the "&lt;li" chunks before the first
     ''' "&lt;/ul&gt;" after it are read.
     ''' </summary>
-    Private Function GetHK_From_Ebay(ByVal str As String) As String
+    Private Function GetHK_From_Ebay(ByVal item As String) As String
 
-        If str.Contains("lvdetails") Then
+        If item.Contains("lvdetails") Then
             Dim Result As String = ""
-            Dim Current = Split(str, "lvdetails")(1)
+            Dim Current = Split(item, "lvdetails")(1)
             If Current.Contains("</ul>") Then
                 Current = Split(Current, "</ul>")(0)
             End If
