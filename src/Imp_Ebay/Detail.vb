@@ -326,8 +326,8 @@ Public Class Detail
             '获取属性信息
             Dim ItemVariations_Json_Start As String = """selectedVarDomId"":"
             Dim ItemVariations_Json_End As String = """isSellerView"":"
-            Dim ItemVariations_Title_Reg As String
-            ItemVariations_Title_Reg = Nothing
+            Dim PictureMenuName As String
+            PictureMenuName = Nothing
             Dim ItemVariations_Has_Image As New Dictionary(Of String, List(Of String))
             If html.ContainsAll(ItemVariations_Json_Start, ItemVariations_Json_End) Then
                 ' Adding " false}" supplies a value for the "isSellerView": key the slice ends
@@ -341,7 +341,7 @@ Public Class Detail
                         If menu.hasPictures AndAlso PageImages?.Count > 0 Then
                             ' When several menus have pictures, the last one seen decides
                             ' which trait the variation images follow.
-                            ItemVariations_Title_Reg = menu.name
+                            PictureMenuName = menu.name
                             For Each id In menu.menuItemValueIds
                                 If ItemVariations_Object.itmVarModel.menuItemPictureIndexMap.ContainsKey(id) AndAlso
                         ItemVariations_Object.itmVarModel.menuItemPictureIndexMap(id).Count > 0 Then
@@ -372,9 +372,9 @@ Public Class Detail
                         Dim imgsKey As New List(Of String)
                         ' Without a picture menu, imgsKey stays an empty list rather than
                         ' Nothing.
-                        If ItemVariations_Title_Reg IsNot Nothing Then
-                            If val.traitValuesMap.Keys.Contains(ItemVariations_Title_Reg) Then
-                                Dim id = val.traitValuesMap(ItemVariations_Title_Reg)
+                        If PictureMenuName IsNot Nothing Then
+                            If val.traitValuesMap.Keys.Contains(PictureMenuName) Then
+                                Dim id = val.traitValuesMap(PictureMenuName)
                                 If ItemVariations_Has_Image.ContainsKey(id) Then
                                     imgsKey = ItemVariations_Has_Image(id)
                                 End If
