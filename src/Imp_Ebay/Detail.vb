@@ -410,31 +410,31 @@ Public Class Detail
         _CollectTime = Sy.DataTimeFormat.Default(Nothing)
 
         '获取类别
-        Dim str = "<table width=""100%"" role=""presentation"">"
-        Dim str_End = "</table>"
+        Dim CrumbTable = "<table width=""100%"" role=""presentation"">"
+        Dim CrumbTableEnd = "</table>"
         ' This breadcrumb block runs even when html is empty, but ContainsAll then finds
         ' nothing.
-        If html.ContainsAll(str, str_End) Then
-            Dim str_desc = html.Mid(str, str_End)
-            str_desc = RemoveEscape_HTML(str_desc)
-            Dim str_C = "<span itemprop=""name"">"
-            If str_desc.Contains(str_C) Then
-                Dim str_Cates = str_desc.Split(str_C, StringSplitOptions.None)
+        If html.ContainsAll(CrumbTable, CrumbTableEnd) Then
+            Dim crumbHtml = html.Mid(CrumbTable, CrumbTableEnd)
+            crumbHtml = RemoveEscape_HTML(crumbHtml)
+            Dim NameSpan = "<span itemprop=""name"">"
+            If crumbHtml.Contains(NameSpan) Then
+                Dim crumbs = crumbHtml.Split(NameSpan, StringSplitOptions.None)
                 ' Index 0 is the text before the first name span and is skipped. Breadcrumbs
                 ' "Motors", "Parts", "Lights" give CategoryDetail "Motors>Parts>Lights" and
                 ' Category "Lights".
-                For i = 1 To str_Cates.Length - 1
+                For i = 1 To crumbs.Length - 1
                     Dim TagStart = "<"
-                    If str_Cates(i).Contains(TagStart) Then
+                    If crumbs(i).Contains(TagStart) Then
 
-                        Dim str_TC = str_Cates(i).Split(TagStart, StringSplitOptions.None)(0)
+                        Dim crumb = crumbs(i).Split(TagStart, StringSplitOptions.None)(0)
                         ' CategoryDetail is appended to here, not reset. A value already
                         ' present gets ">" and the new crumbs added after it.
                         If Not CategoryDetail Is Nothing AndAlso CategoryDetail.Length > 0 Then
                             CategoryDetail += ">"
                         End If
-                        CategoryDetail &= str_TC
-                        Category = str_TC
+                        CategoryDetail &= crumb
+                        Category = crumb
                     End If
                 Next
 
