@@ -328,7 +328,7 @@ Public Class Detail
             Dim ItemVariations_Json_End As String = """isSellerView"":"
             Dim PictureMenuName As String
             PictureMenuName = Nothing
-            Dim ItemVariations_Has_Image As New Dictionary(Of String, List(Of String))
+            Dim imagesByValueId As New Dictionary(Of String, List(Of String))
             If html.ContainsAll(ItemVariations_Json_Start, ItemVariations_Json_End) Then
                 ' Adding " false}" supplies a value for the "isSellerView": key the slice ends
                 ' on. The result is {"selectedVarDomId": ... "isSellerView": false}.
@@ -350,7 +350,7 @@ Public Class Detail
                                     ' rely on PageImages keeping the fsImgList order.
                                     ' Dictionary.Add throws if the same value id comes up
                                     ' twice.
-                                    ItemVariations_Has_Image.Add(id, indexes.Select(Function(index) PageImages(index)).ToList)
+                                    imagesByValueId.Add(id, indexes.Select(Function(index) PageImages(index)).ToList)
                                 End If
                             Next
                         End If
@@ -364,19 +364,19 @@ Public Class Detail
                         ' the second gets 1, and so on.
                         Attributes.Add(New Inf_Collecting.Attribute(Attributes.Count, menu.name, values.ToArray))
                     Next
-                    Dim ProductsT = New List(Of Inf_Collecting.VariantAttr)
+                    Dim variants = New List(Of Inf_Collecting.VariantAttr)
                     For Each variation In ItemVariations_Object.itmVarModel.itemVariationsMap
                         Dim variationName = variation.Key
                         Dim val = variation.Value
                         Dim variationPrice = val.price
-                        Dim imgsKey As New List(Of String)
-                        ' Without a picture menu, imgsKey stays an empty list rather than
+                        Dim variationImages As New List(Of String)
+                        ' Without a picture menu, variationImages stays an empty list rather than
                         ' Nothing.
                         If PictureMenuName IsNot Nothing Then
                             If val.traitValuesMap.Keys.Contains(PictureMenuName) Then
                                 Dim id = val.traitValuesMap(PictureMenuName)
-                                If ItemVariations_Has_Image.ContainsKey(id) Then
-                                    imgsKey = ItemVariations_Has_Image(id)
+                                If imagesByValueId.ContainsKey(id) Then
+                                    variationImages = imagesByValueId(id)
                                 End If
                             End If
                         End If
@@ -386,11 +386,11 @@ Public Class Detail
                             ' follows menuModels order, so it lines up with Attributes.
                             vals.Add(ItemVariations_Object.itmVarModel.menuItemMap(val.traitValuesMap(menu.name)).displayName)
                         Next
-                        ProductsT.Add(New Inf_Collecting.VariantAttr(variationName, vals, Me.Attributes, imgsKey, variationPrice))
+                        variants.Add(New Inf_Collecting.VariantAttr(variationName, vals, Me.Attributes, variationImages, variationPrice))
                     Next
                     ' Products is replaced only after the whole variation block has parsed. On
                     ' any failure above, the previous list stays.
-                    Products = ProductsT
+                    Products = variants
                 Else
                     Sy.Debug.PrintHtmltoFile("EbayJson_ItemVariations_Fail", html, "")
                 End If
