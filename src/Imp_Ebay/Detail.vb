@@ -603,8 +603,8 @@ Public Class Detail
     Private Function GetPrice(html As String) As String
         Dim strData_Cut As String()
         Dim PriceText As String = NotFound
-        Dim Start_F As String = ">"
-        Dim Start_End As String = "<"
+        Dim TagClose As String = ">"
+        Dim TagOpen As String = "<"
         Dim Price_list As List(Of String) = New List(Of String)
         Dim strData As String
         ' Precedence: the prcIsum-lbl, prcIsum and mm-saleOrgPrc ids are tried in that order,
@@ -613,10 +613,10 @@ Public Class Detail
             strData_Cut = Split(html, "id=""prcIsum-lbl""")
             ' RemoveEmptyEntries drops empty pieces, so index 1 is the first non-empty text
             ' between ">" marks after the id. That text is then cut at the next "<".
-            If strData_Cut(1).Contains(Start_F) And strData_Cut(1).Contains(Start_End) Then
+            If strData_Cut(1).Contains(TagClose) And strData_Cut(1).Contains(TagOpen) Then
                 PriceText =
-                    strData_Cut(1).Split(New String() {Start_F},
-                                         StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {Start_End},
+                    strData_Cut(1).Split(New String() {TagClose},
+                                         StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {TagOpen},
                                                                                          StringSplitOptions.None)(0) _
                         .Trim
             End If
@@ -624,30 +624,30 @@ Public Class Detail
             ' above leaves PriceText as NotFound, and the fallbacks are skipped.
             If PriceText = "" And html.Contains("id=""prcIsum""") Then
                 strData_Cut = Split(html, "id=""prcIsum""")
-                If strData_Cut(1).Contains(Start_F) And strData_Cut(1).Contains(Start_End) Then
+                If strData_Cut(1).Contains(TagClose) And strData_Cut(1).Contains(TagOpen) Then
                     PriceText =
-                        strData_Cut(1).Split(New String() {Start_F},
-                                             StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {Start_End},
+                        strData_Cut(1).Split(New String() {TagClose},
+                                             StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {TagOpen},
                                                                                              StringSplitOptions.None)(0)
                 End If
             End If
             If PriceText = "" And html.Contains("id=""mm-saleOrgPrc""") Then
                 strData_Cut = Split(html, "id=""mm-saleOrgPrc""")
-                If strData_Cut(1).Contains(Start_F) And strData_Cut(1).Contains(Start_End) Then
+                If strData_Cut(1).Contains(TagClose) And strData_Cut(1).Contains(TagOpen) Then
                     ' This uses StringSplitOptions.None, so index 1 is exactly the text right
                     ' after the first ">" following the id.
                     PriceText =
-                        strData_Cut(1).Split(New String() {Start_F},
-                                             StringSplitOptions.None)(1).Split(New String() {Start_End},
+                        strData_Cut(1).Split(New String() {TagClose},
+                                             StringSplitOptions.None)(1).Split(New String() {TagOpen},
                                                                                StringSplitOptions.None)(0)
                 End If
             End If
         ElseIf html.Contains("id=""prcIsum_bidPrice""") Then
             strData_Cut = Split(html, "id=""prcIsum_bidPrice""")
-            If strData_Cut(1).Contains(Start_F) And strData_Cut(1).Contains(Start_End) Then
+            If strData_Cut(1).Contains(TagClose) And strData_Cut(1).Contains(TagOpen) Then
                 PriceText =
-                    strData_Cut(1).Split(New String() {Start_F},
-                                         StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {Start_End},
+                    strData_Cut(1).Split(New String() {TagClose},
+                                         StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {TagOpen},
                                                                                          StringSplitOptions.None)(0)
             End If
         ElseIf html.Contains("<div class=""u-flL w29 vi-price-np""><span id="""" class=""notranslate vi-VR-cvipPrice"">") Then
@@ -689,8 +689,8 @@ Public Class Detail
     '商品Sold
     Private Function GetSold(html As Sy.String) As String
         Dim Sold As String = NotFound
-        Dim Start_F As String = ">"
-        Dim Start_End As String = "<"
+        Dim TagClose As String = ">"
+        Dim TagOpen As String = "<"
         Dim strData As String
 
         ' Precedence: bid link, then the hot-red quantity, then why2buy, then offer links. The
@@ -706,9 +706,9 @@ Public Class Detail
                     ' vi-bbox-dspn. Without vi-bbox-dspn, Sold stays NotFound.
                     For i As Integer = 1 To pricearry.Length - 1
 
-                        If pricearry(i).Contains(Start_F) And pricearry(i).Contains(Start_End) Then
-                            Dim SpanText As String = Split(pricearry(i), Start_F)(1)
-                            SpanText = Split(SpanText, Start_End)(0)
+                        If pricearry(i).Contains(TagClose) And pricearry(i).Contains(TagOpen) Then
+                            Dim SpanText As String = Split(pricearry(i), TagClose)(1)
+                            SpanText = Split(SpanText, TagOpen)(0)
                             bidPrice += SpanText
                         End If
 
