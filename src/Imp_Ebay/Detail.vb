@@ -605,7 +605,6 @@ Public Class Detail
         Dim PriceText As String = NotFound
         Dim TagClose As String = ">"
         Dim TagOpen As String = "<"
-        Dim Price_list As List(Of String) = New List(Of String)
         Dim strData As String
         ' Precedence: the prcIsum-lbl, prcIsum and mm-saleOrgPrc ids are tried in that order,
         ' then the bid price, then the cvipPrice span.
