@@ -449,8 +449,8 @@ Public Class Detail
     ''' fetched and read in one of two layouts, and "" is returned when neither is found.
     ''' </summary>
     Private Function GetDescriptionText(html As Sy.String) As Sy.String
-        Dim Description_Text As String
-        Description_Text = ""
+        Dim descText As String
+        descText = ""
         Dim str_desc = "<div id=""desc_div"" class="""">"
         Dim str_desc_End = "</div>"
         If html.ContainsAll(str_desc, str_desc_End) Then
@@ -484,7 +484,7 @@ Public Class Detail
                                     .Replace("<strong>", "") _
                                     .Replace("</strong>", "") _
                                     .Replace("<br><br>", vbCrLf)
-                                Description_Text += RemoveEscape_HTML(str_detailT)
+                                descText += RemoveEscape_HTML(str_detailT)
                             End If
                         Next
                     End If
@@ -508,13 +508,13 @@ Public Class Detail
                                 ' ">" is kept.
                                 str_detaile = str_detaile.Split(">", StringSplitOptions.None).Last
                             End If
-                            Description_Text += str_detaile.ToString
+                            descText += str_detaile.ToString
                         End If
                     Next
                 End If
             End If
         End If
-        Return Description_Text
+        Return descText
     End Function
 
     ''' <summary>
