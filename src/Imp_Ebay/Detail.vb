@@ -473,13 +473,13 @@ Public Class Detail
                         ' For Each also scans piece 0, the text before the first specification
                         ' div. It adds text only if the "center;">" to "</div>" pair happens
                         ' to be there.
-                        For Each Strdetial In str_desc_pageTitle_Reg
+                        For Each piece In str_desc_pageTitle_Reg
                             Dim Typographys_Desc_Title_Reg_Start As String = "center;"">"
 
                             Dim Typographys_Desc_Title_Reg_End As String = "</div>"
-                            If Strdetial.ContainsAll(Typographys_Desc_Title_Reg_Start, Typographys_Desc_Title_Reg_End) _
+                            If piece.ContainsAll(Typographys_Desc_Title_Reg_Start, Typographys_Desc_Title_Reg_End) _
                             Then
-                                Dim str_detailT As String = Strdetial.Mid(Typographys_Desc_Title_Reg_Start, Typographys_Desc_Title_Reg_End) _
+                                Dim str_detailT As String = piece.Mid(Typographys_Desc_Title_Reg_Start, Typographys_Desc_Title_Reg_End) _
                                     .ToString _
                                     .Replace("<strong>", "") _
                                     .Replace("</strong>", "") _
