@@ -49,17 +49,17 @@ Public Class Fitment
 	End Sub
 
 	''' <summary>
-	''' Copies every fitment field from onedata, which must not be Nothing.
+	''' Copies every fitment field from vehicle, which must not be Nothing.
 	''' </summary>
-	Public Sub New(Product As Detail, onedata As Inf_Ebay.IFitmentData.ICls_data)
+	Public Sub New(Product As Detail, vehicle As Inf_Ebay.IFitmentData.ICls_data)
 		Me.Product = Product
 
-		Year = onedata.Year
-		Make = onedata.Make
-		Model = onedata.Model
-		Engine = onedata.Engine
-		FitmentComments = onedata.FitmentComments
-		Trim = onedata.Trim
+		Year = vehicle.Year
+		Make = vehicle.Make
+		Model = vehicle.Model
+		Engine = vehicle.Engine
+		FitmentComments = vehicle.FitmentComments
+		Trim = vehicle.Trim
 
 	End Sub
 
