@@ -407,37 +407,37 @@ Public Class Detail
         ' an empty dictionary.
         Dim mDesc As String = "detail-module module-productPackagingAndQuickDetail"
         Dim mDesc_end As String = "id=""J-rich-text-description"
-        Dim mDesc_end0 As String = "do-entry-title"
-        Dim mDesc_end1 As String = ">"
-        Dim mDesc_end2 As String = "<"
-        Dim mDesc_end3 As String = "title="""
-        Dim mDesc_end4 As String = """"
+        Dim EntryTitleKey As String = "do-entry-title"
+        Dim TagClose As String = ">"
+        Dim TagOpen As String = "<"
+        Dim TitleAttr As String = "title="""
+        Dim Quote As String = """"
         Dim mDescDic As New Dictionary(Of String, String)
         If html.Contains(mDesc) Then
             Dim splstr1 As String = html.Split(New String() {mDesc}, StringSplitOptions.RemoveEmptyEntries)(1)
             If splstr1.Contains(mDesc_end) Then
                 splstr1 = splstr1.Split(New String() {mDesc_end}, StringSplitOptions.RemoveEmptyEntries)(0)
-                If splstr1.Contains(mDesc_end0) Then
+                If splstr1.Contains(EntryTitleKey) Then
 
                     Dim entries As String()
-                    entries = splstr1.Split(New String() {mDesc_end0}, StringSplitOptions.RemoveEmptyEntries)
+                    entries = splstr1.Split(New String() {EntryTitleKey}, StringSplitOptions.RemoveEmptyEntries)
                     ' Index 0 is the text before the first entry title and is skipped.
                     For i As Integer = 1 To entries.Length - 1
                         Dim Datei As String = entries(i)
                         Dim entryName As String = ""
-                        If Datei.Contains(mDesc_end1) And Datei.Contains(mDesc_end2) Then
-                            entryName = StrMid(Datei, mDesc_end1, mDesc_end2)
+                        If Datei.Contains(TagClose) And Datei.Contains(TagOpen) Then
+                            entryName = StrMid(Datei, TagClose, TagOpen)
                         End If
                         If entryName.Length > 0 Then
-                            If Datei.Contains(mDesc_end3) Then
+                            If Datei.Contains(TitleAttr) Then
                                 Dim titles As String()
-                                titles = Datei.Split(New String() {mDesc_end3}, StringSplitOptions.RemoveEmptyEntries)
+                                titles = Datei.Split(New String() {TitleAttr}, StringSplitOptions.RemoveEmptyEntries)
                                 Dim Qualityi As String = String.Empty
                                 ' Title values alternate: odd j is a key and the following even j
                                 ' is its value. For example, title="Material" then title="Cotton"
                                 ' gives Material -> Cotton.
                                 For j As Integer = 1 To titles.Length - 1
-                                    Dim titleText As String = Sy.Text.Encode.RemoveEscape_HTML(titles(j).Split(New String() {mDesc_end4}, StringSplitOptions.None)(0))
+                                    Dim titleText As String = Sy.Text.Encode.RemoveEscape_HTML(titles(j).Split(New String() {Quote}, StringSplitOptions.None)(0))
                                     ' An empty title inside the SupplyAbility entry is replaced by
                                     ' that word.
                                     If titleText = "" And entryName = "SupplyAbility" Then
@@ -472,8 +472,8 @@ Public Class Detail
                     Dim Datei As String = entries(i)
 
                     Dim entryName As String = ""
-                    If Datei.Contains(mDesc_end1) And Datei.Contains(mDesc_end2) Then
-                        entryName = StrMid(Datei, mDesc_end1, mDesc_end2)
+                    If Datei.Contains(TagClose) And Datei.Contains(TagOpen) Then
+                        entryName = StrMid(Datei, TagClose, TagOpen)
                     End If
 
                     Dim titlestr As String = "title="""
