@@ -414,24 +414,24 @@ Public Class Detail
         Dim Quote As String = """"
         Dim mDescDic As New Dictionary(Of String, String)
         If html.Contains(mDesc) Then
-            Dim splstr1 As String = html.Split(New String() {mDesc}, StringSplitOptions.RemoveEmptyEntries)(1)
-            If splstr1.Contains(mDesc_end) Then
-                splstr1 = splstr1.Split(New String() {mDesc_end}, StringSplitOptions.RemoveEmptyEntries)(0)
-                If splstr1.Contains(EntryTitleKey) Then
+            Dim block As String = html.Split(New String() {mDesc}, StringSplitOptions.RemoveEmptyEntries)(1)
+            If block.Contains(mDesc_end) Then
+                block = block.Split(New String() {mDesc_end}, StringSplitOptions.RemoveEmptyEntries)(0)
+                If block.Contains(EntryTitleKey) Then
 
                     Dim entries As String()
-                    entries = splstr1.Split(New String() {EntryTitleKey}, StringSplitOptions.RemoveEmptyEntries)
+                    entries = block.Split(New String() {EntryTitleKey}, StringSplitOptions.RemoveEmptyEntries)
                     ' Index 0 is the text before the first entry title and is skipped.
                     For i As Integer = 1 To entries.Length - 1
-                        Dim Datei As String = entries(i)
+                        Dim entry As String = entries(i)
                         Dim entryName As String = ""
-                        If Datei.Contains(TagClose) And Datei.Contains(TagOpen) Then
-                            entryName = StrMid(Datei, TagClose, TagOpen)
+                        If entry.Contains(TagClose) And entry.Contains(TagOpen) Then
+                            entryName = StrMid(entry, TagClose, TagOpen)
                         End If
                         If entryName.Length > 0 Then
-                            If Datei.Contains(TitleAttr) Then
+                            If entry.Contains(TitleAttr) Then
                                 Dim titles As String()
-                                titles = Datei.Split(New String() {TitleAttr}, StringSplitOptions.RemoveEmptyEntries)
+                                titles = entry.Split(New String() {TitleAttr}, StringSplitOptions.RemoveEmptyEntries)
                                 Dim Qualityi As String = String.Empty
                                 ' Title values alternate: odd j is a key and the following even j
                                 ' is its value. For example, title="Material" then title="Cotton"
@@ -461,25 +461,25 @@ Public Class Detail
                 End If
             End If
         ElseIf html.Contains("quickdetail") Then
-            Dim splstr0 As String = html.Split(New String() {"quickdetail"}, StringSplitOptions.RemoveEmptyEntries)(1)
-            Dim splstr1 As String = StrMid(splstr0, "<table", "</table>")
+            Dim block As String = html.Split(New String() {"quickdetail"}, StringSplitOptions.RemoveEmptyEntries)(1)
+            Dim table As String = StrMid(block, "<table", "</table>")
             Dim attrNameTag As String = "J-attr-name"
-            If splstr1.Contains("J-attr-name") Then
-                Dim entries As String() = splstr1.Split(New String() {attrNameTag}, StringSplitOptions.RemoveEmptyEntries)
+            If table.Contains("J-attr-name") Then
+                Dim entries As String() = table.Split(New String() {attrNameTag}, StringSplitOptions.RemoveEmptyEntries)
                 ' Older layout: each J-attr-name row gives the text of its first tag as the key
                 ' and its first title attribute as the value. Repeated keys are comma-joined.
                 For i As Integer = 1 To entries.Length - 1
-                    Dim Datei As String = entries(i)
+                    Dim entry As String = entries(i)
 
                     Dim entryName As String = ""
-                    If Datei.Contains(TagClose) And Datei.Contains(TagOpen) Then
-                        entryName = StrMid(Datei, TagClose, TagOpen)
+                    If entry.Contains(TagClose) And entry.Contains(TagOpen) Then
+                        entryName = StrMid(entry, TagClose, TagOpen)
                     End If
 
                     Dim titlestr As String = "title="""
                     Dim Quality As String = ""
-                    If Datei.Contains(titlestr) Then
-                        Quality = Split(Datei, titlestr)(1).Split(New String() {""""}, StringSplitOptions.None)(0)
+                    If entry.Contains(titlestr) Then
+                        Quality = Split(entry, titlestr)(1).Split(New String() {""""}, StringSplitOptions.None)(0)
                     End If
 
                     If mDescDic.ContainsKey(entryName) Then
