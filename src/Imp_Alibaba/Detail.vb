@@ -432,7 +432,7 @@ Public Class Detail
                             If entry.Contains(TitleAttr) Then
                                 Dim titles As String()
                                 titles = entry.Split(New String() {TitleAttr}, StringSplitOptions.RemoveEmptyEntries)
-                                Dim Qualityi As String = String.Empty
+                                Dim key As String = String.Empty
                                 ' Title values alternate: odd j is a key and the following even j
                                 ' is its value. For example, title="Material" then title="Cotton"
                                 ' gives Material -> Cotton.
@@ -446,13 +446,13 @@ Public Class Detail
                                     If j Mod 2 = 0 Then
                                         ' A repeated key gets the new value appended after a
                                         ' comma.
-                                        If mDescDic.ContainsKey(Qualityi) Then
-                                            mDescDic(Qualityi) += String.Format(",{0}", titleText)
+                                        If mDescDic.ContainsKey(key) Then
+                                            mDescDic(key) += String.Format(",{0}", titleText)
                                         Else
-                                            mDescDic.Add(Qualityi, titleText)
+                                            mDescDic.Add(key, titleText)
                                         End If
                                     Else
-                                        Qualityi = titleText
+                                        key = titleText
                                     End If
                                 Next
                             End If
@@ -477,15 +477,15 @@ Public Class Detail
                     End If
 
                     Dim titlestr As String = "title="""
-                    Dim Quality As String = ""
+                    Dim value As String = ""
                     If entry.Contains(titlestr) Then
-                        Quality = Split(entry, titlestr)(1).Split(New String() {""""}, StringSplitOptions.None)(0)
+                        value = Split(entry, titlestr)(1).Split(New String() {""""}, StringSplitOptions.None)(0)
                     End If
 
                     If mDescDic.ContainsKey(entryName) Then
-                        mDescDic(entryName) += String.Format(",{0}", Quality)
+                        mDescDic(entryName) += String.Format(",{0}", value)
                     Else
-                        mDescDic.Add(entryName, Quality)
+                        mDescDic.Add(entryName, value)
                     End If
 
                 Next
