@@ -532,18 +532,18 @@ Public Class Detail
             If splstr0.Contains(mPrice_end0) Then
                 Dim splstr1 As String = StrMid(splstr0, mPrice_end0, mPrice_end0_end)
                 If splstr1.Contains(mPrice_end0_end00) Then
-                    Dim splstr2_price As String() = splstr1.Split(New String() {mPrice_end0_end00}, StringSplitOptions.RemoveEmptyEntries)
-                    For i As Integer = 1 To splstr2_price.Length - 1
-                        Dim Datei As String = splstr2_price(i)
-                        If Datei.Contains(mPrice_end_spken3) And Datei.Contains(mPrice_end_spken4) Then
-                            mpp1 = Datei.Split(New String() {mPrice_end_spken3}, StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {mPrice_end_spken4}, StringSplitOptions.RemoveEmptyEntries)(0)
+                    Dim tiers As String() = splstr1.Split(New String() {mPrice_end0_end00}, StringSplitOptions.RemoveEmptyEntries)
+                    For i As Integer = 1 To tiers.Length - 1
+                        Dim tier As String = tiers(i)
+                        If tier.Contains(mPrice_end_spken3) And tier.Contains(mPrice_end_spken4) Then
+                            mpp1 = tier.Split(New String() {mPrice_end_spken3}, StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {mPrice_end_spken4}, StringSplitOptions.RemoveEmptyEntries)(0)
                         End If
-                        If Datei.Contains(mPrice_end_spken0) Then
-                            mpp2 = Datei.Split(New String() {mPrice_end_spken0}, StringSplitOptions.RemoveEmptyEntries)(1)
+                        If tier.Contains(mPrice_end_spken0) Then
+                            mpp2 = tier.Split(New String() {mPrice_end_spken0}, StringSplitOptions.RemoveEmptyEntries)(1)
                             mpp2 = StrMid(mpp2, mPrice_end1, mPrice_end2)
                         End If
-                        If Datei.Contains(mPrice_end_spken1) Then
-                            mpp0 = Datei.Split(New String() {mPrice_end_spken1}, StringSplitOptions.RemoveEmptyEntries)(1)
+                        If tier.Contains(mPrice_end_spken1) Then
+                            mpp0 = tier.Split(New String() {mPrice_end_spken1}, StringSplitOptions.RemoveEmptyEntries)(1)
                             mpp0 = StrMid(mpp0, mPrice_end1, mPrice_end2)
                         End If
                         Plist.Add(String.Format("{0},{1},{2}", mpp1.Trim, mpp2.Trim, mpp0.Trim))
@@ -552,25 +552,25 @@ Public Class Detail
             ElseIf splstr0.Contains(begintag) Then
                 Dim splstr1 As String = StrMid(splstr0, begintag, mPrice_end0_end)
                 If splstr1.Contains(mPrice_end0_end00) Then
-                    Dim splstr2_price As String() = splstr1.Split(New String() {mPrice_end0_end00}, StringSplitOptions.RemoveEmptyEntries)
-                    For i As Integer = 1 To splstr2_price.Length - 1
+                    Dim tiers As String() = splstr1.Split(New String() {mPrice_end0_end00}, StringSplitOptions.RemoveEmptyEntries)
+                    For i As Integer = 1 To tiers.Length - 1
                         ' This layout is HTML-unescaped before its markers are searched, unlike
                         ' the one above.
-                        Dim Datei As String = Sy.Text.Encode.RemoveEscape_HTML(splstr2_price(i))
-                        If Datei.Contains(mPrice_end_spken3) And Datei.Contains(mPrice_end_spken4) Then
-                            mpp1 = Datei.Split(New String() {mPrice_end_spken3}, StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {mPrice_end_spken4}, StringSplitOptions.RemoveEmptyEntries)(0)
+                        Dim tier As String = Sy.Text.Encode.RemoveEscape_HTML(tiers(i))
+                        If tier.Contains(mPrice_end_spken3) And tier.Contains(mPrice_end_spken4) Then
+                            mpp1 = tier.Split(New String() {mPrice_end_spken3}, StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {mPrice_end_spken4}, StringSplitOptions.RemoveEmptyEntries)(0)
                         End If
-                        If Datei.Contains(mPrice_end_spken0) Then
-                            Dim minPart As String = Datei.Split(New String() {mPrice_end_spken0}, StringSplitOptions.RemoveEmptyEntries)(1)
+                        If tier.Contains(mPrice_end_spken0) Then
+                            Dim minPart As String = tier.Split(New String() {mPrice_end_spken0}, StringSplitOptions.RemoveEmptyEntries)(1)
                             If minPart.Contains(begintag_minval) Then
-                                minPart = Datei.Split(New String() {begintag_minval}, StringSplitOptions.RemoveEmptyEntries)(1)
+                                minPart = tier.Split(New String() {begintag_minval}, StringSplitOptions.RemoveEmptyEntries)(1)
                                 If minPart.Contains(mPrice_end_spken3) And minPart.Contains(mPrice_end_spken4) Then
                                     mpp0 = minPart.Split(New String() {mPrice_end_spken3}, StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {mPrice_end_spken4}, StringSplitOptions.RemoveEmptyEntries)(0)
                                 End If
                             End If
                         End If
-                        If Datei.Contains(mPrice_end_spken0) Then
-                            Dim specPart As String = Datei.Split(New String() {mPrice_end_spken0}, StringSplitOptions.RemoveEmptyEntries)(1)
+                        If tier.Contains(mPrice_end_spken0) Then
+                            Dim specPart As String = tier.Split(New String() {mPrice_end_spken0}, StringSplitOptions.RemoveEmptyEntries)(1)
                             If specPart.Contains(mPrice_end_spken3) Then
                                 specPart = specPart.Split(New String() {mPrice_end_spken3}, StringSplitOptions.RemoveEmptyEntries)(1)
                                 ' The price read just above is removed from this text, so it must
@@ -629,17 +629,17 @@ Public Class Detail
                 Body = Split(Body, ssp, -1, CompareMethod.Binary)(0)
                 Dim ssp1 As String = "data-role=""ladder-price-item"""
                 If Body.Contains(ssp1) Then
-                    Dim splstr2_price As String() = Body.Split(New String() {ssp1}, StringSplitOptions.RemoveEmptyEntries)
-                    For i As Integer = 1 To splstr2_price.Length - 1
-                        Dim Datei As String = splstr2_price(i)
+                    Dim tiers As String() = Body.Split(New String() {ssp1}, StringSplitOptions.RemoveEmptyEntries)
+                    For i As Integer = 1 To tiers.Length - 1
+                        Dim tier As String = tiers(i)
                         Dim ssp_p1 As String = "ladder-price-quantity"
                         Dim ssp_p2 As String = "priceVal"
-                        If Datei.Contains(ssp_p1) Then
-                            mpp0 = Split(Datei, ssp_p1, -1, CompareMethod.Binary)(1)
+                        If tier.Contains(ssp_p1) Then
+                            mpp0 = Split(tier, ssp_p1, -1, CompareMethod.Binary)(1)
                             If mpp0.Contains(""">") And mpp0.Contains("<") Then
                                 mpp0 = Split(mpp0, """>", -1, CompareMethod.Binary)(1).Split(New String() {"<"}, StringSplitOptions.None)(0)
                             End If
-                            mpp1 = Split(Datei, ssp_p2, -1, CompareMethod.Binary)(1)
+                            mpp1 = Split(tier, ssp_p2, -1, CompareMethod.Binary)(1)
                             If mpp1.Contains(">") And mpp1.Contains("<") Then
                                 mpp1 = Split(mpp1, ">", -1, CompareMethod.Binary)(1).Split(New String() {"<"}, StringSplitOptions.None)(0)
                             End If
