@@ -528,11 +528,11 @@ Public Class Detail
         Dim begintag_minval As String = "priceVal"
         Dim mpp2 As String = ""
         If html.Contains(mPrice) Then
-            Dim splstr0 As String = StrMid(html, mPrice, mPrice_end)
-            If splstr0.Contains(mPrice_end0) Then
-                Dim splstr1 As String = StrMid(splstr0, mPrice_end0, mPrice_end0_end)
-                If splstr1.Contains(mPrice_end0_end00) Then
-                    Dim tiers As String() = splstr1.Split(New String() {mPrice_end0_end00}, StringSplitOptions.RemoveEmptyEntries)
+            Dim banner As String = StrMid(html, mPrice, mPrice_end)
+            If banner.Contains(mPrice_end0) Then
+                Dim ladderList As String = StrMid(banner, mPrice_end0, mPrice_end0_end)
+                If ladderList.Contains(mPrice_end0_end00) Then
+                    Dim tiers As String() = ladderList.Split(New String() {mPrice_end0_end00}, StringSplitOptions.RemoveEmptyEntries)
                     For i As Integer = 1 To tiers.Length - 1
                         Dim tier As String = tiers(i)
                         If tier.Contains(mPrice_end_spken3) And tier.Contains(mPrice_end_spken4) Then
@@ -549,10 +549,10 @@ Public Class Detail
                         Plist.Add(String.Format("{0},{1},{2}", mpp1.Trim, mpp2.Trim, mpp0.Trim))
                     Next
                 End If
-            ElseIf splstr0.Contains(begintag) Then
-                Dim splstr1 As String = StrMid(splstr0, begintag, mPrice_end0_end)
-                If splstr1.Contains(mPrice_end0_end00) Then
-                    Dim tiers As String() = splstr1.Split(New String() {mPrice_end0_end00}, StringSplitOptions.RemoveEmptyEntries)
+            ElseIf banner.Contains(begintag) Then
+                Dim ladderList As String = StrMid(banner, begintag, mPrice_end0_end)
+                If ladderList.Contains(mPrice_end0_end00) Then
+                    Dim tiers As String() = ladderList.Split(New String() {mPrice_end0_end00}, StringSplitOptions.RemoveEmptyEntries)
                     For i As Integer = 1 To tiers.Length - 1
                         ' This layout is HTML-unescaped before its markers are searched, unlike
                         ' the one above.
@@ -581,14 +581,14 @@ Public Class Detail
                         Plist.Add(String.Format("{0},{1},{2}", mpp1.Trim, mpp2.Trim, mpp0.Trim))
                     Next
                 End If
-            ElseIf splstr0.Contains(begintag1) Then
+            ElseIf banner.Contains(begintag1) Then
                 Dim begtag As String = "ma-brief-list"
                 Dim bodyhtml0 As String = ""
 
-                If splstr0.Contains(begintag1_end) Then
-                    bodyhtml0 = StrMid(splstr0, begintag1, begintag1_end)
-                ElseIf splstr0.Contains(begtag) Then
-                    bodyhtml0 = StrMid(splstr0, begintag1, begtag)
+                If banner.Contains(begintag1_end) Then
+                    bodyhtml0 = StrMid(banner, begintag1, begintag1_end)
+                ElseIf banner.Contains(begtag) Then
+                    bodyhtml0 = StrMid(banner, begintag1, begtag)
                 End If
 
                 If bodyhtml0.Contains(begintag1_end1) Then
@@ -614,8 +614,8 @@ Public Class Detail
                     mpp0 = bodyhtml0.Split(New String() {mpp2}, StringSplitOptions.RemoveEmptyEntries)(1).Replace(begintag1_end3, "").Replace(begintag1_end2, "").Trim()
                 End If
 
-                If splstr0.Contains(begintag_min) Then
-                    bodyhtml0 = splstr0.Split(New String() {begintag_min}, StringSplitOptions.RemoveEmptyEntries)(1)
+                If banner.Contains(begintag_min) Then
+                    bodyhtml0 = banner.Split(New String() {begintag_min}, StringSplitOptions.RemoveEmptyEntries)(1)
                     mpp1 = StrMid(bodyhtml0, mPrice_end1, mPrice_end2)
                 End If
                 ' This layout yields a single entry.
