@@ -599,11 +599,11 @@ Public Class Detail
                 If mpp2 <> "" AndAlso bodyhtml0.Contains(mpp2) Then
                     bodyhtml0 = Split(bodyhtml0, mpp2, -1, CompareMethod.Binary)(1)
                     If bodyhtml0.Contains(">") Then
-                        Dim datelist As String() = bodyhtml0.Split(New String() {">"}, StringSplitOptions.RemoveEmptyEntries)
+                        Dim pieces As String() = bodyhtml0.Split(New String() {">"}, StringSplitOptions.RemoveEmptyEntries)
                         Dim priceText As String = ""
-                        For j As Integer = 0 To datelist.Length - 1
-                            If datelist(j).Contains("<") Then
-                                priceText &= datelist(j).Split(New String() {"<"}, StringSplitOptions.None)(0)
+                        For j As Integer = 0 To pieces.Length - 1
+                            If pieces(j).Contains("<") Then
+                                priceText &= pieces(j).Split(New String() {"<"}, StringSplitOptions.None)(0)
                             End If
                         Next
                         mpp0 = priceText.Trim()
