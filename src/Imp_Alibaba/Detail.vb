@@ -502,16 +502,16 @@ Public Class Detail
         Dim Plist As New List(Of String)
         Dim mPrice As String = "id=""detail-banner"""
         Dim mPrice_end As String = "ma-operate"
-        Dim mPrice_end0 As String = "<ul class=""ma-ladder-price"
-        Dim mPrice_end0_end As String = "</ul>"
-        Dim mPrice_end0_end00 As String = "ma-quantity-range"
-        Dim mPrice_end1 As String = ">"
-        Dim mPrice_end2 As String = "<"
-        Dim mPrice_end_spken0 As String = "ma-spec-price"
-        Dim mPrice_end_spken1 As String = "pre-inquiry-price"
+        Dim LadderPriceList As String = "<ul class=""ma-ladder-price"
+        Dim ListEnd As String = "</ul>"
+        Dim QuantityRangeKey As String = "ma-quantity-range"
+        Dim TagClose As String = ">"
+        Dim TagOpen As String = "<"
+        Dim SpecPriceKey As String = "ma-spec-price"
+        Dim InquiryPriceKey As String = "pre-inquiry-price"
 
-        Dim mPrice_end_spken3 As String = "title="""
-        Dim mPrice_end_spken4 As String = """"
+        Dim TitleAttr As String = "title="""
+        Dim Quote As String = """"
         ' mpp0, mpp1 and mpp2 are shared across tiers. A tier lacking a field repeats the previous
         ' tier's value, or Mod_Global.NotFound (mpp0, mpp1) or an empty string (mpp2) for the
         ' first tier.
@@ -519,80 +519,80 @@ Public Class Detail
         Dim mpp1 As String = Mod_Global.NotFound
 
         Dim begintag As String = "id=""ladderPrice"""
-        Dim begintag1 As String = "<span class=""ma-ref-price"
-        Dim begintag1_end As String = "<span class=""ma-split"
-        Dim begintag1_end1 As String = "content="
-        Dim begintag1_end2 As String = "<span>"
-        Dim begintag1_end3 As String = "</span>"
+        Dim RefPriceSpan As String = "<span class=""ma-ref-price"
+        Dim SplitSpan As String = "<span class=""ma-split"
+        Dim ContentAttr As String = "content="
+        Dim SpanOpen As String = "<span>"
+        Dim SpanClose As String = "</span>"
         Dim begintag_min As String = "ma-min-order"
         Dim begintag_minval As String = "priceVal"
         Dim mpp2 As String = ""
         If html.Contains(mPrice) Then
             Dim banner As String = StrMid(html, mPrice, mPrice_end)
-            If banner.Contains(mPrice_end0) Then
-                Dim ladderList As String = StrMid(banner, mPrice_end0, mPrice_end0_end)
-                If ladderList.Contains(mPrice_end0_end00) Then
-                    Dim tiers As String() = ladderList.Split(New String() {mPrice_end0_end00}, StringSplitOptions.RemoveEmptyEntries)
+            If banner.Contains(LadderPriceList) Then
+                Dim ladderList As String = StrMid(banner, LadderPriceList, ListEnd)
+                If ladderList.Contains(QuantityRangeKey) Then
+                    Dim tiers As String() = ladderList.Split(New String() {QuantityRangeKey}, StringSplitOptions.RemoveEmptyEntries)
                     For i As Integer = 1 To tiers.Length - 1
                         Dim tier As String = tiers(i)
-                        If tier.Contains(mPrice_end_spken3) And tier.Contains(mPrice_end_spken4) Then
-                            mpp1 = tier.Split(New String() {mPrice_end_spken3}, StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {mPrice_end_spken4}, StringSplitOptions.RemoveEmptyEntries)(0)
+                        If tier.Contains(TitleAttr) And tier.Contains(Quote) Then
+                            mpp1 = tier.Split(New String() {TitleAttr}, StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {Quote}, StringSplitOptions.RemoveEmptyEntries)(0)
                         End If
-                        If tier.Contains(mPrice_end_spken0) Then
-                            mpp2 = tier.Split(New String() {mPrice_end_spken0}, StringSplitOptions.RemoveEmptyEntries)(1)
-                            mpp2 = StrMid(mpp2, mPrice_end1, mPrice_end2)
+                        If tier.Contains(SpecPriceKey) Then
+                            mpp2 = tier.Split(New String() {SpecPriceKey}, StringSplitOptions.RemoveEmptyEntries)(1)
+                            mpp2 = StrMid(mpp2, TagClose, TagOpen)
                         End If
-                        If tier.Contains(mPrice_end_spken1) Then
-                            mpp0 = tier.Split(New String() {mPrice_end_spken1}, StringSplitOptions.RemoveEmptyEntries)(1)
-                            mpp0 = StrMid(mpp0, mPrice_end1, mPrice_end2)
+                        If tier.Contains(InquiryPriceKey) Then
+                            mpp0 = tier.Split(New String() {InquiryPriceKey}, StringSplitOptions.RemoveEmptyEntries)(1)
+                            mpp0 = StrMid(mpp0, TagClose, TagOpen)
                         End If
                         Plist.Add(String.Format("{0},{1},{2}", mpp1.Trim, mpp2.Trim, mpp0.Trim))
                     Next
                 End If
             ElseIf banner.Contains(begintag) Then
-                Dim ladderList As String = StrMid(banner, begintag, mPrice_end0_end)
-                If ladderList.Contains(mPrice_end0_end00) Then
-                    Dim tiers As String() = ladderList.Split(New String() {mPrice_end0_end00}, StringSplitOptions.RemoveEmptyEntries)
+                Dim ladderList As String = StrMid(banner, begintag, ListEnd)
+                If ladderList.Contains(QuantityRangeKey) Then
+                    Dim tiers As String() = ladderList.Split(New String() {QuantityRangeKey}, StringSplitOptions.RemoveEmptyEntries)
                     For i As Integer = 1 To tiers.Length - 1
                         ' This layout is HTML-unescaped before its markers are searched, unlike
                         ' the one above.
                         Dim tier As String = Sy.Text.Encode.RemoveEscape_HTML(tiers(i))
-                        If tier.Contains(mPrice_end_spken3) And tier.Contains(mPrice_end_spken4) Then
-                            mpp1 = tier.Split(New String() {mPrice_end_spken3}, StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {mPrice_end_spken4}, StringSplitOptions.RemoveEmptyEntries)(0)
+                        If tier.Contains(TitleAttr) And tier.Contains(Quote) Then
+                            mpp1 = tier.Split(New String() {TitleAttr}, StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {Quote}, StringSplitOptions.RemoveEmptyEntries)(0)
                         End If
-                        If tier.Contains(mPrice_end_spken0) Then
-                            Dim minPart As String = tier.Split(New String() {mPrice_end_spken0}, StringSplitOptions.RemoveEmptyEntries)(1)
+                        If tier.Contains(SpecPriceKey) Then
+                            Dim minPart As String = tier.Split(New String() {SpecPriceKey}, StringSplitOptions.RemoveEmptyEntries)(1)
                             If minPart.Contains(begintag_minval) Then
                                 minPart = tier.Split(New String() {begintag_minval}, StringSplitOptions.RemoveEmptyEntries)(1)
-                                If minPart.Contains(mPrice_end_spken3) And minPart.Contains(mPrice_end_spken4) Then
-                                    mpp0 = minPart.Split(New String() {mPrice_end_spken3}, StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {mPrice_end_spken4}, StringSplitOptions.RemoveEmptyEntries)(0)
+                                If minPart.Contains(TitleAttr) And minPart.Contains(Quote) Then
+                                    mpp0 = minPart.Split(New String() {TitleAttr}, StringSplitOptions.RemoveEmptyEntries)(1).Split(New String() {Quote}, StringSplitOptions.RemoveEmptyEntries)(0)
                                 End If
                             End If
                         End If
-                        If tier.Contains(mPrice_end_spken0) Then
-                            Dim specPart As String = tier.Split(New String() {mPrice_end_spken0}, StringSplitOptions.RemoveEmptyEntries)(1)
-                            If specPart.Contains(mPrice_end_spken3) Then
-                                specPart = specPart.Split(New String() {mPrice_end_spken3}, StringSplitOptions.RemoveEmptyEntries)(1)
+                        If tier.Contains(SpecPriceKey) Then
+                            Dim specPart As String = tier.Split(New String() {SpecPriceKey}, StringSplitOptions.RemoveEmptyEntries)(1)
+                            If specPart.Contains(TitleAttr) Then
+                                specPart = specPart.Split(New String() {TitleAttr}, StringSplitOptions.RemoveEmptyEntries)(1)
                                 ' The price read just above is removed from this text, so it must
                                 ' be read first.
-                                mpp2 = StrMid(specPart, mPrice_end1, mPrice_end2).Replace(mpp0, "")
+                                mpp2 = StrMid(specPart, TagClose, TagOpen).Replace(mpp0, "")
                             End If
                         End If
                         Plist.Add(String.Format("{0},{1},{2}", mpp1.Trim, mpp2.Trim, mpp0.Trim))
                     Next
                 End If
-            ElseIf banner.Contains(begintag1) Then
-                Dim begtag As String = "ma-brief-list"
+            ElseIf banner.Contains(RefPriceSpan) Then
+                Dim BriefListKey As String = "ma-brief-list"
                 Dim bodyhtml0 As String = ""
 
-                If banner.Contains(begintag1_end) Then
-                    bodyhtml0 = StrMid(banner, begintag1, begintag1_end)
-                ElseIf banner.Contains(begtag) Then
-                    bodyhtml0 = StrMid(banner, begintag1, begtag)
+                If banner.Contains(SplitSpan) Then
+                    bodyhtml0 = StrMid(banner, RefPriceSpan, SplitSpan)
+                ElseIf banner.Contains(BriefListKey) Then
+                    bodyhtml0 = StrMid(banner, RefPriceSpan, BriefListKey)
                 End If
 
-                If bodyhtml0.Contains(begintag1_end1) Then
-                    mpp2 = StrMid(bodyhtml0.Split(New String() {begintag1_end1}, StringSplitOptions.None)(1), mPrice_end1, mPrice_end2)
+                If bodyhtml0.Contains(ContentAttr) Then
+                    mpp2 = StrMid(bodyhtml0.Split(New String() {ContentAttr}, StringSplitOptions.None)(1), TagClose, TagOpen)
                 ElseIf bodyhtml0.Contains("US $") Then
                     mpp2 = "US $"
                 End If
@@ -611,35 +611,35 @@ Public Class Detail
                 End If
 
                 If mpp2 <> "" AndAlso bodyhtml0.Contains(mpp2) Then
-                    mpp0 = bodyhtml0.Split(New String() {mpp2}, StringSplitOptions.RemoveEmptyEntries)(1).Replace(begintag1_end3, "").Replace(begintag1_end2, "").Trim()
+                    mpp0 = bodyhtml0.Split(New String() {mpp2}, StringSplitOptions.RemoveEmptyEntries)(1).Replace(SpanClose, "").Replace(SpanOpen, "").Trim()
                 End If
 
                 If banner.Contains(begintag_min) Then
                     bodyhtml0 = banner.Split(New String() {begintag_min}, StringSplitOptions.RemoveEmptyEntries)(1)
-                    mpp1 = StrMid(bodyhtml0, mPrice_end1, mPrice_end2)
+                    mpp1 = StrMid(bodyhtml0, TagClose, TagOpen)
                 End If
                 ' This layout yields a single entry.
                 Plist.Add(String.Format("{0},{1},{2}", mpp1.Trim, mpp2.Trim, mpp0))
             End If
         ElseIf html.Contains(begintag) Then
             Dim Body As String = Split(html, begintag, -1, CompareMethod.Binary)(1)
-            Dim ssp As String = "operation-wraper"
-            If Body.Contains(ssp) Then
+            Dim OperationWrapper As String = "operation-wraper"
+            If Body.Contains(OperationWrapper) Then
 
-                Body = Split(Body, ssp, -1, CompareMethod.Binary)(0)
-                Dim ssp1 As String = "data-role=""ladder-price-item"""
-                If Body.Contains(ssp1) Then
-                    Dim tiers As String() = Body.Split(New String() {ssp1}, StringSplitOptions.RemoveEmptyEntries)
+                Body = Split(Body, OperationWrapper, -1, CompareMethod.Binary)(0)
+                Dim LadderItemKey As String = "data-role=""ladder-price-item"""
+                If Body.Contains(LadderItemKey) Then
+                    Dim tiers As String() = Body.Split(New String() {LadderItemKey}, StringSplitOptions.RemoveEmptyEntries)
                     For i As Integer = 1 To tiers.Length - 1
                         Dim tier As String = tiers(i)
-                        Dim ssp_p1 As String = "ladder-price-quantity"
-                        Dim ssp_p2 As String = "priceVal"
-                        If tier.Contains(ssp_p1) Then
-                            mpp0 = Split(tier, ssp_p1, -1, CompareMethod.Binary)(1)
+                        Dim QuantityKey As String = "ladder-price-quantity"
+                        Dim PriceValKey As String = "priceVal"
+                        If tier.Contains(QuantityKey) Then
+                            mpp0 = Split(tier, QuantityKey, -1, CompareMethod.Binary)(1)
                             If mpp0.Contains(""">") And mpp0.Contains("<") Then
                                 mpp0 = Split(mpp0, """>", -1, CompareMethod.Binary)(1).Split(New String() {"<"}, StringSplitOptions.None)(0)
                             End If
-                            mpp1 = Split(tier, ssp_p2, -1, CompareMethod.Binary)(1)
+                            mpp1 = Split(tier, PriceValKey, -1, CompareMethod.Binary)(1)
                             If mpp1.Contains(">") And mpp1.Contains("<") Then
                                 mpp1 = Split(mpp1, ">", -1, CompareMethod.Binary)(1).Split(New String() {"<"}, StringSplitOptions.None)(0)
                             End If
