@@ -583,23 +583,23 @@ Public Class Detail
                 End If
             ElseIf banner.Contains(RefPriceSpan) Then
                 Dim BriefListKey As String = "ma-brief-list"
-                Dim bodyhtml0 As String = ""
+                Dim priceHtml As String = ""
 
                 If banner.Contains(SplitSpan) Then
-                    bodyhtml0 = StrMid(banner, RefPriceSpan, SplitSpan)
+                    priceHtml = StrMid(banner, RefPriceSpan, SplitSpan)
                 ElseIf banner.Contains(BriefListKey) Then
-                    bodyhtml0 = StrMid(banner, RefPriceSpan, BriefListKey)
+                    priceHtml = StrMid(banner, RefPriceSpan, BriefListKey)
                 End If
 
-                If bodyhtml0.Contains(ContentAttr) Then
-                    mpp2 = StrMid(bodyhtml0.Split(New String() {ContentAttr}, StringSplitOptions.None)(1), TagClose, TagOpen)
-                ElseIf bodyhtml0.Contains("US $") Then
+                If priceHtml.Contains(ContentAttr) Then
+                    mpp2 = StrMid(priceHtml.Split(New String() {ContentAttr}, StringSplitOptions.None)(1), TagClose, TagOpen)
+                ElseIf priceHtml.Contains("US $") Then
                     mpp2 = "US $"
                 End If
-                If mpp2 <> "" AndAlso bodyhtml0.Contains(mpp2) Then
-                    bodyhtml0 = Split(bodyhtml0, mpp2, -1, CompareMethod.Binary)(1)
-                    If bodyhtml0.Contains(">") Then
-                        Dim pieces As String() = bodyhtml0.Split(New String() {">"}, StringSplitOptions.RemoveEmptyEntries)
+                If mpp2 <> "" AndAlso priceHtml.Contains(mpp2) Then
+                    priceHtml = Split(priceHtml, mpp2, -1, CompareMethod.Binary)(1)
+                    If priceHtml.Contains(">") Then
+                        Dim pieces As String() = priceHtml.Split(New String() {">"}, StringSplitOptions.RemoveEmptyEntries)
                         Dim priceText As String = ""
                         For j As Integer = 0 To pieces.Length - 1
                             If pieces(j).Contains("<") Then
@@ -610,13 +610,13 @@ Public Class Detail
                     End If
                 End If
 
-                If mpp2 <> "" AndAlso bodyhtml0.Contains(mpp2) Then
-                    mpp0 = bodyhtml0.Split(New String() {mpp2}, StringSplitOptions.RemoveEmptyEntries)(1).Replace(SpanClose, "").Replace(SpanOpen, "").Trim()
+                If mpp2 <> "" AndAlso priceHtml.Contains(mpp2) Then
+                    mpp0 = priceHtml.Split(New String() {mpp2}, StringSplitOptions.RemoveEmptyEntries)(1).Replace(SpanClose, "").Replace(SpanOpen, "").Trim()
                 End If
 
                 If banner.Contains(begintag_min) Then
-                    bodyhtml0 = banner.Split(New String() {begintag_min}, StringSplitOptions.RemoveEmptyEntries)(1)
-                    mpp1 = StrMid(bodyhtml0, TagClose, TagOpen)
+                    priceHtml = banner.Split(New String() {begintag_min}, StringSplitOptions.RemoveEmptyEntries)(1)
+                    mpp1 = StrMid(priceHtml, TagClose, TagOpen)
                 End If
                 ' This layout yields a single entry.
                 Plist.Add(String.Format("{0},{1},{2}", mpp1.Trim, mpp2.Trim, mpp0))
