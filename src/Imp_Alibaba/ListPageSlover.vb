@@ -471,9 +471,9 @@ Public Class ListPageSlover : Inherits SingletonObject(Of ListPageSlover) : Impl
     ''' Returns NotFound unless the page holds both the start and end markers.
     ''' </summary>
     Private Function GetValue(ByVal Page As String, ByVal SpliterS As String, ByVal SpliterE As String) As String
-        Dim str As Sy.String = Page
-        If str.ContainsAll(SpliterS, SpliterE) Then
-            Return str.Mid(SpliterS, SpliterE)
+        Dim text As Sy.String = Page
+        If text.ContainsAll(SpliterS, SpliterE) Then
+            Return text.Mid(SpliterS, SpliterE)
         End If
         Return NotFound
     End Function
