@@ -17,7 +17,7 @@ Public Class ListPageSlover : Inherits SingletonObject(Of ListPageSlover) : Impl
     ''' first item. Every Contains test guards the (1) index of the split that follows it.
     ''' </summary>
     Private Sub DealListPage(Task As Model_Task, html As String, UILog As Action(Of String))
-        Dim temp As New List(Of String), itemImgInner As String = "item-img-inner", galleryView = "app-productsGalleryView", offerImageBox = "offer-image-box", hrefs = "href=""", hreft = """", _
+        Dim pieces As New List(Of String), itemImgInner As String = "item-img-inner", galleryView = "app-productsGalleryView", offerImageBox = "offer-image-box", hrefs = "href=""", hreft = """", _
             imgWrap = "<div class=""util-valign img-wrap"">", scheme = "https:"
         If html.Contains(itemImgInner) Then
             Dim allcontents As String() = html.Split(New String() {itemImgInner}, StringSplitOptions.RemoveEmptyEntries)
@@ -184,19 +184,19 @@ Public Class ListPageSlover : Inherits SingletonObject(Of ListPageSlover) : Impl
             ' This layout is left alone: nothing is collected and no error is logged.
             Return
         ElseIf html.Contains(imgWrap) Then
-            temp = html.Split(New String() {imgWrap}, StringSplitOptions.None).ToList
-            For i = 1 To temp.Count - 1
-                Dim title = GetValue(temp(i), "<img class=""util-valign-inner"" alt=""", """")
+            pieces = html.Split(New String() {imgWrap}, StringSplitOptions.None).ToList
+            For i = 1 To pieces.Count - 1
+                Dim title = GetValue(pieces(i), "<img class=""util-valign-inner"" alt=""", """")
                 If title <> NotFound Then
                     title = Encode.RemoveEscape_HTML(title)
                     title = Sy.Text.Html.RemoveTag(title)
                 End If
-                Dim price = GetValue(temp(i), "<span class=""latest "">", "</span>")
+                Dim price = GetValue(pieces(i), "<span class=""latest "">", "</span>")
                 ' Falls back to the promo price span when the plain price span is missing.
-                If price = NotFound Then price = GetValue(temp(i), "<span class=""latest promo-price"">", "</span>")
+                If price = NotFound Then price = GetValue(pieces(i), "<span class=""latest promo-price"">", "</span>")
 
                 If price <> NotFound Then price = Sy.Text.Html.RemoveTag(price)
-                Dim moq = GetValue(temp(i), "<span class=""value"">", "</span>") '最低起订量
+                Dim moq = GetValue(pieces(i), "<span class=""value"">", "</span>") '最低起订量
                 ' Here info holds only price and minimum order, in that order.
                 Dim info As New List(Of String)
                 If price <> NotFound Then
@@ -205,7 +205,7 @@ Public Class ListPageSlover : Inherits SingletonObject(Of ListPageSlover) : Impl
                 If moq <> NotFound Then
                     info.Add(moq)
                 End If
-                Dim link As String = GetValue(temp(i), "href=""", """")
+                Dim link As String = GetValue(pieces(i), "href=""", """")
                 If link <> NotFound Then
                     ' This check is case-sensitive, unlike the other branches.
                     If Not link.StartsWith("https:") Then link = "https:" + link
