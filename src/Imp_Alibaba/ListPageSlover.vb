@@ -105,7 +105,7 @@ Public Class ListPageSlover : Inherits SingletonObject(Of ListPageSlover) : Impl
             ' URL.
             Dim allcontent As String = Split(html, galleryView)(1), allcontents1 As String()
             System.Diagnostics.Debug.Print(Task.IsUrl)
-            Dim domainsplit = GetDomain(Task.IsUrl), noRepeaterBtn As String = "id=""no-repeater-btn""" 'id="no-repeater-btn"
+            Dim siteRoot = GetDomain(Task.IsUrl), noRepeaterBtn As String = "id=""no-repeater-btn""" 'id="no-repeater-btn"
             ' Cut at the no-repeater button so markup after the item list is not read as
             ' items.
             If allcontent.Contains(noRepeaterBtn) Then
@@ -135,7 +135,7 @@ Public Class ListPageSlover : Inherits SingletonObject(Of ListPageSlover) : Impl
                             ' Only links without "http" are collected here. Absolute links are
                             ' skipped and not logged.
                             If Not url1.Contains("http") Then
-                                url1 = domainsplit + url1
+                                url1 = siteRoot + url1
                                 If url1 <> NotFound Then
                                     Dim Detail As New Detail(Task, url1, info, title)
                                 End If
