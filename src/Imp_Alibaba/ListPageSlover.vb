@@ -46,17 +46,17 @@ Public Class ListPageSlover : Inherits SingletonObject(Of ListPageSlover) : Impl
                     Dim ContentArr As String() = allcontents(i).Split(New String() {offerImageBox}, StringSplitOptions.RemoveEmptyEntries)
                     Dim ImageStart = ContentArr(0)
                     If ImageStart.Contains(hrefs) Then
-                        Dim imagespit = ImageStart.Split(New String() {hrefs}, StringSplitOptions.RemoveEmptyEntries)
-                        Dim imagend = imagespit(1)
-                        If imagend.Contains(hreft) Then
-                            imagend = imagend.Split(New String() {hreft}, StringSplitOptions.RemoveEmptyEntries)(0)
-                            If Not imagend.ToLower.StartsWith(scheme) Then imagend = scheme + imagend
-                            If imagend <> NotFound Then
+                        Dim hrefParts = ImageStart.Split(New String() {hrefs}, StringSplitOptions.RemoveEmptyEntries)
+                        Dim link = hrefParts(1)
+                        If link.Contains(hreft) Then
+                            link = link.Split(New String() {hreft}, StringSplitOptions.RemoveEmptyEntries)(0)
+                            If Not link.ToLower.StartsWith(scheme) Then link = scheme + link
+                            If link <> NotFound Then
                                 ' Building Detail with Task is the only hand-off of the link
                                 ' in this branch. The instance is not kept here.
-                                Dim Detail As New Detail(Task, imagend, info, title)
+                                Dim Detail As New Detail(Task, link, info, title)
                             End If
-                            UILog("新增项:" + GetLogURL(imagend))
+                            UILog("新增项:" + GetLogURL(link))
                         End If
                     End If
                 End If
@@ -168,9 +168,9 @@ Public Class ListPageSlover : Inherits SingletonObject(Of ListPageSlover) : Impl
                     End If
 
                     If allcontent(i).Contains("href=""") Then
-                        Dim imageend As String = allcontent(i).Split(New String() {"href="""}, StringSplitOptions.RemoveEmptyEntries)(1)
-                        If imageend.Contains("""") Then
-                            detailurl = imageend.Split(New String() {""""}, StringSplitOptions.RemoveEmptyEntries)(0)
+                        Dim afterHref As String = allcontent(i).Split(New String() {"href="""}, StringSplitOptions.RemoveEmptyEntries)(1)
+                        If afterHref.Contains("""") Then
+                            detailurl = afterHref.Split(New String() {""""}, StringSplitOptions.RemoveEmptyEntries)(0)
                             If Not detailurl.ToLower.StartsWith(scheme) Then detailurl = scheme + detailurl
                         End If
                         If detailurl <> NotFound Then
