@@ -68,9 +68,9 @@ Public Class ListPageSlover : Inherits SingletonObject(Of ListPageSlover) : Impl
                 If allcontent.Contains("util-valign-ctn") Then
                     Dim allcontents As String() = allcontent.Split(New String() {"util-valign-ctn"}, StringSplitOptions.RemoveEmptyEntries)
                     For i = 1 To allcontents.Length - 1
-                        Dim allcontent1 = allcontents(i)
-                        Dim detailurl = NotFound, title = GetTitle_Alibaba(allcontent1), price = GetPrice_Alibaba(allcontent1),
-                        sold = GetSold_Alibaba(allcontent1), company = GetCompany_Alibaba2(allcontent1), favor = GetAdmiring_Alibaba(allcontent1)
+                        Dim item = allcontents(i)
+                        Dim detailurl = NotFound, title = GetTitle_Alibaba(item), price = GetPrice_Alibaba(item),
+                        sold = GetSold_Alibaba(item), company = GetCompany_Alibaba2(item), favor = GetAdmiring_Alibaba(item)
 
                         Dim info As New List(Of String)
                         If price <> NotFound Then
@@ -86,10 +86,10 @@ Public Class ListPageSlover : Inherits SingletonObject(Of ListPageSlover) : Impl
                             info.Add(favor)
                         End If
 
-                        If allcontent1.Contains("href=""") Then
-                            allcontent1 = allcontent1.Split(New String() {"href="""}, StringSplitOptions.RemoveEmptyEntries)(1)
-                            If allcontent1.Contains("""") Then
-                                detailurl = allcontent1.Split(New String() {""""}, StringSplitOptions.RemoveEmptyEntries)(0)
+                        If item.Contains("href=""") Then
+                            item = item.Split(New String() {"href="""}, StringSplitOptions.RemoveEmptyEntries)(1)
+                            If item.Contains("""") Then
+                                detailurl = item.Split(New String() {""""}, StringSplitOptions.RemoveEmptyEntries)(0)
                                 If Not detailurl.ToLower.StartsWith(scheme) Then detailurl = scheme + detailurl
                             End If
                             If detailurl <> NotFound Then
@@ -103,7 +103,7 @@ Public Class ListPageSlover : Inherits SingletonObject(Of ListPageSlover) : Impl
         ElseIf html.Contains(galleryView) Then
             ' Relative links in this layout are joined to the scheme and host of the listing
             ' URL.
-            Dim allcontent As String = Split(html, galleryView)(1), allcontents1 As String()
+            Dim allcontent As String = Split(html, galleryView)(1), items As String()
             System.Diagnostics.Debug.Print(Task.IsUrl)
             Dim siteRoot = GetDomain(Task.IsUrl), noRepeaterBtn As String = "id=""no-repeater-btn""" 'id="no-repeater-btn"
             ' Cut at the no-repeater button so markup after the item list is not read as
@@ -113,11 +113,11 @@ Public Class ListPageSlover : Inherits SingletonObject(Of ListPageSlover) : Impl
             End If
             Dim promotionListItem As String = "data-promotion-listitem" '"data-promotion-listitem"
             If allcontent.Contains(promotionListItem) Then
-                allcontents1 = allcontent.Split(New String() {promotionListItem}, StringSplitOptions.RemoveEmptyEntries)
-                For i = 1 To allcontents1.Length - 1
-                    Dim allcontent1 = allcontents1(i)
-                    Dim title = GetTitle_Alibaba_2(allcontent1), price = GetPrice_Alibaba(allcontent1),
-                    sold = GetSold_Alibaba(allcontent1)
+                items = allcontent.Split(New String() {promotionListItem}, StringSplitOptions.RemoveEmptyEntries)
+                For i = 1 To items.Length - 1
+                    Dim item = items(i)
+                    Dim title = GetTitle_Alibaba_2(item), price = GetPrice_Alibaba(item),
+                    sold = GetSold_Alibaba(item)
 
                     Dim info As New List(Of String)
                     If price <> NotFound Then
@@ -128,18 +128,18 @@ Public Class ListPageSlover : Inherits SingletonObject(Of ListPageSlover) : Impl
                     End If
 
                     Dim sp As String = "<a href="""  '<a href="
-                    If allcontent1.Contains(sp) Then
-                        allcontent1 = allcontent1.Split(New String() {sp}, StringSplitOptions.None)(1)
-                        If allcontent1.Contains("""") Then
-                            Dim url1 = allcontent1.Split(New String() {""""}, StringSplitOptions.None)(0)
+                    If item.Contains(sp) Then
+                        item = item.Split(New String() {sp}, StringSplitOptions.None)(1)
+                        If item.Contains("""") Then
+                            Dim link = item.Split(New String() {""""}, StringSplitOptions.None)(0)
                             ' Only links without "http" are collected here. Absolute links are
                             ' skipped and not logged.
-                            If Not url1.Contains("http") Then
-                                url1 = siteRoot + url1
-                                If url1 <> NotFound Then
-                                    Dim Detail As New Detail(Task, url1, info, title)
+                            If Not link.Contains("http") Then
+                                link = siteRoot + link
+                                If link <> NotFound Then
+                                    Dim Detail As New Detail(Task, link, info, title)
                                 End If
-                                UILog("新增项:" + GetLogURL(url1))
+                                UILog("新增项:" + GetLogURL(link))
                             End If
                         End If
                     End If
