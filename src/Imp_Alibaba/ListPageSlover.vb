@@ -127,9 +127,9 @@ Public Class ListPageSlover : Inherits SingletonObject(Of ListPageSlover) : Impl
                         info.Add(sold)
                     End If
 
-                    Dim sp As String = "<a href="""  '<a href="
-                    If item.Contains(sp) Then
-                        item = item.Split(New String() {sp}, StringSplitOptions.None)(1)
+                    Dim LinkStart As String = "<a href="""  '<a href="
+                    If item.Contains(LinkStart) Then
+                        item = item.Split(New String() {LinkStart}, StringSplitOptions.None)(1)
                         If item.Contains("""") Then
                             Dim link = item.Split(New String() {""""}, StringSplitOptions.None)(0)
                             ' Only links without "http" are collected here. Absolute links are
@@ -314,9 +314,9 @@ Public Class ListPageSlover : Inherits SingletonObject(Of ListPageSlover) : Impl
             End If
         ElseIf html.Contains("product-title") Then
             tempstr = Split(html, "product-title")(1)
-            Dim sp As String = "<a"  '<a href="
-            If tempstr.Contains(sp) Then
-                tempstr = Split(tempstr, sp)(1)
+            Dim LinkStart As String = "<a"  '<a href="
+            If tempstr.Contains(LinkStart) Then
+                tempstr = Split(tempstr, LinkStart)(1)
                 If tempstr.Contains(">") And tempstr.Contains("<") Then
                     Return Encode.RemoveEscape_HTML(Split(tempstr, ">")(1).Split(New String() {"<"}, StringSplitOptions.None)(0).Trim)
                 End If
