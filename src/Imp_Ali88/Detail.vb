@@ -646,21 +646,21 @@ Public Class Detail
     Private Function GetDetail_Title_China(ByVal html As String) As String
         Dim str As String = NotFound
 
-        Dim mKeyEn As String = "og:title"
-        Dim mKeyEn2 As String = """"
-        Dim mKeyCn As String = "content="""
+        Dim OgTitleKey As String = "og:title"
+        Dim Quote As String = """"
+        Dim ContentAttr As String = "content="""
 
         '<meta proerty="og:title" content="TP-LINK普联无线路由器tplink 450M高速 wifi穿墙 ADSL猫2合1 TL-WR845N" />
         Dim tmpHtml As Sy.String = html
         Dim tmp As String
-        If html.Contains(mKeyEn) Then 'OG:标头 
-            tmp = html.Split(New String() {mKeyEn}, StringSplitOptions.RemoveEmptyEntries)(1)
+        If html.Contains(OgTitleKey) Then 'OG:标头 
+            tmp = html.Split(New String() {OgTitleKey}, StringSplitOptions.RemoveEmptyEntries)(1)
 
-            If tmp.Contains(mKeyCn) Then
-                tmp = tmp.Split(New String() {mKeyCn}, StringSplitOptions.RemoveEmptyEntries)(1)
+            If tmp.Contains(ContentAttr) Then
+                tmp = tmp.Split(New String() {ContentAttr}, StringSplitOptions.RemoveEmptyEntries)(1)
 
-                If tmp.Contains(mKeyEn2) Then
-                    str = tmp.Split(New String() {mKeyEn2}, StringSplitOptions.None)(0)
+                If tmp.Contains(Quote) Then
+                    str = tmp.Split(New String() {Quote}, StringSplitOptions.None)(0)
                 End If
             End If
         ElseIf tmpHtml.ContainsAll(New String() {"<h1 class=""d-title"">", "</h1>"}) Then
