@@ -644,7 +644,7 @@ Public Class Detail
     ''' The d-title heading is tried next. NotFound is returned when neither is present.
     ''' </summary>
     Private Function GetDetail_Title_China(ByVal html As String) As String
-        Dim str As String = NotFound
+        Dim title As String = NotFound
 
         Dim OgTitleKey As String = "og:title"
         Dim Quote As String = """"
@@ -660,16 +660,16 @@ Public Class Detail
                 tmp = tmp.Split(New String() {ContentAttr}, StringSplitOptions.RemoveEmptyEntries)(1)
 
                 If tmp.Contains(Quote) Then
-                    str = tmp.Split(New String() {Quote}, StringSplitOptions.None)(0)
+                    title = tmp.Split(New String() {Quote}, StringSplitOptions.None)(0)
                 End If
             End If
         ElseIf tmpHtml.ContainsAll(New String() {"<h1 class=""d-title"">", "</h1>"}) Then
-            str = tmpHtml.Mid("<h1 class=""d-title"">", "</h1>")
+            title = tmpHtml.Mid("<h1 class=""d-title"">", "</h1>")
         Else
             Sy.Debug.PrintHtmltoFile("GetUrl", html, "")
         End If
 
-        Return str
+        Return title
     End Function
 
     ''' <summary>
