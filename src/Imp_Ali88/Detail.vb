@@ -611,14 +611,14 @@ Public Class Detail
 
         Dim tmpHtml As String
         '<div class="nav nav-tabs fd-clr" data-tpl-width="
-        Dim mLeftStyle As String = "=""nav nav-tabs fd-clr"
-        Dim mRightStyle As String = "</ul>"
+        Dim NavTabsStart As String = "=""nav nav-tabs fd-clr"
+        Dim NavTabsEnd As String = "</ul>"
 
-        If html.Contains(mLeftStyle) Then
-            tmpHtml = html.Split(New String() {mLeftStyle}, StringSplitOptions.RemoveEmptyEntries)(1)
+        If html.Contains(NavTabsStart) Then
+            tmpHtml = html.Split(New String() {NavTabsStart}, StringSplitOptions.RemoveEmptyEntries)(1)
 
-            If tmpHtml.Contains(mRightStyle) Then
-                tmpHtml = tmpHtml.Split(New String() {mRightStyle}, StringSplitOptions.RemoveEmptyEntries)(0)
+            If tmpHtml.Contains(NavTabsEnd) Then
+                tmpHtml = tmpHtml.Split(New String() {NavTabsEnd}, StringSplitOptions.RemoveEmptyEntries)(0)
                 Dim ImageKey As String = """original"":"""
                 tmpHtml = Sy.Text.Encode.RemoveEscape_HTML(tmpHtml)
                 If tmpHtml.Contains(ImageKey) Then
@@ -724,26 +724,26 @@ Public Class Detail
         Dim lst As New List(Of String)
 
         Dim tmpHtml As String
-        Dim mLeftStyle As String = "id=""mod-detail-price"""
-        Dim mRightStyle As String = "mod-detail-vip-login"
+        Dim PriceBlockStart As String = "id=""mod-detail-price"""
+        Dim PriceBlockEnd As String = "mod-detail-vip-login"
 
-        Dim mLeftStyle4 As String = "data-widget-name=""offerdetail_huopin_base_priceInfo"""
-        Dim mRightStyle4 As String = "mod-detail-postage"
+        Dim PriceInfoStart As String = "data-widget-name=""offerdetail_huopin_base_priceInfo"""
+        Dim PriceInfoEnd As String = "mod-detail-postage"
 
         '         <span class="price-text price-num">
-        Dim mLeftStyle3 As String = "class=""price-text price-num"""
+        Dim PriceNumSpan As String = "class=""price-text price-num"""
 
-        Dim mLeftStyle2 As String = "data-range='{"""
-        Dim mRightStyle2 As String = " ladder-"
-        If html.Contains(mLeftStyle) Then
-            tmpHtml = html.Split(New String() {mLeftStyle}, StringSplitOptions.RemoveEmptyEntries)(1)
+        Dim DataRangeKey As String = "data-range='{"""
+        Dim LadderKey As String = " ladder-"
+        If html.Contains(PriceBlockStart) Then
+            tmpHtml = html.Split(New String() {PriceBlockStart}, StringSplitOptions.RemoveEmptyEntries)(1)
 
-            If tmpHtml.Contains(mRightStyle) Then
-                tmpHtml = tmpHtml.Split(New String() {mRightStyle}, StringSplitOptions.RemoveEmptyEntries)(0)
+            If tmpHtml.Contains(PriceBlockEnd) Then
+                tmpHtml = tmpHtml.Split(New String() {PriceBlockEnd}, StringSplitOptions.RemoveEmptyEntries)(0)
                 ' Each ladder segment becomes "label:" followed by its span texts joined with
                 ' no separator. Segment 0, the text before the first ladder, is skipped.
-                If tmpHtml.Contains(mRightStyle2) Then
-                    Dim ladders As String() = tmpHtml.Split(New String() {mRightStyle2}, StringSplitOptions.RemoveEmptyEntries)
+                If tmpHtml.Contains(LadderKey) Then
+                    Dim ladders As String() = tmpHtml.Split(New String() {LadderKey}, StringSplitOptions.RemoveEmptyEntries)
                     For i As Integer = 1 To ladders.Length - 1
                         Dim ladder = ladders(i)
                         If (ladder.Contains(">")) Then
@@ -765,8 +765,8 @@ Public Class Detail
 
                         End If
                     Next
-                ElseIf tmpHtml.Contains(mLeftStyle2) Then
-                    Dim items As String() = tmpHtml.Split(New String() {mLeftStyle2}, StringSplitOptions.RemoveEmptyEntries)
+                ElseIf tmpHtml.Contains(DataRangeKey) Then
+                    Dim items As String() = tmpHtml.Split(New String() {DataRangeKey}, StringSplitOptions.RemoveEmptyEntries)
                     Dim currencySign As String = ""
                     For i As Integer = 1 To items.Length - 1
                         Dim tier = items(i)
@@ -815,11 +815,11 @@ Public Class Detail
 
                 End If
             End If
-        ElseIf html.Contains(mLeftStyle4) Then
-            tmpHtml = html.Split(New String() {mLeftStyle4}, StringSplitOptions.RemoveEmptyEntries)(1)
+        ElseIf html.Contains(PriceInfoStart) Then
+            tmpHtml = html.Split(New String() {PriceInfoStart}, StringSplitOptions.RemoveEmptyEntries)(1)
 
-            If tmpHtml.Contains(mRightStyle4) Then
-                tmpHtml = tmpHtml.Split(New String() {mRightStyle4}, StringSplitOptions.RemoveEmptyEntries)(0)
+            If tmpHtml.Contains(PriceInfoEnd) Then
+                tmpHtml = tmpHtml.Split(New String() {PriceInfoEnd}, StringSplitOptions.RemoveEmptyEntries)(0)
                 Dim headerKey As String = "d-header"
                 Dim rows = tmpHtml.Split(New String() {headerKey}, StringSplitOptions.RemoveEmptyEntries)
                 For i As Integer = 1 To rows.Length - 1
@@ -858,9 +858,9 @@ Public Class Detail
                     End If
                 Next
             End If
-        ElseIf html.Contains(mLeftStyle3) Then
+        ElseIf html.Contains(PriceNumSpan) Then
             Dim pageHtml As Sy.String = html
-            Dim priceSpans = pageHtml.Split(mLeftStyle3, StringSplitOptions.None)
+            Dim priceSpans = pageHtml.Split(PriceNumSpan, StringSplitOptions.None)
             For i As Integer = 1 To priceSpans.Length - 1
                 Dim priceSpan As Sy.String = priceSpans(i)
                 ' One entry is added per price-num span: the text between its first ">" and
