@@ -416,7 +416,7 @@ Public Class Detail
         If Not Sku Is Nothing Then
             ' The map is keyed by value name, across all props. Two image-bearing values with
             ' the same name make Add throw.
-            Dim AttIdToImageInfo_Kv As New Dictionary(Of String, String) 'ID：BigImageInfo
+            Dim imageByValueName As New Dictionary(Of String, String) 'ID：BigImageInfo
             If Not Sku.SkuProps Is Nothing AndAlso Sku.SkuProps.Count > 0 Then
                 Me.Attributes = New List(Of Inf_Collecting.Attribute)
                 For Each prop As Cls_skuProps In Sku.SkuProps
@@ -424,7 +424,7 @@ Public Class Detail
                     For Each Value As Cls_skuProps.Cls_value In prop.value 'value.name value.imageUrl
                         AttValues.Add(Value.name)
                         If Not Value.imageUrl Is Nothing Then
-                            AttIdToImageInfo_Kv.Add(Value.name, Value.imageUrl)
+                            imageByValueName.Add(Value.name, Value.imageUrl)
                         End If
                     Next
                     ' The attribute index is its 0-based position in the list.
@@ -439,22 +439,22 @@ Public Class Detail
                 For Each item As KeyValuePair(Of String, Cls_skuMap) In Sku.SkuMap
                     ' SkuMap keys are value names joined by the HTML-escaped ">". For example,
                     ' "红色&gt;XL" gives {"红色", "XL"}.
-                    Dim AttIDs As List(Of String) = item.Key.Split(New String() {Splitter}, StringSplitOptions.None).ToList()
-                    Dim Quantity As Cls_skuMap = item.Value
-                    Dim variantQuantityImage As String = ""
-                    For Each AttID As String In AttIDs
+                    Dim valueNames As List(Of String) = item.Key.Split(New String() {Splitter}, StringSplitOptions.None).ToList()
+                    Dim skuEntry As Cls_skuMap = item.Value
+                    Dim variantImage As String = ""
+                    For Each valueName As String In valueNames
                         ' When several values of a variant have images, the last one in key
                         ' order wins.
-                        If AttIdToImageInfo_Kv.ContainsKey(AttID) Then variantQuantityImage = AttIdToImageInfo_Kv(AttID)
+                        If imageByValueName.ContainsKey(valueName) Then variantImage = imageByValueName(valueName)
                     Next
-                    Dim PriceDouble As Double? = Quantity.ShowPrice()
+                    Dim PriceDouble As Double? = skuEntry.ShowPrice()
                     ' This holds either a Double from ShowPrice or the PriceValue string, so
                     ' VariantAttr receives one of the two types.
-                    Dim CurPriceStr As Object = If(PriceDouble, DetailPrice)
-                    If variantQuantityImage.Length = 0 Then
-                        Me.Products.Add(New VariantAttr(Quantity.specId, AttIDs, Me.Attributes, New List(Of String), CurPriceStr))
+                    Dim variantPrice As Object = If(PriceDouble, DetailPrice)
+                    If variantImage.Length = 0 Then
+                        Me.Products.Add(New VariantAttr(skuEntry.specId, valueNames, Me.Attributes, New List(Of String), variantPrice))
                     Else
-                        Me.Products.Add(New VariantAttr(Quantity.specId, AttIDs, Me.Attributes, New List(Of String) From {variantQuantityImage}, CurPriceStr))
+                        Me.Products.Add(New VariantAttr(skuEntry.specId, valueNames, Me.Attributes, New List(Of String) From {variantImage}, variantPrice))
                     End If
                 Next
 
