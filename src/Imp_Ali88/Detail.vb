@@ -91,7 +91,7 @@ Public Class Detail
     ''' columns.
     ''' </summary>
     <Sy.Data.NonSQL>
-    Private ReadOnly Property __Price As String Implements INF_Detail_Property.Price
+    Private ReadOnly Property PriceString As String Implements INF_Detail_Property.Price
         Get
             If Not Me.Price Is Nothing Then
                 Return String.Join(",", Me.Price)
