@@ -292,15 +292,15 @@ Public Class Detail
     Private Sub Get1688Mobile(html As Sy.String)
         Me.Keyword = VELVERO.Imp_Common.Instance.GetKeywordsFromHtmlPage(html)
 
-        Dim JsonKeyEn As String = "window.wingxViewData[0]={"
-        Dim JsonKeyEn2 As String = "}<"
+        Dim WingxViewStart As String = "window.wingxViewData[0]={"
+        Dim WingxViewEnd As String = "}<"
         Dim wingxViewDatakey As String = """payAmount"":"""
         Dim wingxViewDatakeyEnd As String = "</script>"
 
-        If html.Contains(JsonKeyEn) Then
+        If html.Contains(WingxViewStart) Then
             ' The start and end markers take the outer braces with them, so the braces are put
             ' back. For example, window.wingxViewData[0]={"a":1}< gives {"a":1}.
-            Dim wingxViewJson As String = String.Format("{{{0}}}", html.Mid(JsonKeyEn, JsonKeyEn2))
+            Dim wingxViewJson As String = String.Format("{{{0}}}", html.Mid(WingxViewStart, WingxViewEnd))
             Dim detailData As WingxViewData = Sy.Data.JsonOtherObject(Of WingxViewData).DeserializeSafety(wingxViewJson)
             If detailData Is Nothing Then
                 Sy.Debug.PrintHtmltoFile("Alibaba:Get1688wingxViewJson", wingxViewJson, Me.Url)
