@@ -28,7 +28,7 @@ namespace Imp_Ali88
                     // The keyword ends at the next double quote, so it is cut short if the page
                     // text escapes a quote inside it. It is URL-encoded before being placed in the
                     // query string.
-                    string keyWord = (string)((Sy.String)ListPage).Mid(SpliterAjaxKeyStart, SpliterAjaxKeyEnd);
+                    string keyWord = ((Sy.String)ListPage).Mid(SpliterAjaxKeyStart, SpliterAjaxKeyEnd);
                     keyWord = Encode.Url_Encode(keyWord);
                     if (!string.IsNullOrEmpty(keyWord))
                     {
@@ -52,30 +52,30 @@ namespace Imp_Ali88
                 if (ListPage.Contains(SpliterStartHtmlAjax))
                 {
                     Sy.String HtmlAjax = ((Sy.String)ListPage).Mid(SpliterStartHtmlAjax, "</div>");
-                    HtmlAjax = (Sy.String)Encode.RemoveEscape_HTML((string)HtmlAjax);
+                    HtmlAjax = Encode.RemoveEscape_HTML(HtmlAjax);
 
                     if (HtmlAjax.Contains("\"url\": \""))
                     {
-                        Sy.String Ajax = (Sy.String)Encode.RemoveEscape_HTML((string)HtmlAjax.Mid("\"url\": \"", "\""));
+                        Sy.String Ajax = Encode.RemoveEscape_HTML(HtmlAjax.Mid("\"url\": \"", "\""));
                         // Both paging parameters are rewritten only when both are present, asking
                         // for 60 items from index 0. Otherwise the endpoint URL is fetched exactly
                         // as found.
                         if (Ajax.ContainsAll(new string[] { "asyncCount=", "startIndex=" }))
                         {
-                            string asyncCount = (string)Ajax.Mid("asyncCount=", "&");
-                            string startIndex = (string)Ajax.Mid("startIndex=", "&");
+                            string asyncCount = Ajax.Mid("asyncCount=", "&");
+                            string startIndex = Ajax.Mid("startIndex=", "&");
                             // RegReplace treats the old text as a pattern, so a captured value
                             // holding regex characters may not match as written.
-                            Ajax = Ajax.RegReplace((Sy.String)("asyncCount=" + asyncCount), (Sy.String)"asyncCount=60");
-                            Ajax = Ajax.RegReplace((Sy.String)("startIndex=" + startIndex), (Sy.String)"startIndex=0");
+                            Ajax = Ajax.RegReplace("asyncCount=" + asyncCount, "asyncCount=60");
+                            Ajax = Ajax.RegReplace("startIndex=" + startIndex, "startIndex=0");
                         }
 
-                        Sy.String AjaxPage = (Sy.String)Global_Fun.GetHtml((string)Ajax, null, null);
+                        Sy.String AjaxPage = Global_Fun.GetHtml(Ajax, null, null);
                         string AjaxStart = "\"html\":\"";
                         string AjaxEnd = " },";
                         // The embedded HTML is taken up to the first " }," after "html":", then
                         // unescaped so the class markers in GetProduct match again.
-                        string AjaxHtml = (string)AjaxPage.Mid(AjaxStart, AjaxEnd); //"\\\"><span class=\\\"sm-offer-priceNum sw-dpl-offer-priceNum\\\""
+                        string AjaxHtml = AjaxPage.Mid(AjaxStart, AjaxEnd); //"\\\"><span class=\\\"sm-offer-priceNum sw-dpl-offer-priceNum\\\""
                         AjaxHtml = Encode.RemoveEscape_Java(AjaxHtml);      //<span class="sm-offer-priceNum sw-dpl-offer-priceNum"
                         GetProduct(AjaxHtml, SpliterSecondOne, Products);
                     }
@@ -84,7 +84,7 @@ namespace Imp_Ali88
             else if (ListPage.Contains(SpliterCataOne))
             {
                 #region 获得html中子串集合
-                Sy.String CataHtml = (Sy.String)ListPage;
+                Sy.String CataHtml = ListPage;
                 Sy.String[] cards = CataHtml.Split(SpliterCataOne, StringSplitOptions.None);
                 #endregion
 
@@ -94,11 +94,11 @@ namespace Imp_Ali88
                 // any of its fields is missing.
                 for (int i = 1; i < cards.Length; i++)
                 {
-                    string Title = GetElement((string)cards[i], "<div class=\"offer-title\">", "</div>");
+                    string Title = GetElement(cards[i], "<div class=\"offer-title\">", "</div>");
                     // The currency sign and the number are joined, so if either span is missing
                     // the other is still used alone.
-                    string Price = GetElement((string)cards[i], "<span class=\"price-sign\">", "</span>") + GetElement((string)cards[i], "<span class=\"alife-bc-uc-number\">", "</span>");
-                    string Url = GetElement((string)cards[i], "<a href=\"", "\"");
+                    string Price = GetElement(cards[i], "<span class=\"price-sign\">", "</span>") + GetElement(cards[i], "<span class=\"alife-bc-uc-number\">", "</span>");
+                    string Url = GetElement(cards[i], "<a href=\"", "\"");
                     //将信息添加到Product对象中
                     if (!string.IsNullOrEmpty(Title) && !string.IsNullOrEmpty(Price) && !string.IsNullOrEmpty(Url))
                     {
@@ -159,7 +159,7 @@ namespace Imp_Ali88
         {
             if (CutPage != null && CutPage.Contains(SpliterStart) && CutPage.Contains(SpliterEnd))
             {
-                return (string)new Sy.String(CutPage).Mid(SpliterStart, SpliterEnd);
+                return new Sy.String(CutPage).Mid(SpliterStart, SpliterEnd);
             }
             else
             {
