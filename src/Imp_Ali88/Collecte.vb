@@ -86,8 +86,8 @@ Public Class Collecte
     End Function
 
     Public Function GetDomainFromCountry(item As Sy.Enum.Item) As String Implements INF_Collecte.GetDomainFromCountry
-        Dim c = DirectCast(item, Sy.Enum.Item(Of Country))
-        Return "https://" & c.Enum.ToString.Replace("_", ".") & "/"
+        Dim countryItem = DirectCast(item, Sy.Enum.Item(Of Country))
+        Return "https://" & countryItem.Enum.ToString.Replace("_", ".") & "/"
     End Function
 
     ''' <summary>
