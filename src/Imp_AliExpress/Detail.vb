@@ -304,8 +304,8 @@ Public Class Detail
         ElseIf html.Contains(SingletonOtherObject(Of Api).Instance.Key) Then
 
             '2号 接口
-            Dim api As IApi = SingletonOtherObject(Of Api).Instance
-            Dim product As INF_Product = api.DetailSlover(html)
+            Dim parser As IApi = SingletonOtherObject(Of Api).Instance
+            Dim product As INF_Product = parser.DetailSlover(html)
             If product IsNot Nothing Then
                 Name = product.Title
                 Unit = product.Unit

@@ -45,8 +45,8 @@ Public Class ListPageSlover
     ''' data.
     ''' </summary>
     Private Function GetProducts(Task As Model_Task, Html As String, DomHtml As String, UILog As Action(Of String)) As Integer
-        Dim Api As IApi = SingletonOtherObject(Of Api).Instance
-        Dim Products = Api.GetProductsFromListPage(If(Html, ""), DomHtml)
+        Dim parser As IApi = SingletonOtherObject(Of Api).Instance
+        Dim Products = parser.GetProductsFromListPage(If(Html, ""), DomHtml)
         If Products Is Nothing Then Return -1
         For Each p In Products
             Dim model As New Detail(Task, p)
