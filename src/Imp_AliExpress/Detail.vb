@@ -461,7 +461,7 @@ Public Class Detail
                         For Each attvs In attrs.Split(stylevalue_flag, StringSplitOptions.None).Skip(1)
                             '单个属性值
                             '属性值ID
-                            Dim stylevaluelistsvs = attvs.SplitEx("""", 0, StringSplitOptions.None)
+                            Dim valueId = attvs.SplitEx("""", 0, StringSplitOptions.None)
                             Dim stylevaluelistsvalue = ""
                             Dim stylevaluelistsvalue_flag = "<span>"
                             Dim stylevaluelistsvalue_flag1 = "</span>"
@@ -482,7 +482,7 @@ Public Class Detail
                             ' Dictionary.Add throws ArgumentException if a value ID repeats
                             ' within one group. The same applies to imgdic below and to
                             ' allattrdic for a repeated property ID.
-                            _Dic_Attr.Add(stylevaluelistsvs, stylevaluelistsvalue)
+                            _Dic_Attr.Add(valueId, stylevaluelistsvalue)
                             If hasImg Then
                                 Const bigimagmatch = "bigpic="""
                                 Const srcmach = "src="""
@@ -490,7 +490,7 @@ Public Class Detail
                                 ' The value image comes from bigpic first, then from src, then
                                 ' from the page's first image.
                                 If attvs.Contains(bigimagmatch) Then bigpic = attvs.Mid(bigimagmatch, """") Else If attvs.Contains(srcmach) Then bigpic = attvs.Mid(srcmach, """") Else bigpic = firstimg
-                                imgdic.Add(stylevaluelistsvs, bigpic)
+                                imgdic.Add(valueId, bigpic)
                             End If
                         Next
 
@@ -669,16 +669,16 @@ Public Class Detail
                 Return dic
             End If
             propertyList = propertyList.SplitEx(PropertyListEnd, 0, StringSplitOptions.None)
-            Const desclistssplit = "<span"
+            Const SpanStart = "<span"
 
-            If propertyList.Contains(desclistssplit) Then
-                Dim desclistss = propertyList.Split({desclistssplit}, StringSplitOptions.RemoveEmptyEntries)
+            If propertyList.Contains(SpanStart) Then
+                Dim spans = propertyList.Split({SpanStart}, StringSplitOptions.RemoveEmptyEntries)
                 Dim RamKey As String = String.Empty
                 ' Spans alternate between name and value. Odd indexes set RamKey, and even
                 ' indexes store the value under it. Example: "Brand Name:" then "Foo" gives
                 ' {"Brand Name": "Foo"}.
-                For index = 1 To desclistss.Length - 1
-                    Dim attrstring As Sy.String = RemoveEscape_HTML(desclistss(index))
+                For index = 1 To spans.Length - 1
+                    Dim attrstring As Sy.String = RemoveEscape_HTML(spans(index))
                     Const attrstartMatch1 = ">"
                     Const attrendMatch1 = "<"
 
