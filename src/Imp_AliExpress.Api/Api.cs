@@ -22,7 +22,7 @@ namespace Imp_AliExpress
             string Key = this.Key;
             string KeyEnd = "};";
 
-            Sy.String Html = (Sy.String)html;
+            Sy.String Html = html;
 
             // Both markers must be present, otherwise the page is saved for inspection and null is
             // returned.
@@ -215,7 +215,7 @@ namespace Imp_AliExpress
 
             var Datas = new List<Inf_AliExpress.INF_DetailSimple>();
             // Escapes are removed first so the quoted keys below match the plain text.
-            Sy.String Html = (Sy.String)Encode.RemoveEscape_HTML(HTML);
+            Sy.String Html = Encode.RemoveEscape_HTML(HTML);
             Sy.String[] spliterJsonbefores = Html.Split(Key, StringSplitOptions.None);
 
             for (var i = 0; i < spliterJsonbefores.Length; i++)
@@ -261,7 +261,7 @@ namespace Imp_AliExpress
         {
             if (ProPage.Contains(SpliterParaS))
             {
-                return (string)ProPage.Mid(SpliterParaS, SpliterParaE);
+                return ProPage.Mid(SpliterParaS, SpliterParaE);
             }
             return null;
         }
