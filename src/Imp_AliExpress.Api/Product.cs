@@ -11,12 +11,12 @@ namespace Imp_AliExpress
         /// Takes every extracted part as is; nulls for attributes, images, variants or description
         /// are passed through unchanged.
         /// </summary>
-        public Product(string shopName, string title, string pID, string priceValue, List<Attribute> attributes, UnitEnum unit
+        public Product(string shopName, string title, string pid, string priceValue, List<Attribute> attributes, UnitEnum unit
             , string sketch, List<string> pageImages, List<VariantAttr> variants, Dictionary<string, string> description, string descriptiontext)
         {
             this.ShopName = shopName;
             this.Title = title;
-            this.PID = pID;
+            this.PID = pid;
             this.PriceValue = priceValue;
             this.Attributes = attributes;
             this.Unit = unit;
