@@ -157,14 +157,14 @@ namespace Imp_JD
 
                     #region 店铺,采集时间
 
-                    var ShopName = SpliterPara(item, "<div class=\"p-shop\"", "</div>");
-                    string Name = "";
-                    if (ShopName != null)
+                    var ShopBlock = SpliterPara(item, "<div class=\"p-shop\"", "</div>");
+                    string ShopName = "";
+                    if (ShopBlock != null)
                     {
-                        Name = SpliterPara(ShopName, "title=\"", "\"");
-                        if (Name == null)
+                        ShopName = SpliterPara(ShopBlock, "title=\"", "\"");
+                        if (ShopName == null)
                         {
-                            Name = SpliterPara(ShopName, "data-shop_name=\"", "\"");
+                            ShopName = SpliterPara(ShopBlock, "data-shop_name=\"", "\"");
                         }
                     }
 
@@ -219,9 +219,9 @@ namespace Imp_JD
                         Price = Price.Replace("</em><i>", "");
                         Title = Title.Replace("\n", "").TrimStart(' ').TrimEnd(' ');
 
-                        if (string.IsNullOrEmpty(Name))
+                        if (string.IsNullOrEmpty(ShopName))
                         {
-                            Name = "";
+                            ShopName = "";
                         }
                         if (!ProductUrl.Contains("https:"))
                         {
@@ -231,7 +231,7 @@ namespace Imp_JD
                         }
 
                         UILog("新增商品：PID=" + PID);
-                        lst.Add(new DetailSimple(Price, Title, Name, ProductUrl));
+                        lst.Add(new DetailSimple(Price, Title, ShopName, ProductUrl));
                     }
                     #endregion
                 }
