@@ -31,11 +31,11 @@ namespace Imp_JD
 
                 if (task.IsUrl.Contains(pageParam))
                 {
-                    string[] Key_Value = task.IsUrl.Split(new string[] { pageParam }, StringSplitOptions.None);
+                    string[] parts = task.IsUrl.Split(new string[] { pageParam }, StringSplitOptions.None);
                     // Pages on the site use odd numbers only, so task page i maps to URL page
                     // 2i-1, e.g. pages 1, 2, 3 become 1, 3, 5. Any existing "&page=" part and
                     // everything after it is replaced.
-                    task.IsUrl = string.Format("{0}&page={1}", Key_Value[0], 2 * i - 1);
+                    task.IsUrl = string.Format("{0}&page={1}", parts[0], 2 * i - 1);
                 }
                 else
                 {
