@@ -24,7 +24,6 @@ namespace Imp_JD
 
         public bool DealListPage(Model_Task task, Action<string> UILog, Action<string> Process, object lst = null)
         {
-            List<Detail> lstProducts_All_Convert = lst as List<Detail>;
             for (int i = task.PageStart; i <= task.PageEnd; i++)
             {
                 string pageParam = "&page=";
