@@ -481,17 +481,17 @@ namespace Imp_JD
                 PriceValue = "0";
             #endregion
             //< div class="name goods-name">
-            string first1 = "<div class=\"name\">", first2 = "<div class=\"mt\">";
+            string shopNameDiv = "<div class=\"name\">", shopMtDiv = "<div class=\"mt\">";
             Sy.String shopBlock = "";
-            if (Page.Contains(first1))
+            if (Page.Contains(shopNameDiv))
             {
                 // The shop block is found via the "name" div first and the "mt" div second; the
                 // shop name is its title attribute.
-                shopBlock = Page.Mid(first1, "</div>"); ;
+                shopBlock = Page.Mid(shopNameDiv, "</div>"); ;
             }
-            else if (Page.Contains(first2))
+            else if (Page.Contains(shopMtDiv))
             {
-                shopBlock = Page.Mid(first2, "</div>");
+                shopBlock = Page.Mid(shopMtDiv, "</div>");
             }
             var shopnametemp = "title=\"";
             if (shopBlock.Contains(shopnametemp))
@@ -501,13 +501,13 @@ namespace Imp_JD
 
             //< ul class="p-parameter-list">
             Sketch = "";
-            string first = "=\"parameter2";
+            string parameterStart = "=\"parameter2";
             Dictionary<string, string> descriptionKv = new Dictionary<string, string>();
-            if (html.Contains(first))
+            if (html.Contains(parameterStart))
             {
                 // Parameter items are split on "<li", and each key and value are divided by a
                 // full-width colon. Only the first occurrence of a key is kept.
-                Sy.String parameterBlock = Page.Mid(first, "</ul>");
+                Sy.String parameterBlock = Page.Mid(parameterStart, "</ul>");
                 var baseinfo = "<li";
                 if (parameterBlock.Contains(baseinfo))
                 {
@@ -564,10 +564,10 @@ namespace Imp_JD
 
             #region 零时
 
-            string first_1 = "<div class=\"crumb fl clearfix\">", second_1 = "<div class=\"contact fr clearfix\">";
-            if (Page.ContainsAll(first_1, second_1))
+            string crumbStart = "<div class=\"crumb fl clearfix\">", crumbEnd = "<div class=\"contact fr clearfix\">";
+            if (Page.ContainsAll(crumbStart, crumbEnd))
             {
-                Sy.String categoryTemp = Page.Mid(first_1, second_1);
+                Sy.String categoryTemp = Page.Mid(crumbStart, crumbEnd);
                 //< a style="color:#666;" href="//jiadian.jd.com/" clstag="pageclick|keycount|details_201711221|12">家用电器</div>   
                 var cateGeShi = "<div class=\"item sep\">&gt;</div>";
                 if (categoryTemp.Contains(cateGeShi))
@@ -584,11 +584,11 @@ namespace Imp_JD
                         if (item.ContainsAll(geshi1, geshi2))
                         {
                             Sy.String segment = item.Mid(geshi1, geshi2);
-                            string q = ">";
+                            string tagEnd = ">";
 
-                            if (segment.Contains(q))
+                            if (segment.Contains(tagEnd))
                             {
-                                segment = segment.After(q);
+                                segment = segment.After(tagEnd);
                             }
 
                             if (CategoryDetail != null && CategoryDetail.Length > 0)
@@ -608,23 +608,23 @@ namespace Imp_JD
 
         private List<string> GetPageImages(Sy.String html)
         {
-            string geObject = "imageList: [";
-            if (html.Contains(geObject))
+            string imageListStart = "imageList: [";
+            if (html.Contains(imageListStart))
             {
-                string temp = html.Mid(geObject, "],");
+                string imageListText = html.Mid(imageListStart, "],");
 
-                var temp_lst = new List<string>();
+                var images = new List<string>();
                 // This single-item list is overwritten on the next line; the split alone yields
                 // the one item anyway.
-                if (!temp.Contains(",")) temp_lst.Add(temp.Replace("\"", "").Trim());
-                temp_lst = temp.Split(',').ToList();
+                if (!imageListText.Contains(",")) images.Add(imageListText.Replace("\"", "").Trim());
+                images = imageListText.Split(',').ToList();
 
-                for (int i = 0; i < temp_lst.Count; i++)
+                for (int i = 0; i < images.Count; i++)
                 {
                     // Each relative image path gets the CDN prefix for the 1000x1000 size.
-                    temp_lst[i] = "https://img10.360buyimg.com/n5/s1000x1000_" + temp_lst[i].Replace("\"", "").Trim();// originl image
+                    images[i] = "https://img10.360buyimg.com/n5/s1000x1000_" + images[i].Replace("\"", "").Trim();// originl image
                 }
-                return temp_lst;
+                return images;
             }
             // Returns null when the page has no image list, not an empty list.
             return null;
