@@ -7,7 +7,6 @@ using Sy.IO;
 using Sy.Text;
 using Sy.Threading;
 
-using Site_CU = Imp_JD.Collecte;
 using VELVERO;
 
 
