@@ -10,12 +10,12 @@ namespace Imp_JD
     /// </summary>
     public class DetailSimple : Inf_JD.INF_DetailSimple, Inf_Collecting.INF_DetailSimple
     {
-        public DetailSimple(string price, string title, string shop, string uRL)
+        public DetailSimple(string price, string title, string shop, string url)
         {
             Price = price;
             Title = title;
             Shop = shop;
-            URL = uRL;
+            URL = url;
         }
 
         public string Price { get; set; }
