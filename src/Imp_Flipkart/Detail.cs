@@ -82,13 +82,13 @@ namespace Imp_Flipkart
             // the lowercased URL is used.
             get
             {
-                var str = (Sy.String)this.DetailUrl.ToLower();
+                var url = (Sy.String)this.DetailUrl.ToLower();
                 var starter = "pid=";
                 var ender = "&";
-                if (str.Contains(starter) && str.Contains(ender))
+                if (url.Contains(starter) && url.Contains(ender))
                 {
 
-                    return str.Mid(starter, ender);
+                    return url.Mid(starter, ender);
 
                 }
                 return "NotFound";
@@ -352,14 +352,14 @@ namespace Imp_Flipkart
                 var ImageStarterlst = html.Split(new string[] { ImageStarter }, StringSplitOptions.None);
                 foreach (var item in ImageStarterlst)
                 {
-                    var temp = (Sy.String)item;
+                    var imageBlock = (Sy.String)item;
                     var ImageExplainStarter = "background-image:url(";
-                    if (temp.Contains(ImageExplainStarter))
+                    if (imageBlock.Contains(ImageExplainStarter))
                     {
                         // Every "/width/height/" path segment is rewritten to 1500x1500, and the
                         // "?q=" quality suffix is cut off.
                         System.Text.RegularExpressions.Regex RemoveReg = new System.Text.RegularExpressions.Regex(@"/\d+/\d+/");
-                        string ImageExplain = temp.Mid(ImageExplainStarter, ")");
+                        string ImageExplain = imageBlock.Mid(ImageExplainStarter, ")");
 
                         ImageExplain = RemoveReg.Replace(ImageExplain, @"/1500/1500/");
                         if (ImageExplain.Contains("?q="))
@@ -398,9 +398,9 @@ namespace Imp_Flipkart
                         {
                             foreach (var va in lstAt1)
                             {
-                                var tem = va.Clone();
-                                tem.AddAttrValue(item, value);
-                                lstAt2.Add(tem);
+                                var variant = va.Clone();
+                                variant.AddAttrValue(item, value);
+                                lstAt2.Add(variant);
                             }
                         }
                     }
@@ -479,10 +479,10 @@ namespace Imp_Flipkart
 
                     if (DescriptionTemp.Contains(SpliterDescValue))
                     {
-                        var DescriptionValue1 = (string)DescriptionTemp.Mid(SpliterDescValue, SpliterDescValueE);
+                        var value = (string)DescriptionTemp.Mid(SpliterDescValue, SpliterDescValueE);
                         if (!DescriptionValue.Keys.Contains(DescriptionKey))
                         {
-                            DescriptionValue.Add(DescriptionKey, DescriptionValue1);
+                            DescriptionValue.Add(DescriptionKey, value);
                         }
 
                     }
@@ -517,17 +517,17 @@ namespace Imp_Flipkart
                             var StrlstHtml = StrlistHtml[i].Split(starter, StringSplitOptions.None);
                             foreach (var NameItem in StrlstHtml)
                             {
-                                var TemItem = (Sy.String)NameItem;
+                                var optionItem = (Sy.String)NameItem;
                                 var Name_Starter = "<a";
                                 var Name_End = "/a>";
                                 string svalue = "";
-                                if (TemItem.ContainsAll(new string[] { Name_Starter, Name_End }))
+                                if (optionItem.ContainsAll(new string[] { Name_Starter, Name_End }))
                                 {
-                                    var stemp = TemItem.Mid(Name_Starter, Name_End);
+                                    var anchor = optionItem.Mid(Name_Starter, Name_End);
 
-                                    if (stemp.ContainsAll(new string[] { ">", "<" }))
+                                    if (anchor.ContainsAll(new string[] { ">", "<" }))
                                     {
-                                        svalue = stemp.Mid(">", "<");
+                                        svalue = anchor.Mid(">", "<");
                                         if (!string.IsNullOrEmpty(svalue))
                                         {
                                             if (Attrs.Keys.Contains(skey))
@@ -545,9 +545,9 @@ namespace Imp_Flipkart
                                             // read from a div instead.
                                             Name_Starter = "<div class=\"_2h52bo _15sV4W _3xOS0O";
                                             Name_End = "</div>";
-                                            if (TemItem.ContainsAll(new string[] { Name_Starter, Name_End }))
+                                            if (optionItem.ContainsAll(new string[] { Name_Starter, Name_End }))
                                             {
-                                                svalue = TemItem.Mid(Name_Starter, Name_End);
+                                                svalue = optionItem.Mid(Name_Starter, Name_End);
                                                 var stempvalueStarter = ">";
                                                 if (svalue.Contains(stempvalueStarter))
                                                     svalue = svalue.Split(new char[] { '>' })[1];
