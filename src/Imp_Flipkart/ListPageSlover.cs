@@ -25,7 +25,6 @@ namespace Imp_Flipkart
         /// </summary>
         public bool DealListPage(Model_Task task, Action<string> UILog, Action<string> Process, object lst)
         {
-            var Knownlst = lst as List<Detail>;
             for (int i = task.PageStart; i <= task.PageEnd; i++)
             {
                 // Everything from "page=" onward is dropped before the new page number is
