@@ -20,9 +20,9 @@ namespace VELVERO
         /// Positional order is url, title, price, category, off, so callers must pass the arguments
         /// in exactly this order.
         /// </summary>
-        public DetailSimple(string uRL, string title, string price, string category, string off)
+        public DetailSimple(string url, string title, string price, string category, string off)
         {
-            URL = uRL;
+            URL = url;
             Title = title;
             Price = price;
             this.Category = category;
