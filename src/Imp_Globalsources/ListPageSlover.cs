@@ -31,8 +31,8 @@ namespace Imp_Globalsources
                 // An existing prodNo value is replaced in place. Mid reads the text between
                 // "&prodNo=" and the next "&", so the parameter must be followed by "&".
                 if (task.IsUrl.Contains(prodNo)) {
-                    Sy.String str = task.IsUrl;
-                    string _prodNo = str.Mid(prodNo, end);
+                    Sy.String url = task.IsUrl;
+                    string _prodNo = url.Mid(prodNo, end);
                     task.IsUrl = task.IsUrl.Replace(prodNo + _prodNo + end, string.Format("{0}{1}{2}", prodNo, 80 * i, end));
                 }
                 else
@@ -113,52 +113,52 @@ namespace Imp_Globalsources
         public INF_Product GetProductByCutPage(string ProductItem, Action<string> UILog)
         {
             VELVERO.DetailSimple detail = new VELVERO.DetailSimple();
-            string URL = "href=\"";
-            if (!ProductItem.Contains(URL))
+            string urlMark = "href=\"";
+            if (!ProductItem.Contains(urlMark))
                 return null;
             else
             {
                 // The first href in the piece is used as the product link.
-                detail.URL = ProductItem.Split(new string[] { URL }, StringSplitOptions.None)[1].Split('"')[0];
-                string Title = "title=\"";
-                if (!ProductItem.Contains(Title))
+                detail.URL = ProductItem.Split(new string[] { urlMark }, StringSplitOptions.None)[1].Split('"')[0];
+                string titleMark = "title=\"";
+                if (!ProductItem.Contains(titleMark))
                 {
                     detail.Title = "";
                 }
                 else
-                    detail.Title = ProductItem.Split(new string[] { Title }, StringSplitOptions.None)[1].Split('"')[0];
-                string Price = "<em class=\"image_FOB\" title=\"";
-                if (!ProductItem.Contains(Price))
+                    detail.Title = ProductItem.Split(new string[] { titleMark }, StringSplitOptions.None)[1].Split('"')[0];
+                string mark = "<em class=\"image_FOB\" title=\"";
+                if (!ProductItem.Contains(mark))
                 { detail.Price = ""; }
                 else
                 {
-                    string str = ProductItem.Split(new string[] { Price }, StringSplitOptions.None)[1].Split('"')[0];
+                    string priceText = ProductItem.Split(new string[] { mark }, StringSplitOptions.None)[1].Split('"')[0];
                     // Only the part after "-" in a price range is kept, so "1.5-3.2" becomes
                     // "US$3.2". A missing "US$" prefix is added.
-                    if (!str.StartsWith("US$"))
+                    if (!priceText.StartsWith("US$"))
                     {
                         char rangeSeparator = '-';
-                        if (!str.Contains(rangeSeparator))
-                            detail.Price = "US$" + str;
+                        if (!priceText.Contains(rangeSeparator))
+                            detail.Price = "US$" + priceText;
                         else
-                            detail.Price = "US$" + str.Split(rangeSeparator)[1];
+                            detail.Price = "US$" + priceText.Split(rangeSeparator)[1];
                     }
                     else
                     {
                         char rangeSeparator = '-';
-                        if (!str.Contains(rangeSeparator))
-                            detail.Price = str;
+                        if (!priceText.Contains(rangeSeparator))
+                            detail.Price = priceText;
                         else
-                            detail.Price = "US$" + str.Split(rangeSeparator)[1];
+                            detail.Price = "US$" + priceText.Split(rangeSeparator)[1];
                     }
                 }
-                Price = "<p class=\"image_info_item\"><em class=\"image_MOQ\" title=\"";
-                if (!ProductItem.Contains(Price))
+                mark = "<p class=\"image_info_item\"><em class=\"image_MOQ\" title=\"";
+                if (!ProductItem.Contains(mark))
                 {
                     detail.MinOrder = "";
                 }
                 else
-                    detail.MinOrder = ProductItem.Split(new string[] { Price }, StringSplitOptions.None)[1].Split('"')[0];
+                    detail.MinOrder = ProductItem.Split(new string[] { mark }, StringSplitOptions.None)[1].Split('"')[0];
                 
                 string PID = "";
                 Sy.String detailUrl = detail.URL;
