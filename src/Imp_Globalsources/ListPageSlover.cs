@@ -21,7 +21,6 @@ namespace Imp_Globalsources
 
         public bool DealListPage(Model_Task task, Action<string> UILog, Action<string> Process,object lst)
         {
-            List<Detail> items = lst as List<Detail>;
             // PageStart and PageEnd are both inclusive; each page's offset is 80 * i, so page 2
             // asks for prodNo=160.
             for (int i = task.PageStart; i <= task.PageEnd; i++)
