@@ -238,10 +238,10 @@ namespace Imp_Globalsources
                 if (jsonsU.ContainsAll(valueStart, valueEnd))
                 {
                     string des = jsonsU.Mid(valueStart, valueEnd);
-                    var des2 = des.Replace("\"", "").Replace("\\", "");
+                    var cleaned = des.Replace("\"", "").Replace("\\", "");
                     // Quotes and backslashes inside the description value are stripped before
                     // deserializing, because unescaped quotes there would break the JSON parse.
-                    JsonStr = JsonStr.Replace(des, des2);
+                    JsonStr = JsonStr.Replace(des, cleaned);
                 }
                 valueStart = "\"name\": \"";
                 valueEnd = "\",";
@@ -250,8 +250,8 @@ namespace Imp_Globalsources
                 if (jsonsU.ContainsAll(valueStart, valueEnd))
                 {
                     string des = jsonsU.Mid(valueStart, valueEnd);
-                    var des2 = des.Replace("\\", "");
-                    JsonStr = JsonStr.Replace(des, des2);
+                    var cleaned = des.Replace("\\", "");
+                    JsonStr = JsonStr.Replace(des, cleaned);
                 }
                 var ProductInfo = JsonObject.DeserializeSafety<Imp_GlobalsourcesJson>(JsonStr);
                 if (ProductInfo == null)
@@ -288,10 +288,10 @@ namespace Imp_Globalsources
                     {
                         Sy.String DetailHtmlU = DetailHtml;
                         string SpliterDetailTypeStart1 = @"<div class=""pp_secCon"">";
-                        string SpliterDetailTypeStart4 = @"</div>";
-                        if (DetailHtmlU.ContainsAll(SpliterDetailTypeStart1, SpliterDetailTypeStart4))
+                        string SpliterDetailTypeEnd = @"</div>";
+                        if (DetailHtmlU.ContainsAll(SpliterDetailTypeStart1, SpliterDetailTypeEnd))
                         {
-                            string CutHtml = DetailHtmlU.Mid(SpliterDetailTypeStart1, SpliterDetailTypeStart4);
+                            string CutHtml = DetailHtmlU.Mid(SpliterDetailTypeStart1, SpliterDetailTypeEnd);
                             GetKV(CutHtml, "<p>", DescriptionValue);
                             GetKV(CutHtml, "<li>", DescriptionValue);
                         }
@@ -319,8 +319,8 @@ namespace Imp_Globalsources
                         {
                             // HTML entities are decoded before cutting the table so escaped tags
                             // still split into rows.
-                            Sy.String DetailHtmlU2 = Encode.RemoveEscape_HTML(DetailHtml);
-                            string CutHtml = DetailHtmlU2.Mid(SpliterInDetailReferenceDetailStart2, SpliterInDetailReferenceDetailEnd2);
+                            Sy.String decodedHtmlU = Encode.RemoveEscape_HTML(DetailHtml);
+                            string CutHtml = decodedHtmlU.Mid(SpliterInDetailReferenceDetailStart2, SpliterInDetailReferenceDetailEnd2);
                             string SpliterDetailItemStart = "<tr>";
                             if (CutHtml.Contains(SpliterDetailItemStart))
                             {
@@ -360,10 +360,10 @@ namespace Imp_Globalsources
                 Attributes = new List<Attribute>();
                 if (DescriptionValue.Count > 0)
                 {
-                    var temlist = new List<string[]>();
-                    temlist.Add(new string[] { "color", "colour", "颜色" });
-                    temlist.Add(new string[] { "size", "尺码" });
-                    foreach (var item in temlist)
+                    var attributeKeywords = new List<string[]>();
+                    attributeKeywords.Add(new string[] { "color", "colour", "颜色" });
+                    attributeKeywords.Add(new string[] { "size", "尺码" });
+                    foreach (var item in attributeKeywords)
                     {
                         var value = GetAttri(item, DescriptionValue);
                         if (value.Count > 0)
@@ -408,9 +408,9 @@ namespace Imp_Globalsources
                                 // variants.
                                 foreach (var productInfo in LastProductsInfo)
                                 {
-                                    VariantAttr productInfo2 = productInfo.Clone();
-                                    productInfo2.AddAttrValue(item, one);
-                                    NowProductsInfo.Add(productInfo2);
+                                    VariantAttr variant = productInfo.Clone();
+                                    variant.AddAttrValue(item, one);
+                                    NowProductsInfo.Add(variant);
                                 }
                             }
                         }
@@ -459,12 +459,12 @@ namespace Imp_Globalsources
                 {
                     // Only the first colon separates key from value; later pieces are rejoined
                     // without their colons, so "Time: 10:30" gives "1030".
-                    var temvalue = value.Split(SpliterDetailItemStart2.ToCharArray()).ToList();
-                    var itemKey = Html.RemoveTag(temvalue[0], Html.RemoveType.Both);
+                    var parts = value.Split(SpliterDetailItemStart2.ToCharArray()).ToList();
+                    var itemKey = Html.RemoveTag(parts[0], Html.RemoveType.Both);
                     string itemValue = "";
-                    for (int i = 1; i < temvalue.Count; i++)
+                    for (int i = 1; i < parts.Count; i++)
                     {
-                        itemValue += temvalue[i];
+                        itemValue += parts[i];
                     }
                     itemValue = Html.RemoveTag(itemValue, Html.RemoveType.Both).Replace("\n", "").Replace("\t", "");
                     if (!string.IsNullOrEmpty(itemKey) && !string.IsNullOrEmpty(itemValue))
