@@ -59,8 +59,8 @@ namespace Imp_Globalsources
 
         public PageType GetPageTypeTaskMode(Item item)
         {
-            var _TaskMode = (TaskMode)(item as Item<TaskMode>);
-            switch (_TaskMode)
+            var taskMode = (TaskMode)(item as Item<TaskMode>);
+            switch (taskMode)
             {
                 case TaskMode.StoreMode:
                     return PageType.List;
