@@ -655,9 +655,8 @@ namespace Imp_Jumia
             if (cnt > 0)
                 UILog(string.Format("{0}共采集了{1}个产品", Task.Name, cnt));
         }
-        public bool DealListPage(Model_Task task, Action<string> UILog, Action<string> Process, object obj = null)
+        public bool DealListPage(Model_Task task, Action<string> UILog, Action<string> Process, object lst = null)
         {
-            var lst = obj as List<Detail>;
             for (int i = task.PageStart; i <= task.PageEnd; i++)
             {
                 string _pageNumberParaName = "&page=";
