@@ -365,23 +365,23 @@ namespace Imp_Jumia
             Dictionary<string, string> descriptionKv = new Dictionary<string, string>();
             //in specification
             //<div class="product-description">
-            var mid = "class=\"product-description\"";
-            var end = "<style type=\"text/css\">";
-            if (html_str.ContainsAll(new[] { mid, end }))
+            var descriptionStart = "class=\"product-description\"";
+            var descriptionEnd = "<style type=\"text/css\">";
+            if (html_str.ContainsAll(new[] { descriptionStart, descriptionEnd }))
             {
-                var temp = html_str.Mid(mid, end);
+                var descriptionBlock = html_str.Mid(descriptionStart, descriptionEnd);
 
-                temp = Sy.Text.Encode.RemoveEscape_HTML(temp);
+                descriptionBlock = Sy.Text.Encode.RemoveEscape_HTML(descriptionBlock);
 
-                var spliter = "<div class=\"list -features\">";
-                var spliter2 = "<ul>";
-                if (temp.ContainsAll(new[] { spliter, spliter2 }))
+                var featuresStart = "<div class=\"list -features\">";
+                var listStart = "<ul>";
+                if (descriptionBlock.ContainsAll(new[] { featuresStart, listStart }))
                 {
-                    string body = temp.Mid(spliter2, "</ul>");
-                    var spliter3 = "<li>";
-                    if (body.Contains(spliter3))
+                    string body = descriptionBlock.Mid(listStart, "</ul>");
+                    var itemStart = "<li>";
+                    if (body.Contains(itemStart))
                     {
-                        var arr = body.Split(new[] { spliter3 }, StringSplitOptions.None);
+                        var arr = body.Split(new[] { itemStart }, StringSplitOptions.None);
                         // Index 0 holds the text before the first <li>, so only the items
                         // themselves are read.
                         for (int i = 1; i < arr.Length; i++)
@@ -418,10 +418,10 @@ namespace Imp_Jumia
 
                 //in description
                 //<div class="osh-col -head">MAIn FEATURE</div>
-                var spliter4 = "<div class=\"osh-col -head\">";
-                if (html.Contains(spliter4))
+                var headCellStart = "<div class=\"osh-col -head\">";
+                if (html.Contains(headCellStart))
                 {
-                    var arr = html.Split(new[] { spliter4 }, StringSplitOptions.None);
+                    var arr = html.Split(new[] { headCellStart }, StringSplitOptions.None);
                     for (int i = 1; i < arr.Length; i++)
                     {
                         var row = arr[i];
@@ -429,12 +429,12 @@ namespace Imp_Jumia
                         // plain cell becomes the value.
                         var headContent = row.Split(new[] { "</div>" }, StringSplitOptions.None)[0];
                         //<div class="osh-col ">Power bank – 30 000 mAh</div>
-                        var spliter5 = "<div class=\"osh-col \">";
-                        var spliter6 = "</div>";
-                        if (arr[i].Contains(spliter5))
+                        var valueCellStart = "<div class=\"osh-col \">";
+                        var divEnd = "</div>";
+                        if (arr[i].Contains(valueCellStart))
                         {
                             Sy.String rowText = arr[i];
-                            string valueContent = rowText.Mid(spliter5, spliter6);
+                            string valueContent = rowText.Mid(valueCellStart, divEnd);
                             if (!descriptionKv.Keys.Contains(headContent))
                             {
                                 descriptionKv.Add(headContent, valueContent);
@@ -472,8 +472,8 @@ namespace Imp_Jumia
                     {
                         var Att_spliter2 = ">";
                         var Att_spliter3 = "<";
-                        Sy.String temp = Att_Arr[i];
-                        Att_List.Add(temp.Mid(Att_spliter2, Att_spliter3));
+                        Sy.String sizeEntry = Att_Arr[i];
+                        Att_List.Add(sizeEntry.Mid(Att_spliter2, Att_spliter3));
                     }
                     // There is always a single attribute here, so its index is 0.
                     Attributes.Add(new Inf_Collecting.Attribute(Attributes.Count, Att_name, Att_List.ToArray()));
@@ -510,12 +510,12 @@ namespace Imp_Jumia
                     {
                         // The link runs up to the closing quote, and any query string is removed
                         // so the same image is not stored under different URLs.
-                        string real = arr[i].Split('\"')[0];
-                        if (real.Contains("?"))
+                        string imageUrl = arr[i].Split('\"')[0];
+                        if (imageUrl.Contains("?"))
                         {
-                            real = real.Split('?')[0];
+                            imageUrl = imageUrl.Split('?')[0];
                         }
-                        container.Add(real);
+                        container.Add(imageUrl);
                     }
                 }
             }
@@ -583,11 +583,11 @@ namespace Imp_Jumia
                 {
                     // The tracking data is cut at the first ';' before the category key is
                     // searched for.
-                    var cate = html_str.Mid(cspliter, ";");
+                    var trackingData = html_str.Mid(cspliter, ";");
                     var c_spliter = "\"category\":\"";
-                    if (cate.Contains(c_spliter))
+                    if (trackingData.Contains(c_spliter))
                     {
-                        CategoryDetail = cate.Mid(c_spliter, "\"").Replace("/", ">");
+                        CategoryDetail = trackingData.Mid(c_spliter, "\"").Replace("/", ">");
                         // '/' separators are normalised to '>', and Category is the deepest
                         // segment. For "Home & Office > Office" it is " Office".
                         if (CategoryDetail.Contains('>')) Category = CategoryDetail.Split('>').Last();
@@ -610,14 +610,14 @@ namespace Imp_Jumia
         }
         private string GetDescriptionText(string html)
         {
-            var spliter = "<div class=\"product-description\">";
-            var spliter2= "<div class=\"list -features\">";
+            var descriptionStart = "<div class=\"product-description\">";
+            var featuresStart= "<div class=\"list -features\">";
             Sy.String result= "";
             Sy.String html_str= html;
 
-            if (html_str.ContainsAll(new[] { spliter, spliter2 }))
+            if (html_str.ContainsAll(new[] { descriptionStart, featuresStart }))
             {
-                result = html_str.Mid(spliter,spliter2);
+                result = html_str.Mid(descriptionStart,featuresStart);
                 if (result.Contains("<img"))
                 {
                     // The text is cut before the first image, so only the leading prose is kept.
@@ -733,15 +733,15 @@ namespace Imp_Jumia
 
             var unitStr = "";
 
-            Sy.String temp = Html;
+            Sy.String htmlText = Html;
             if (Html.Contains(unitSpliter1))
             {
-                unitStr = temp.Mid(unitSpliter1, "</span>");
+                unitStr = htmlText.Mid(unitSpliter1, "</span>");
                 unitStr = Sy.Text.Encode.RemoveEscape_HTML(unitStr);
             }
             else if (Html.Contains(unitSpliter2))
             {
-                unitStr = temp.Mid(unitSpliter2, "</span>");
+                unitStr = htmlText.Mid(unitSpliter2, "</span>");
                 unitStr = Sy.Text.Encode.RemoveEscape_HTML(unitStr);
             }
 
