@@ -31,10 +31,8 @@ namespace Imp_Lightinthebox
         /// Walks PageStart..PageEnd inclusive; stops at the first empty page and returns false,
         /// keeping products already stored from earlier pages.
         /// </summary>
-        public bool DealListPage(Model_Task task, System.Action<string> UILog, System.Action<string> Process, object obj)
+        public bool DealListPage(Model_Task task, System.Action<string> UILog, System.Action<string> Process, object lst)
         {
-            List<Detail> lstV = obj as List<Detail>;
-
             for (int i = task.PageStart; i <= task.PageEnd; i++)
             {
                 // Both rewrites start from the untouched task URL each pass, so only one "&page="
