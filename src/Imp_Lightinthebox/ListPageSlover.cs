@@ -26,7 +26,7 @@ namespace Imp_Lightinthebox
         /// becomes "/c/x?a=1", so the page number can be appended afresh.
         /// </summary>
         readonly Regex ReplaceUrlPage = new Regex(@"(/\d{1,4}\.html)?\?");
-        readonly Regex ReplaceUrlPageE = new Regex(@"&page=\d{1,4}");
+        readonly Regex RemovePageParam = new Regex(@"&page=\d{1,4}");
         /// <summary>
         /// Walks PageStart..PageEnd inclusive; stops at the first empty page and returns false,
         /// keeping products already stored from earlier pages.
@@ -38,7 +38,7 @@ namespace Imp_Lightinthebox
                 // Both rewrites start from the untouched task URL each pass, so only one "&page="
                 // ever ends up in the request ("?page=" for a URL without a query).
                 var IsUrl = ReplaceUrlPage.Replace(task.IsUrl, "?");
-                IsUrl = ReplaceUrlPageE.Replace(IsUrl, "") + string.Format(IsUrl.Contains("?") ? "&page={0}" : "?page={0}", i);
+                IsUrl = RemovePageParam.Replace(IsUrl, "") + string.Format(IsUrl.Contains("?") ? "&page={0}" : "?page={0}", i);
                 // Safe point lets the multithreaded runner pause or cancel between page fetches.
                 Sy.Threading.MultiThread.SetSafePoint();
                 var Html = Global_Fun.GetHtml(IsUrl);
@@ -78,22 +78,22 @@ namespace Imp_Lightinthebox
 
             if (!html.Contains(step)) return 0;
 
-            var ary = html.Split(new string[] { step }, System.StringSplitOptions.None);
+            var itemBlocks = html.Split(new string[] { step }, System.StringSplitOptions.None);
             var Lst = new List<INF_Product>();
             // Index 0 is the text before the first item marker, so it is skipped.
-            for (int i = 1; i < ary.Length; i++)
+            for (int i = 1; i < itemBlocks.Length; i++)
             {
-                Lst.Add(GetProductByCutPage(ary[i], UILog));
+                Lst.Add(GetProductByCutPage(itemBlocks[i], UILog));
             }
 
             string ajax = "data-parameter";
             string ajaxline = "\" >";
             if (html.Contains(ajax) && html.Contains(ajaxline))
             {
-                String str = html;
+                String htmlText = html;
                 // The quoted value of data-parameter is appended as query string to the ajax
                 // endpoint that returns the lazily loaded items.
-                string ajaxUrl = Sy.Text.Encode.RemoveEscape_HTML(str.Mid(ajax, ajaxline));
+                string ajaxUrl = Sy.Text.Encode.RemoveEscape_HTML(htmlText.Mid(ajax, ajaxline));
                 if (ajaxUrl.Contains('"'))
                 {
                     ajaxUrl = ajaxUrl.Split('"')[1];
@@ -135,11 +135,11 @@ namespace Imp_Lightinthebox
             if (!ProductItem.Contains(urlStep)) pItem.URL = ""; else pItem.URL = ProductItem.Split(new string[] { urlStep }, System.StringSplitOptions.None)[1].Split('"')[0];
 
             string pid = "";
-            String str = pItem.URL;
+            String url = pItem.URL;
             // The id is the text between "_p" and ".html"; it is used only for the log line.
-            if (str.ContainsAll("_p", ".html"))
+            if (url.ContainsAll("_p", ".html"))
             {
-                pid = str.Mid("_p", ".html");
+                pid = url.Mid("_p", ".html");
             }
             string titleStep = "title=\"";
             if (!ProductItem.Contains(titleStep)) pItem.Title = ""; else pItem.Title = ProductItem.Split(new string[] { titleStep }, System.StringSplitOptions.None)[1].Split('"')[0];
@@ -169,10 +169,10 @@ namespace Imp_Lightinthebox
                 pItem.Price = item.products_price ?? "";
                 Lst.Add(pItem);
                 string pid = "";
-                String str = pItem.URL;
-                if (str.ContainsAll("_p", ".html"))
+                String url = pItem.URL;
+                if (url.ContainsAll("_p", ".html"))
                 {
-                    pid = str.Mid("_p", ".html");
+                    pid = url.Mid("_p", ".html");
                 }
                 UILog("新增商品：PID=" + pid);
             }
