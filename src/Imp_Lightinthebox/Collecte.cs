@@ -110,8 +110,8 @@ namespace Imp_Lightinthebox
         /// </summary>
         public PageType GetPageTypeTaskMode(Sy.Enum.Item item)
         {
-            var tm = (Inf_Lightinthebox.TaskMode)(item as Sy.Enum.Item<Inf_Lightinthebox.TaskMode>);
-            switch (tm)
+            var mode = (Inf_Lightinthebox.TaskMode)(item as Sy.Enum.Item<Inf_Lightinthebox.TaskMode>);
+            switch (mode)
             {
                 case Inf_Lightinthebox.TaskMode.按分类采集:
                     return PageType.List;

@@ -96,14 +96,14 @@ namespace Imp_Lightinthebox
             {
                 // Both the check and the search use the lowercased copy, so an upper-case "_P" or
                 // ".HTM" is found too.
-                Sy.String oPId = DetailUrl.ToLower();
+                Sy.String lowerUrl = DetailUrl.ToLower();
                 string PidStart = "_p";
                 string PidEnd = ".htm";
-                if (oPId.Contains(PidStart) && oPId.Contains(PidEnd))
+                if (lowerUrl.Contains(PidStart) && lowerUrl.Contains(PidEnd))
                 {
                     // Takes the text between "_p" and ".htm", e.g. ".../dress_p123456.htm" gives
                     // "123456".
-                    return oPId.Mid(PidStart, PidEnd);
+                    return lowerUrl.Mid(PidStart, PidEnd);
                 }
                 else
                     return "NotFound";
@@ -404,22 +404,22 @@ namespace Imp_Lightinthebox
                 string ikey_End = "</th>";
                 string spliterValue_Start = "target=\"_blank\">", spliterValue_End = "</a>";
 
-                string FirstTxt = html.Mid(mtable_class_Start, mtable_class_End);
-                if (FirstTxt.Contains(ivalue_Start))
+                string specTable = html.Mid(mtable_class_Start, mtable_class_End);
+                if (specTable.Contains(ivalue_Start))
                 {
                     // Each table row becomes one chunk; header cells with or without the
                     // strong-title class are both accepted.
-                    List<string> LstDesByLi = FirstTxt.Split(new string[] { ivalue_Start }, StringSplitOptions.None).ToList();
+                    List<string> LstDesByLi = specTable.Split(new string[] { ivalue_Start }, StringSplitOptions.None).ToList();
                     foreach (string item in LstDesByLi)
                     {
-                        Sy.String ldi = item;
-                        if (ldi.Contains(ikey_Start) && ldi.Contains(ikey_End))
+                        Sy.String row = item;
+                        if (row.Contains(ikey_Start) && row.Contains(ikey_End))
                         {
-                            GetDescription(ldi, ikey_Start, ikey_End, spliterValue_Start, spliterValue_End, dicToDescription);
+                            GetDescription(row, ikey_Start, ikey_End, spliterValue_Start, spliterValue_End, dicToDescription);
                         }
-                        else if (ldi.Contains(ikey_Start2) && ldi.Contains(ikey_End))
+                        else if (row.Contains(ikey_Start2) && row.Contains(ikey_End))
                         {
-                            GetDescription(ldi, ikey_Start2, ikey_End, spliterValue_Start, spliterValue_End, dicToDescription);
+                            GetDescription(row, ikey_Start2, ikey_End, spliterValue_Start, spliterValue_End, dicToDescription);
                         }
                     }
                 }   
@@ -467,16 +467,16 @@ namespace Imp_Lightinthebox
                         break;
                     }
 
-                    Sy.String Str = Page.Split(new string[] { formUrl }, StringSplitOptions.None)[1];
+                    Sy.String afterMarker = Page.Split(new string[] { formUrl }, StringSplitOptions.None)[1];
                     string style_Start = "data-normal=\"", style_End = "\"";
                     // The check and Mid both read the text after the marker, so it takes the first
                     // data-normal after that marker.
-                    if (!Str.Contains(style_Start) || !Str.Contains(style_End))
+                    if (!afterMarker.Contains(style_Start) || !afterMarker.Contains(style_End))
                     {
                         dicToImage = null;
                         break;
                     }
-                    dicToImage[keys[di]] = Str.Mid(style_Start, style_End);
+                    dicToImage[keys[di]] = afterMarker.Mid(style_Start, style_End);
                 }
 
             // 格式化图片大小。
@@ -500,7 +500,7 @@ namespace Imp_Lightinthebox
                 // give 6 variants. Each later attribute clones every variant built so far.
                 List<VariantAttr> products = new List<VariantAttr>();
 
-                List<VariantAttr> vectorIcurProduct = new List<VariantAttr>();
+                List<VariantAttr> nextProducts = new List<VariantAttr>();
                 bool bFirst = true;
                 foreach (var att in Attributes)
                 {
@@ -516,7 +516,7 @@ namespace Imp_Lightinthebox
                         // price and the whole attribute list.
                         if (bFirst)
                         {
-                            vectorIcurProduct.Add(
+                            nextProducts.Add(
                                 new VariantAttr(
                                      oProductInfo.id.ToString(),
                                     new List<string> { value },
@@ -534,13 +534,13 @@ namespace Imp_Lightinthebox
                                 // earlier value.
                                 if (imgs != null)
                                     att_copy.Images = imgs;
-                                vectorIcurProduct.Add(att_copy);
+                                nextProducts.Add(att_copy);
                             }
                     }
-                    //vectorIcurProduct过渡合并。
+                    //nextProducts过渡合并。
                     products.Clear();
-                    products.AddRange(vectorIcurProduct);
-                    vectorIcurProduct.Clear();
+                    products.AddRange(nextProducts);
+                    nextProducts.Clear();
                     // An attribute with no values empties products, and every later attribute then
                     // adds nothing.
                     bFirst = false;
@@ -607,14 +607,14 @@ namespace Imp_Lightinthebox
                 // Starts at 1 because part 0 is the text before the first list.
                 for (int i = 1; i <= liPageWithDes.Count - 1; i++)
                 {
-                    Sy.String Str = liPageWithDes[i];
-                    if (Str.Contains(ul_end))
+                    Sy.String listText = liPageWithDes[i];
+                    if (listText.Contains(ul_end))
                     {
                         if (Description_Text.Length > 0)
                         {
                             Description_Text += "\r\n";
                         }
-                        Description_Text += Sy.Text.Html.RemoveTag(Str.Split(ul_end)[0]);
+                        Description_Text += Sy.Text.Html.RemoveTag(listText.Split(ul_end)[0]);
                     }
                 }
             }
