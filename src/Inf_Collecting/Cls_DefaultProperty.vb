@@ -279,7 +279,7 @@ Public Class Cls_DefaultProperty
                 For Each item In UnitLst
                     Dim Desc = item.GetDescription
                     If Desc IsNot Nothing AndAlso Desc.Length > 0 Then
-                        If Price.Contains(Desc.ToString) Then
+                        If Price.Contains(Desc) Then
                             Return item.Value
                         End If
                     End If
