@@ -26,16 +26,16 @@ Public Class CanExportExcel
         For Each Interfac In Type.GetInterfaces
             lst.AddRange(Interfac.GetProperties)
         Next
-        Dim r As New List(Of CanExportExcel)
+        Dim labels As New List(Of CanExportExcel)
         For Each item In lst
             Dim attr = item.GetCustomAttribute(Of CanExportExcel)()
             If attr IsNot Nothing Then
                 ' Tag records which property carries the label, so export code can read the value
                 ' through it.
                 attr.Tag = item
-                r.Add(attr)
+                labels.Add(attr)
             End If
         Next
-        Return r.ToArray
+        Return labels.ToArray
     End Function
 End Class

@@ -133,11 +133,11 @@ Public Class Cls_DefaultProperty
                                                                      End If
                                                                  End Function
             If model.Products IsNot Nothing Then
-                For Each Att In model.Products
-                    Dim img = Att.Images
-                    If img IsNot Nothing Then
+                For Each product In model.Products
+                    Dim images = product.Images
+                    If images IsNot Nothing Then
                         IsMainImage = True
-                        lst.AddRange(img.ConvertAll(ConvertFunc))
+                        lst.AddRange(images.ConvertAll(ConvertFunc))
                     End If
                 Next
             End If
@@ -162,10 +162,10 @@ Public Class Cls_DefaultProperty
             ' duplicates are kept.
             Dim lst As New List(Of String)
             If model.Products IsNot Nothing Then
-                For Each Att In model.Products
-                    Dim img = Att.Images
-                    If img IsNot Nothing Then
-                        lst.AddRange(img)
+                For Each product In model.Products
+                    Dim images = product.Images
+                    If images IsNot Nothing Then
+                        lst.AddRange(images)
                     End If
                 Next
             End If
@@ -188,11 +188,11 @@ Public Class Cls_DefaultProperty
         End Get
     End Property
     Public Function GetImageName(model As INF_Detail_Property, uRL As String) As String
-        Dim tmpimagePath = IO.Path.GetFileName(uRL)
+        Dim fileName = IO.Path.GetFileName(uRL)
         Dim ext As String = "jpg"
-        If tmpimagePath.Contains(".") Then
-            Dim s() = Split(tmpimagePath, ".")
-            ext = s(s.Length - 1)
+        If fileName.Contains(".") Then
+            Dim parts() = Split(fileName, ".")
+            ext = parts(parts.Length - 1)
         End If
         Return Sy.Security.MD5.Encrypt(uRL) & "." & ext
     End Function
@@ -262,11 +262,11 @@ Public Class Cls_DefaultProperty
         Return GetUnit(Inf.Price)
     End Function
     Public Function GetUnit(Price As String) As UnitEnum
-        Dim r As UnitEnum
+        Dim parsed As UnitEnum
         ' The exact enum name is tried first. Enum.TryParse also accepts numeric text, so "3" maps
         ' to value 3 even when no member has it.
-        If [Enum].TryParse(Price, r) Then
-            Return r
+        If [Enum].TryParse(Price, parsed) Then
+            Return parsed
         Else
             If Price IsNot Nothing AndAlso Price.Trim.Length > 0 Then
                 ' Next comes the first enum name found anywhere in the text, then the first

@@ -128,12 +128,12 @@ Public Class VariantAttr
         ' MemberwiseClone shares Images and the other references; only Value and IDS are copied
         ' into new lists, and neither may be Nothing.
         Dim vattr = DirectCast(Me.MemberwiseClone, VariantAttr)
-        Dim newlst As New List(Of String)
-        newlst.AddRange(Value)
-        vattr.Value = newlst
-        Dim newlst1 As New List(Of Integer)
-        newlst1.AddRange(IDS)
-        vattr.IDS = newlst1
+        Dim values As New List(Of String)
+        values.AddRange(Value)
+        vattr.Value = values
+        Dim idList As New List(Of Integer)
+        idList.AddRange(IDS)
+        vattr.IDS = idList
         Return vattr
     End Function
 
