@@ -240,26 +240,26 @@ Public Class Cls_DefaultProperty
         End Get
     End Property
 
-    ReadOnly Property PriceValue(Str As List(Of String)) As String
+    ReadOnly Property PriceValue(texts As List(Of String)) As String
         Get
             ' Join separates items with a space, so the list is searched as one string.
-            Return PriceValue(Join(Str.ToArray))
+            Return PriceValue(Join(texts.ToArray))
         End Get
     End Property
-    ReadOnly Property PriceValue(Str As String) As String
+    ReadOnly Property PriceValue(text As String) As String
         Get
             ' Returns "" when no digit or dot appears; Nothing makes Match throw.
-            Return ValReg.Match(Str).Value.Replace(",", "")
+            Return ValReg.Match(text).Value.Replace(",", "")
         End Get
     End Property
 
     Public ReadOnly UnitLst As List(Of Sy.Enum.Item(Of UnitEnum)) = Sy.Enum.GetItems(Of UnitEnum)().ToList
-    Public Function GetUnit(Strs As List(Of String)) As UnitEnum
-        Return GetUnit(Join(Strs.ToArray))
+    Public Function GetUnit(texts As List(Of String)) As UnitEnum
+        Return GetUnit(Join(texts.ToArray))
     End Function
 
-    Public Function GetUnit(Inf As INF_Detail_Property) As UnitEnum
-        Return GetUnit(Inf.Price)
+    Public Function GetUnit(model As INF_Detail_Property) As UnitEnum
+        Return GetUnit(model.Price)
     End Function
     Public Function GetUnit(Price As String) As UnitEnum
         Dim parsed As UnitEnum
