@@ -15,20 +15,20 @@ Public Class Frm_Main
         Dim args = Environment.GetCommandLineArgs()
 
         ConfigPath = Path.Combine(CurPath, "uping")
-        Dim argTemp As String
+        Dim settingText As String
         ' Exactly one argument means a caller passed the settings, and saving them to "uping" lets
         ' a later run with no arguments reuse them. Any other argument count reads the saved file
         ' instead.
         If args.Length = 2 Then
             Log.Invoke("Caller")
-            argTemp = args(1)
+            settingText = args(1)
             Log.Invoke("Write Config")
-            File.WriteAllText(ConfigPath, argTemp, Encoding.UTF8)
+            File.WriteAllText(ConfigPath, settingText, Encoding.UTF8)
         Else
             Log.Invoke("Jumper")
             If IO.File.Exists(ConfigPath) Then
                 Log.Invoke("Read Config")
-                argTemp = File.ReadAllText(ConfigPath, Encoding.UTF8)
+                settingText = File.ReadAllText(ConfigPath, Encoding.UTF8)
             Else
                 ' Nothing was passed and nothing was saved, so the process ends before the window
                 ' is shown.
@@ -37,16 +37,16 @@ Public Class Frm_Main
             End If
         End If
 
-        Log.Invoke($"ArgTemp:{argTemp}")
+        Log.Invoke($"ArgTemp:{settingText}")
 
-        If argTemp.Contains("|") Then
-            Dim argDetailTemp = argTemp.Split("|"c)
+        If settingText.Contains("|") Then
+            Dim fields = settingText.Split("|"c)
             ' The expected form is server|folder|program, e.g. "host|dir|app.exe". Any other field
             ' count ends the process.
-            If argDetailTemp.Length = 3 Then
-                Server = argDetailTemp(0)
-                ServerDic = argDetailTemp(1)
-                ExeName = argDetailTemp(2)
+            If fields.Length = 3 Then
+                Server = fields(0)
+                ServerDic = fields(1)
+                ExeName = fields(2)
                 Dim exe As String = Path.GetFileName(ExeName)
                 Text = $"{exe.Before(".")} Updating"
 

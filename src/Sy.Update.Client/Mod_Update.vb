@@ -215,14 +215,14 @@ Module Mod_Update
                                                  Dim MyDowned As Integer = Deploied
                                                  Dim ServerByte() As Byte = DownLoadFile(FileData, Sub(CurLen As Integer)
                                                                                                        Dim CurTime As Long = Environment.TickCount
-                                                                                                       Dim Current_Time As Long = CurTime - Last_Time
+                                                                                                       Dim Elapsed_Time As Long = CurTime - Last_Time
                                                                                                        Last_Size += CurLen
-                                                                                                       If Current_Time > 1000 Then
-                                                                                                           UIDown.ShowData.Speed.Value = $"{GetByteSize2String(Last_Size / Current_Time * 1000)}/S"
+                                                                                                       If Elapsed_Time > 1000 Then
+                                                                                                           UIDown.ShowData.Speed.Value = $"{GetByteSize2String(Last_Size / Elapsed_Time * 1000)}/S"
                                                                                                            Last_Size = 0
                                                                                                            Last_Time = CurTime
                                                                                                        ElseIf Is_First_Time Then
-                                                                                                           UIDown.ShowData.Speed.Value = $"{GetByteSize2String(CurLen / Current_Time * 1000)}/S"
+                                                                                                           UIDown.ShowData.Speed.Value = $"{GetByteSize2String(CurLen / Elapsed_Time * 1000)}/S"
                                                                                                            Is_First_Time = False
                                                                                                        End If
                                                                                                        MyDowned += CurLen
@@ -504,8 +504,8 @@ Module Mod_Update
                                                  Nothing,
                                                  Nothing,
                                                  Nothing,
-                                                 Function(R As HttpWebResponse, ResponseStream As IO.Stream) As String
-                                                     Dim MaxLen As Long = R.ContentLength
+                                                 Function(Response As HttpWebResponse, ResponseStream As IO.Stream) As String
+                                                     Dim MaxLen As Long = Response.ContentLength
                                                      If MaxLen = -1 Then
                                                          Return ""
                                                      End If
