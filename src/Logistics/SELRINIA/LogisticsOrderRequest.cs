@@ -14,7 +14,6 @@ namespace Logistics.SELRINIA
             IOrderInfo iOrderInfo = sendParameter.iOrderInfo;
             IOrderProduct[] orderProducts = sendParameter.orderProducts;
             IUIParameter iUIParameter = sendParameter.ext;
-            string Parameter = sendParameter.Parameter;
             LogSub Log = sendParameter.Log;
 
             // The UI parameter must be an ExtParameter; any other type makes ext null and the
@@ -74,10 +73,7 @@ namespace Logistics.SELRINIA
                 return string.Empty;
             }
 
-            string orderCode = addOrderResponse.orderCode;
-            string trackingNumber = addOrderResponse.trackingNumber;
-            string customerOrderNo = addOrderResponse.customerOrderNo;
-            return orderCode;
+            return addOrderResponse.orderCode;
         }
 
         public Control GetUI()
