@@ -13,12 +13,11 @@ namespace Logistics.SELRINIA
             ISenderInfo iSenderInfo = sendParameter.iSenderInfo;
             IOrderInfo iOrderInfo = sendParameter.iOrderInfo;
             IOrderProduct[] orderProducts = sendParameter.orderProducts;
-            IUIParameter iUIParameter = sendParameter.ext;
             LogSub Log = sendParameter.Log;
 
             // The UI parameter must be an ExtParameter; any other type makes ext null and the
             // goods fields below throw a NullReferenceException.
-            ExtParameter ext = iUIParameter as ExtParameter;
+            ExtParameter ext = sendParameter.ext as ExtParameter;
             addOrderRequestInfoArray addOrderRequestInfoArray = new addOrderRequestInfoArray();
             addOrderRequestInfoArray.shipperName = iSenderInfo.Name;
             addOrderRequestInfoArray.shipperEmail = iSenderInfo.Mail;
