@@ -59,11 +59,11 @@ namespace Logistics.SELRINIA
             wsheader.userId = "";
             wsheader.appKey = "";
             wsheader.token = "";
-            var wsmetod = new addOrderRequest(wsheader, addOrderRequestInfoArray);
+            var request = new addOrderRequest(wsheader, addOrderRequestInfoArray);
 
             // A new client is created for each call and never closed or disposed here.
-            ShipRate httpUrlClient = new ShipRateClient("SELRINIA");
-            addOrderResponse addOrderResponse = httpUrlClient.addOrder(wsmetod);
+            ShipRate client = new ShipRateClient("SELRINIA");
+            addOrderResponse addOrderResponse = client.addOrder(request);
             // An order counts as booked only when the carrier reports "Y"; otherwise callers get an
             // empty string instead of an order code, and the carrier's reason goes to the log.
             if (addOrderResponse.orderActionStatus!="Y")
@@ -90,10 +90,10 @@ namespace Logistics.SELRINIA
             wsheader.userId = "";
             wsheader.appKey = "";
             wsheader.token = "";
-            var wsmetod = new getOrdersRequest(wsheader, getOrdersRequestInfoArray);
+            var request = new getOrdersRequest(wsheader, getOrdersRequestInfoArray);
 
-            ShipRate httpUrlClient = new ShipRateClient("SELRINIA");
-            getOrdersResponse getOrdersResponse = httpUrlClient.getOrders(wsmetod);
+            ShipRate client = new ShipRateClient("SELRINIA");
+            getOrdersResponse getOrdersResponse = client.getOrders(request);
 
             return getOrdersResponse.message;
         }
