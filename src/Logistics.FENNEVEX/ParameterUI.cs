@@ -49,14 +49,14 @@ namespace Logistics.FENNEVEX
             int length = labels.Length;
             // Six 21-pixel rows and seven equal gaps share the height: at 166 pixels, (166 - 126)
             // / 7 = 5. Below 126 the gap goes negative.
-            int size = (Height - 21 * length) / (length + 1);
+            int gap = (Height - 21 * length) / (length + 1);
 
             for (int i = 0; i < length; i++)
             {
                 var lab = labels[i];
                 var txt = txtboxes[i];
 
-                int top = (i + 1) * size + 21 * i;
+                int top = (i + 1) * gap + 21 * i;
                 // Offset 3 centres 12-pixel label text beside the 21-pixel box.
                 lab.Top = top + 3;
                 txt.Top = top;
