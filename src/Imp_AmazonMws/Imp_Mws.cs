@@ -312,7 +312,7 @@ namespace Imp_Amazon
                 OperationType = "Update",
                 Product = new Message.Cls_Product()
             };
-            CodeType ProduceCodeType = 0;
+            CodeType ProduceCodeType = CodeType.NullType;
             string ProduceCode = "";
             string sku = "";
             // Base product: its own SKU and its own UPC or EAN.
