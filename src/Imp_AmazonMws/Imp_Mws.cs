@@ -497,10 +497,10 @@ namespace Imp_Amazon
                     xml = xml.Replace(ProType1, "").Replace(ProType2, "");
                     string VariationTheme1 = "<VariationTheme>";
                     string VariationTheme2 = "</VariationTheme>";
-                    Sy.String XmlText = (Sy.String)xml;
+                    Sy.String XmlText = xml;
                     if (XmlText.ContainsAll(new string[] { VariationTheme1, VariationTheme2 }))
                     {
-                        string VariationTheme = (string)XmlText.Mid(VariationTheme1, VariationTheme2);
+                        string VariationTheme = XmlText.Mid(VariationTheme1, VariationTheme2);
                         xml = xml.Replace(VariationTheme1 + VariationTheme + VariationTheme2, "");
                         xml = xml.Replace("</VariationData>", VariationTheme1 + VariationTheme + VariationTheme2 + "</VariationData>");
                     }
@@ -512,7 +512,7 @@ namespace Imp_Amazon
                 // joined again, so that tag is restored only between pieces.
                 if (ProdataData == "Jewelry" || ProdataData == "HomeImprovement" || ProdataData == "Wireless" || ProdataData == "ToysBaby")
                 {
-                    Sy.String XmlText = (Sy.String)xml;
+                    Sy.String XmlText = xml;
                     string Message = "<Message>";
                     if (XmlText.Contains(Message))
                     {
@@ -525,7 +525,7 @@ namespace Imp_Amazon
                             string VariationTheme2 = "</VariationData>";
                             if (Piece.ContainsAll(new string[] { VariationTheme1, VariationTheme2 }))
                             {
-                                string VariationTheme = (string)Piece.Mid(VariationTheme1, VariationTheme2);
+                                string VariationTheme = Piece.Mid(VariationTheme1, VariationTheme2);
                                 if (!string.IsNullOrEmpty(VariationTheme.Trim()))
                                 {
                                     Piece = Piece.Replace(VariationTheme, "");
@@ -542,7 +542,7 @@ namespace Imp_Amazon
                                 }
                             }
                             if (Msg.Length > 0) Msg += "<Message>";
-                            Msg += (string)Piece;
+                            Msg += Piece;
                         }
                         xml = Msg;
                     }
@@ -620,7 +620,7 @@ namespace Imp_Amazon
             else if (Up.Product.Products != null && Up.Product.Products.Count > 0 && ProductData == "Home")
                 pd.Parentage = ParentTag;
             //AttrName "color", "colour", "颜色", "size", "dimension", "尺码", "尺寸"
-            Sy.String Attr = (Sy.String)Up.Product.AllAttributeText.ToLower();
+            Sy.String Attr = Up.Product.AllAttributeText.ToLower();
             if (Attr.ContainsOne(new string[] { "color", "colour", "颜色" }) && Attr.ContainsOne(new string[] { "size", "尺寸", "尺码" }))
             {
                 if (ProductData == "Clothing")
@@ -707,7 +707,7 @@ namespace Imp_Amazon
             #region 小家电
             // Lighting runs after the generic theme and overrides it. LightBulbs children get
             // Wattage set from Values.
-            if (ProductData == "Lighting" && !string.IsNullOrEmpty((string)Attr))
+            if (ProductData == "Lighting" && !string.IsNullOrEmpty(Attr))
             {
                 if (ProductType == "LightsAndFixtures")
                 {
@@ -1165,12 +1165,12 @@ namespace Imp_Amazon
         public string GetOrderUrl(OrderParameter OP, string Asin)
         {
             var Action = "GetMatchingProduct";
-            Sy.String Gethtml = (Sy.String)MWS.Gethtml(OP, Action, null, Asin, "", "", "");
+            Sy.String Gethtml = MWS.Gethtml(OP, Action, null, Asin, "", "", "");
             string _start = "<ns2:URL>";
             string _end = "</ns2:URL>";
             if (Gethtml.Contains(_start) && Gethtml.Contains(_end))
             {
-                return (string)Gethtml.Mid(_start, _end);
+                return Gethtml.Mid(_start, _end);
             }
             else
             {
@@ -1252,12 +1252,12 @@ namespace Imp_Amazon
             var Action = "GetOrder";
             DateTime Now = DateTime.Now;
             OrderParameter _OP = new OrderParameter(DP.Shop, Now, Now, false, null, null);
-            Sy.String Gethtml = (Sy.String)MWS.Gethtml(_OP, Action, DP.AmazonOrderID);
+            Sy.String Gethtml = MWS.Gethtml(_OP, Action, DP.AmazonOrderID);
             string _start = "<OrderStatus>";
             string _end = "</OrderStatus>";
-            if (!string.IsNullOrEmpty((string)Gethtml) && Gethtml.Contains(_start) && Gethtml.Contains(_end))
+            if (!string.IsNullOrEmpty(Gethtml) && Gethtml.Contains(_start) && Gethtml.Contains(_end))
             {
-                return (string)Gethtml.Mid(_start, _end);
+                return Gethtml.Mid(_start, _end);
             }
             else return string.Empty;
         }
