@@ -114,9 +114,9 @@ namespace Imp_Amazon
                 // Serialized with the same ProductData and ProductType as the parent, because
                 // GetXml wraps the generic elements in those category and type element names.
                 string ChildXml = GetXml(ChildInfo, ProductData, ProductType);
-                string _FeedSubmissionId1;
-                INF_Mws.Result result1;
-                result1 = MWS.Upload(ChildXml, "_POST_PRODUCT_DATA_", shop, out _FeedSubmissionId1);
+                string _ChildFeedSubmissionId;
+                INF_Mws.Result ChildResult;
+                ChildResult = MWS.Upload(ChildXml, "_POST_PRODUCT_DATA_", shop, out _ChildFeedSubmissionId);
 
                 // ChildrenSku is filled while GetChildInfo builds the envelope, so it is only
                 // complete once that call has returned.
@@ -124,9 +124,9 @@ namespace Imp_Amazon
                 {
                     HtmlReport.ChildsSku = ChildrenSku;
                 }
-                if (result1.Equals(INF_Mws.Result.UploadBasicProFaile))
+                if (ChildResult.Equals(INF_Mws.Result.UploadBasicProFaile))
                 {
-                    HtmlReport.Childs = new Session(_FeedSubmissionId1, 0);
+                    HtmlReport.Childs = new Session(_ChildFeedSubmissionId, 0);
                     HtmlReport.result = INF_Mws.Result.UploadChildFaile;
                     Up.Report(Sy.Data.JsonObject.Serialize(HtmlReport));
                     Up.Log(HtmlReport.result.GetDescription() ?? "");
@@ -134,8 +134,8 @@ namespace Imp_Amazon
                 }
                 else
                 {
-                    HtmlReport.Childs = new Session(_FeedSubmissionId1, 30);
-                    Up.Log("上传子商品：Successed;FeedSubmissionId:" + _FeedSubmissionId1);
+                    HtmlReport.Childs = new Session(_ChildFeedSubmissionId, 30);
+                    Up.Log("上传子商品：Successed;FeedSubmissionId:" + _ChildFeedSubmissionId);
                 }
             }
             else
