@@ -65,7 +65,7 @@ namespace Imp_Amazon
             }
             #endregion
             // ParentSku is read here, after GetProInfo, because that call is what sets it.
-            Report HtmlReport = new Report()
+            Report UploadReport = new Report()
             {
                 Title = Up.Product.Name,
                 Price = Up.Product.Price.ToString(),
@@ -73,8 +73,8 @@ namespace Imp_Amazon
             };
             INF_ShopInfo Shop = Up.Shop;
             Imp_ShopInfo shop = new Imp_ShopInfo(Shop.MarketPlace, Shop.SellerID, Shop.MwsAuthToken, Shop.MarketPlace.AwsAccessKey, Shop.MarketPlace.SecretKey);
-            HtmlReport.shop = shop;
-            HtmlReport.Time = DateTime.Now;
+            UploadReport.shop = shop;
+            UploadReport.Time = DateTime.Now;
             string xml = GetXml(ProBasic, ProductData, ProductType);
             #region 发送主商品信息
             //发送主商品信息
@@ -84,11 +84,11 @@ namespace Imp_Amazon
             // otherwise.
             if (Result.Equals(INF_Mws.Result.UploadBasicProFaile))
             {
-                HtmlReport.Parent = new Session(_FeedSubmissionId, 0);
-                HtmlReport.result = INF_Mws.Result.UploadParentFaile;
-                Up.Report(Sy.Data.JsonObject.Serialize(HtmlReport));
-                Up.Log(HtmlReport.result.GetDescription() ?? "");
-                return HtmlReport.result;
+                UploadReport.Parent = new Session(_FeedSubmissionId, 0);
+                UploadReport.result = INF_Mws.Result.UploadParentFaile;
+                Up.Report(Sy.Data.JsonObject.Serialize(UploadReport));
+                Up.Log(UploadReport.result.GetDescription() ?? "");
+                return UploadReport.result;
             }
             else
             {
@@ -100,16 +100,16 @@ namespace Imp_Amazon
             {
                 // With children, the parent step is worth 30 and the child step another 30.
                 // Without children, the parent alone gets 60, so the total stays the same.
-                HtmlReport.Parent = new Session(_FeedSubmissionId, 30);
-                HtmlReport.result = INF_Mws.Result.Amazon正在提交产品文件;
+                UploadReport.Parent = new Session(_FeedSubmissionId, 30);
+                UploadReport.result = INF_Mws.Result.Amazon正在提交产品文件;
                 AmazonEnvelope ChildInfo = GetChildInfo(Up, ProductData, ProductType);
                 if (ChildInfo == null)
                 {
-                    HtmlReport.Childs = new Session("", 0);
-                    HtmlReport.result = INF_Mws.Result.UploadChildFaile;
-                    Up.Report(Sy.Data.JsonObject.Serialize(HtmlReport));
-                    Up.Log(HtmlReport.result.GetDescription() ?? "");
-                    return HtmlReport.result;
+                    UploadReport.Childs = new Session("", 0);
+                    UploadReport.result = INF_Mws.Result.UploadChildFaile;
+                    Up.Report(Sy.Data.JsonObject.Serialize(UploadReport));
+                    Up.Log(UploadReport.result.GetDescription() ?? "");
+                    return UploadReport.result;
                 }
                 // Serialized with the same ProductData and ProductType as the parent, because
                 // GetXml wraps the generic elements in those category and type element names.
@@ -122,19 +122,19 @@ namespace Imp_Amazon
                 // complete once that call has returned.
                 if (ChildrenSku != null && ChildrenSku.Count > 0)
                 {
-                    HtmlReport.ChildsSku = ChildrenSku;
+                    UploadReport.ChildsSku = ChildrenSku;
                 }
                 if (ChildResult.Equals(INF_Mws.Result.UploadBasicProFaile))
                 {
-                    HtmlReport.Childs = new Session(_ChildFeedSubmissionId, 0);
-                    HtmlReport.result = INF_Mws.Result.UploadChildFaile;
-                    Up.Report(Sy.Data.JsonObject.Serialize(HtmlReport));
-                    Up.Log(HtmlReport.result.GetDescription() ?? "");
-                    return HtmlReport.result;
+                    UploadReport.Childs = new Session(_ChildFeedSubmissionId, 0);
+                    UploadReport.result = INF_Mws.Result.UploadChildFaile;
+                    Up.Report(Sy.Data.JsonObject.Serialize(UploadReport));
+                    Up.Log(UploadReport.result.GetDescription() ?? "");
+                    return UploadReport.result;
                 }
                 else
                 {
-                    HtmlReport.Childs = new Session(_ChildFeedSubmissionId, 30);
+                    UploadReport.Childs = new Session(_ChildFeedSubmissionId, 30);
                     Up.Log("上传子商品：Successed;FeedSubmissionId:" + _ChildFeedSubmissionId);
                 }
             }
@@ -142,8 +142,8 @@ namespace Imp_Amazon
             {
                 // No children, so no child feed is sent. The parent takes the child step's 30 as
                 // well, giving 60.
-                HtmlReport.Parent = new Session(_FeedSubmissionId, 60);
-                HtmlReport.result = INF_Mws.Result.Amazon正在提交产品文件;
+                UploadReport.Parent = new Session(_FeedSubmissionId, 60);
+                UploadReport.result = INF_Mws.Result.Amazon正在提交产品文件;
             }
             #endregion
             #region 上传价格库存等其他信息
@@ -152,15 +152,15 @@ namespace Imp_Amazon
             INF_Mws.Result UpResult = MWS.Upload(InventoryXml, "_POST_INVENTORY_AVAILABILITY_DATA_", shop, out string _Inventory);
             if (UpResult.Equals(INF_Mws.Result.UploadBasicProFaile))
             {
-                HtmlReport.Inventory = new Session(_Inventory, 0);
-                HtmlReport.result = INF_Mws.Result.OtherInfoInventoryFaile;
-                Up.Report(Sy.Data.JsonObject.Serialize(HtmlReport));
+                UploadReport.Inventory = new Session(_Inventory, 0);
+                UploadReport.result = INF_Mws.Result.OtherInfoInventoryFaile;
+                Up.Report(Sy.Data.JsonObject.Serialize(UploadReport));
                 Up.Log("上传库存：Failed");
                 return INF_Mws.Result.OtherInfoInventoryFaile;
             }
             else
             {
-                HtmlReport.Inventory = new Session(_Inventory, 10);
+                UploadReport.Inventory = new Session(_Inventory, 10);
                 Up.Log("上传库存：Successed;FeedSubmissionId:" + _Inventory);
             }
 
@@ -168,15 +168,15 @@ namespace Imp_Amazon
             INF_Mws.Result PriceResult = MWS.Upload(PriceXml, "_POST_PRODUCT_PRICING_DATA_", shop, out string _PriceId);
             if (PriceResult.Equals(INF_Mws.Result.UploadBasicProFaile))
             {
-                HtmlReport.UpPrice = new Session(_PriceId, 0);
-                HtmlReport.result = INF_Mws.Result.OtherInfoPriceFaile;
-                Up.Report(Sy.Data.JsonObject.Serialize(HtmlReport));
+                UploadReport.UpPrice = new Session(_PriceId, 0);
+                UploadReport.result = INF_Mws.Result.OtherInfoPriceFaile;
+                Up.Report(Sy.Data.JsonObject.Serialize(UploadReport));
                 Up.Log("上传价格：Failed");
                 return INF_Mws.Result.OtherInfoPriceFaile;
             }
             else
             {
-                HtmlReport.UpPrice = new Session(_PriceId, 10);
+                UploadReport.UpPrice = new Session(_PriceId, 10);
                 Up.Log("上传价格：Successed;FeedSubmissionId:" + _PriceId);
             }
 
@@ -188,9 +188,9 @@ namespace Imp_Amazon
                 : MWS.Upload(GetOtherXml(ProPic), "_POST_PRODUCT_IMAGE_DATA_", shop, out _PicId);
             if (PicResult.Equals(INF_Mws.Result.UploadBasicProFaile))
             {
-                HtmlReport.Pics = new Session(_PicId, 0);
-                HtmlReport.result = INF_Mws.Result.OtherInfoPicFaile;
-                Up.Report(Sy.Data.JsonObject.Serialize(HtmlReport));
+                UploadReport.Pics = new Session(_PicId, 0);
+                UploadReport.result = INF_Mws.Result.OtherInfoPicFaile;
+                Up.Report(Sy.Data.JsonObject.Serialize(UploadReport));
                 Up.Log("上传图片：Failed");
                 return INF_Mws.Result.OtherInfoPicFaile;
             }
@@ -198,30 +198,30 @@ namespace Imp_Amazon
             AmazonEnvelope RelationShip = GetProRelationShip(Up, ParentSku, ChildrenSku);
             if (RelationShip == null)
             {
-                HtmlReport.Pics = new Session(_PicId, 20);
+                UploadReport.Pics = new Session(_PicId, 20);
                 Up.Log("上传图片：Successed;FeedSubmissionId:" + _PicId);
-                Up.Report(Sy.Data.JsonObject.Serialize(HtmlReport));
+                Up.Report(Sy.Data.JsonObject.Serialize(UploadReport));
                 return INF_Mws.Result.Successed;
             }
             else
             {
-                HtmlReport.Pics = new Session(_PicId, 10);
+                UploadReport.Pics = new Session(_PicId, 10);
                 Up.Log("上传图片：Successed;FeedSubmissionId:" + _PicId);
             }
             string RelationXml = GetOtherXml(RelationShip);
             INF_Mws.Result RelationResult = MWS.Upload(RelationXml, "_POST_PRODUCT_RELATIONSHIP_DATA_", shop, out string _RelationId);
             if (RelationResult.Equals(INF_Mws.Result.UploadBasicProFaile))
             {
-                HtmlReport.Relation = new Session(_RelationId, 0);
-                HtmlReport.result = INF_Mws.Result.OtherInfoRelationFaile;
-                Up.Report(Sy.Data.JsonObject.Serialize(HtmlReport));
+                UploadReport.Relation = new Session(_RelationId, 0);
+                UploadReport.result = INF_Mws.Result.OtherInfoRelationFaile;
+                Up.Report(Sy.Data.JsonObject.Serialize(UploadReport));
                 Up.Log("上传变体：Failed");
                 return INF_Mws.Result.OtherInfoRelationFaile;
             }
             else
             {
-                HtmlReport.Relation = new Session(_RelationId, 10);
-                Up.Report(Sy.Data.JsonObject.Serialize(HtmlReport));
+                UploadReport.Relation = new Session(_RelationId, 10);
+                Up.Report(Sy.Data.JsonObject.Serialize(UploadReport));
                 Up.Log("上传变体：Successed;FeedSubmissionId:" + _RelationId);
             }
             return INF_Mws.Result.Successed;
