@@ -149,10 +149,10 @@ namespace Imp_Amazon
             #region 上传价格库存等其他信息
             //上传价格库存等其他信息
             string InventoryXml = GetOtherXml(GetProInventory(Up));
-            INF_Mws.Result UpResult = MWS.Upload(InventoryXml, "_POST_INVENTORY_AVAILABILITY_DATA_", shop, out string _Inventory);
-            if (UpResult.Equals(INF_Mws.Result.UploadBasicProFaile))
+            INF_Mws.Result InventoryResult = MWS.Upload(InventoryXml, "_POST_INVENTORY_AVAILABILITY_DATA_", shop, out string _InventoryId);
+            if (InventoryResult.Equals(INF_Mws.Result.UploadBasicProFaile))
             {
-                UploadReport.Inventory = new Session(_Inventory, 0);
+                UploadReport.Inventory = new Session(_InventoryId, 0);
                 UploadReport.result = INF_Mws.Result.OtherInfoInventoryFaile;
                 Up.Report(Sy.Data.JsonObject.Serialize(UploadReport));
                 Up.Log("上传库存：Failed");
@@ -160,8 +160,8 @@ namespace Imp_Amazon
             }
             else
             {
-                UploadReport.Inventory = new Session(_Inventory, 10);
-                Up.Log("上传库存：Successed;FeedSubmissionId:" + _Inventory);
+                UploadReport.Inventory = new Session(_InventoryId, 10);
+                Up.Log("上传库存：Successed;FeedSubmissionId:" + _InventoryId);
             }
 
             string PriceXml = GetOtherXml(GetProPrice(Up));
