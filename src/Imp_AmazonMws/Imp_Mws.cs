@@ -1056,8 +1056,8 @@ namespace Imp_Amazon
             int i = 1;
             foreach (ListOrdersResponse.Cls_ListOrdersResult.Cls_Orders.OrderItem item in Order)
             {
-                GetOrderMessage Allorders = new GetOrderMessage();
-                Allorders.OrderBasic = item;
+                GetOrderMessage orderMessage = new GetOrderMessage();
+                orderMessage.OrderBasic = item;
                 OP.Log(string.Format("正在获取第{0}个订单详细信息...", i));
                 Cls_ListOrderItemsResponse ListOrderItems = GetOrderItem(OP, item.AmazonOrderId);
                 if (ListOrderItems == null)
@@ -1083,12 +1083,12 @@ namespace Imp_Amazon
                         ValidOrderItem.Add(Item);
                     }
                 }
-                Allorders.OrderMessage = ValidOrderItem;
+                orderMessage.OrderMessage = ValidOrderItem;
                 OP.Log(string.Format("正在提交第{0}个订单...", i));
 
                 //调用提交订单信息方法
-                OP.UpLoadServer(Sy.Data.JsonObject.Serialize(Allorders));
-                OP.Log(string.Format("同步第{0}个订单结束！订单号:{1}\r\n", i, Allorders.OrderBasic.AmazonOrderId));
+                OP.UpLoadServer(Sy.Data.JsonObject.Serialize(orderMessage));
+                OP.Log(string.Format("同步第{0}个订单结束！订单号:{1}\r\n", i, orderMessage.OrderBasic.AmazonOrderId));
                 i++;
             }
         }
