@@ -470,14 +470,14 @@ namespace Imp_Amazon
             string EmptyProductType = "<ProductType />";
             if (xml.Contains(EmptyProductType))
                 xml = xml.Replace(EmptyProductType, "<ProductType></ProductType>");
-            string ProdataData1 = "<ProductData>";
-            string ProdataData2 = "</ProductData>";
-            string ProType1 = "<ProductType>";
-            string ProType2 = "</ProductType>";
+            string ProductDataStart = "<ProductData>";
+            string ProductDataEnd = "</ProductData>";
+            string ProductTypeStart = "<ProductType>";
+            string ProductTypeEnd = "</ProductType>";
             // Example with ProdataData "Home": "<ProductData>...</ProductData>" becomes
             // "<ProductData><Home>...</Home></ProductData>".
-            xml = AddProData(xml, ProdataData1, ProdataData);
-            xml = AddProData(xml, ProdataData2, ProdataData);
+            xml = AddProData(xml, ProductDataStart, ProdataData);
+            xml = AddProData(xml, ProductDataEnd, ProdataData);
             if (!xml.Contains("Parentage"))
             {
                 xml = xml.Replace("<ProductType></ProductType>", "<ProductType><" + ProductType + "/></ProductType>");
@@ -489,20 +489,20 @@ namespace Imp_Amazon
                 // moved to the end of VariationData.
                 if (ProdataData != "Clothing")
                 {
-                    xml = AddProData(xml, ProType1, ProductType);
-                    xml = AddProData(xml, ProType2, ProductType);
+                    xml = AddProData(xml, ProductTypeStart, ProductType);
+                    xml = AddProData(xml, ProductTypeEnd, ProductType);
                 }
                 else
                 {
-                    xml = xml.Replace(ProType1, "").Replace(ProType2, "");
-                    string VariationTheme1 = "<VariationTheme>";
-                    string VariationTheme2 = "</VariationTheme>";
+                    xml = xml.Replace(ProductTypeStart, "").Replace(ProductTypeEnd, "");
+                    string VariationThemeStart = "<VariationTheme>";
+                    string VariationThemeEnd = "</VariationTheme>";
                     Sy.String XmlText = xml;
-                    if (XmlText.ContainsAll(new string[] { VariationTheme1, VariationTheme2 }))
+                    if (XmlText.ContainsAll(new string[] { VariationThemeStart, VariationThemeEnd }))
                     {
-                        string VariationTheme = XmlText.Mid(VariationTheme1, VariationTheme2);
-                        xml = xml.Replace(VariationTheme1 + VariationTheme + VariationTheme2, "");
-                        xml = xml.Replace("</VariationData>", VariationTheme1 + VariationTheme + VariationTheme2 + "</VariationData>");
+                        string VariationTheme = XmlText.Mid(VariationThemeStart, VariationThemeEnd);
+                        xml = xml.Replace(VariationThemeStart + VariationTheme + VariationThemeEnd, "");
+                        xml = xml.Replace("</VariationData>", VariationThemeStart + VariationTheme + VariationThemeEnd + "</VariationData>");
                     }
                 }
 
@@ -516,16 +516,16 @@ namespace Imp_Amazon
                     string Message = "<Message>";
                     if (XmlText.Contains(Message))
                     {
-                        Sy.String[] MessageL = XmlText.Split(Message, StringSplitOptions.None);
+                        Sy.String[] Messages = XmlText.Split(Message, StringSplitOptions.None);
                         string Msg = "";
-                        foreach (Sy.String MessagePiece in MessageL)
+                        foreach (Sy.String MessagePiece in Messages)
                         {
                             Sy.String Piece = MessagePiece;
-                            string VariationTheme1 = "</VariationTheme>";
-                            string VariationTheme2 = "</VariationData>";
-                            if (Piece.ContainsAll(new string[] { VariationTheme1, VariationTheme2 }))
+                            string VariationThemeEnd = "</VariationTheme>";
+                            string VariationDataEnd = "</VariationData>";
+                            if (Piece.ContainsAll(new string[] { VariationThemeEnd, VariationDataEnd }))
                             {
-                                string VariationTheme = Piece.Mid(VariationTheme1, VariationTheme2);
+                                string VariationTheme = Piece.Mid(VariationThemeEnd, VariationDataEnd);
                                 if (!string.IsNullOrEmpty(VariationTheme.Trim()))
                                 {
                                     Piece = Piece.Replace(VariationTheme, "");
