@@ -966,12 +966,12 @@ namespace Imp_Amazon
                 UpMessage.Relationship = new Message.Cls_Relationship();
                 UpMessage.Relationship.ParentSKU = _ParentSku;
                 UpMessage.Relationship.Relation = new List<Relation>();
-                foreach (string csku in _ChildrenSku)
+                foreach (string childSku in _ChildrenSku)
                 {
-                    Relation re = new Relation();
-                    re.SKU = csku;
-                    re.Type = "Variation";
-                    UpMessage.Relationship.Relation.Add(re);
+                    Relation relation = new Relation();
+                    relation.SKU = childSku;
+                    relation.Type = "Variation";
+                    UpMessage.Relationship.Relation.Add(relation);
                 }
                 Envelope.Message.Add(UpMessage);
                 return Envelope;
