@@ -1020,11 +1020,11 @@ namespace Imp_Amazon
             }
             OP.Log("正在获取订单列表...");
             var Action = "ListOrders";
-            string Gethtml = MWS.Gethtml(OP, Action);
+            string OrdersReply = MWS.Gethtml(OP, Action);
             
             // An access-denied response is checked as a substring before parsing, so a blocked or
             // disabled account gets its own log message.
-            if (Gethtml.Contains("AccessDenied"))
+            if (OrdersReply.Contains("AccessDenied"))
             {
                 OP.Log("████帐号被封或者没开通！████");
                 return;
@@ -1033,7 +1033,7 @@ namespace Imp_Amazon
             List<ListOrdersResponse.Cls_ListOrdersResult.Cls_Orders.OrderItem> Order = new List<ListOrdersResponse.Cls_ListOrdersResult.Cls_Orders.OrderItem>();
             try
             {
-                using (StringReader stringReader = new StringReader(Gethtml))
+                using (StringReader stringReader = new StringReader(OrdersReply))
                 {
                     XmlSerializer xmlSerializer = new XmlSerializer(typeof(ListOrdersResponse));
                     ListOrder = xmlSerializer.Deserialize(stringReader) as ListOrdersResponse;
@@ -1100,11 +1100,11 @@ namespace Imp_Amazon
         private void GetOrdersByNextToToken(OrderParameter OP, string NextToToken, List<ListOrdersResponse.Cls_ListOrdersResult.Cls_Orders.OrderItem> AllOrder)
         {
             var Action = "ListOrdersByNextToken";
-            string GethtmlByNextTo = MWS.Gethtml(OP, Action, "", "", NextToToken, "", "");
+            string NextOrdersReply = MWS.Gethtml(OP, Action, "", "", NextToToken, "", "");
             ListOrdersResponseByNextToken ListOrdersByNextTo = new ListOrdersResponseByNextToken();
             try
             {
-                using (StringReader stringReader = new StringReader(GethtmlByNextTo))
+                using (StringReader stringReader = new StringReader(NextOrdersReply))
                 {
                     XmlSerializer xmlSerializer = new XmlSerializer(typeof(ListOrdersResponseByNextToken));
                     ListOrdersByNextTo = xmlSerializer.Deserialize(stringReader) as ListOrdersResponseByNextToken;
@@ -1131,11 +1131,11 @@ namespace Imp_Amazon
         private void GetOrderItemsByNextToToken(OrderParameter OP, string NextToToken, List<Cls_ListOrderItemsResponse.Cls_ListOrderItemsResult.Cls_OrderItems.OrderItemItem> AllOrderItems)
         {
             string Action = "ListOrderItemsByNextToken";
-            string itemsByNextTo = MWS.Gethtml(OP, Action, "", "", NextToToken, "", "");
+            string NextItemsReply = MWS.Gethtml(OP, Action, "", "", NextToToken, "", "");
             Cls_ListOrderItemsResponseByNextToken ListOrderItemsByNextTo = new Cls_ListOrderItemsResponseByNextToken();
             try
             {
-                using (StringReader stringReader = new StringReader(itemsByNextTo))
+                using (StringReader stringReader = new StringReader(NextItemsReply))
                 {
                     XmlSerializer xmlSerializer = new XmlSerializer(typeof(Cls_ListOrderItemsResponseByNextToken));
                     ListOrderItemsByNextTo = xmlSerializer.Deserialize(stringReader) as Cls_ListOrderItemsResponseByNextToken;
@@ -1165,12 +1165,12 @@ namespace Imp_Amazon
         public string GetOrderUrl(OrderParameter OP, string Asin)
         {
             var Action = "GetMatchingProduct";
-            Sy.String Gethtml = MWS.Gethtml(OP, Action, null, Asin, "", "", "");
+            Sy.String ProductReply = MWS.Gethtml(OP, Action, null, Asin, "", "", "");
             string _start = "<ns2:URL>";
             string _end = "</ns2:URL>";
-            if (Gethtml.Contains(_start) && Gethtml.Contains(_end))
+            if (ProductReply.Contains(_start) && ProductReply.Contains(_end))
             {
-                return Gethtml.Mid(_start, _end);
+                return ProductReply.Mid(_start, _end);
             }
             else
             {
@@ -1181,11 +1181,11 @@ namespace Imp_Amazon
         private Cls_ListOrderItemsResponse GetOrderItem(OrderParameter OP, string AmazonID)
         {
             var Action = "ListOrderItems";
-            string Gethtml = MWS.Gethtml(OP, Action, AmazonID);
+            string ItemsReply = MWS.Gethtml(OP, Action, AmazonID);
             Cls_ListOrderItemsResponse ListOrderItems = new Cls_ListOrderItemsResponse();
             try
             {
-                using (StringReader stringReader = new StringReader(Gethtml))
+                using (StringReader stringReader = new StringReader(ItemsReply))
                 {
                     XmlSerializer xmlSerializer = new XmlSerializer(typeof(Cls_ListOrderItemsResponse));
                     ListOrderItems = xmlSerializer.Deserialize(stringReader) as Cls_ListOrderItemsResponse;
@@ -1252,12 +1252,12 @@ namespace Imp_Amazon
             var Action = "GetOrder";
             DateTime Now = DateTime.Now;
             OrderParameter _OP = new OrderParameter(DP.Shop, Now, Now, false, null, null);
-            Sy.String Gethtml = MWS.Gethtml(_OP, Action, DP.AmazonOrderID);
+            Sy.String OrderReply = MWS.Gethtml(_OP, Action, DP.AmazonOrderID);
             string _start = "<OrderStatus>";
             string _end = "</OrderStatus>";
-            if (!string.IsNullOrEmpty(Gethtml) && Gethtml.Contains(_start) && Gethtml.Contains(_end))
+            if (!string.IsNullOrEmpty(OrderReply) && OrderReply.Contains(_start) && OrderReply.Contains(_end))
             {
-                return Gethtml.Mid(_start, _end);
+                return OrderReply.Mid(_start, _end);
             }
             else return string.Empty;
         }
