@@ -304,11 +304,11 @@ namespace Imp_Amazon
         /// <summary>
         /// 上传基本商品
         /// </summary> 
-        private Message UploadPro(UploadParameter Up, int i, string ProductData, string Parentag = "", IVaritantProduct AttrPro = null)
+        private Message UploadPro(UploadParameter Up, int messageNo, string ProductData, string Parentag = "", IVaritantProduct AttrPro = null)
         {
             Message UpMessage = new Message()
             {
-                MessageID = i.ToString(),
+                MessageID = messageNo.ToString(),
                 OperationType = "Update",
                 Product = new Message.Cls_Product()
             };
@@ -798,10 +798,10 @@ namespace Imp_Amazon
         /// 上传库存信息
         /// </summary>
         /// <returns></returns>
-        private Message GetInventoryMessage(UploadParameter Up, int i, IVaritantProduct AttrPro = null)
+        private Message GetInventoryMessage(UploadParameter Up, int messageNo, IVaritantProduct AttrPro = null)
         {
             Message UpMessage = new Message();
-            UpMessage.MessageID = i.ToString();
+            UpMessage.MessageID = messageNo.ToString();
             UpMessage.OperationType = "Update";
             UpMessage.Inventory = new Message.Cls_Inventory();
             if (AttrPro != null)
@@ -851,10 +851,10 @@ namespace Imp_Amazon
             return Envelope;
         }
 
-        private Message GetPriceMessage(UploadParameter Up, int i, IVaritantProduct AttrPro = null)
+        private Message GetPriceMessage(UploadParameter Up, int messageNo, IVaritantProduct AttrPro = null)
         {
             Message UpMessage = new Message();
-            UpMessage.MessageID = i.ToString();
+            UpMessage.MessageID = messageNo.ToString();
             UpMessage.Price = new Message.Cls_Price();
             if (AttrPro != null)
             {
