@@ -782,15 +782,13 @@ namespace Imp_Amazon
             {
                 foreach (IVaritantProduct child in Up.Product.Products)
                 {
-                    Message UpMessage = GetInventoryMessage(Up, i, AttrPro: child);
-                    Envelope.Message.Add(UpMessage);
+                    Envelope.Message.Add(GetInventoryMessage(Up, i, AttrPro: child));
                     i++;
                 }
             }
             else
             {
-                Message UpMessage = GetInventoryMessage(Up, i);
-                Envelope.Message.Add(UpMessage);
+                Envelope.Message.Add(GetInventoryMessage(Up, i));
             }
             return Envelope;
         }
@@ -838,15 +836,13 @@ namespace Imp_Amazon
             {
                 foreach (IVaritantProduct child in Up.Product.Products)
                 {
-                    Message UpMessage = GetPriceMessage(Up, i, AttrPro: child);
-                    Envelope.Message.Add(UpMessage);
+                    Envelope.Message.Add(GetPriceMessage(Up, i, AttrPro: child));
                     i++;
                 }
             }
             else
             {
-                Message UpMessage = GetPriceMessage(Up, i);
-                Envelope.Message.Add(UpMessage);
+                Envelope.Message.Add(GetPriceMessage(Up, i));
             }
             return Envelope;
         }
@@ -897,8 +893,7 @@ namespace Imp_Amazon
                             // Images are uploaded only for the children, not for the parent SKU.
                             foreach (string img in child.Images?.ConvertAll(img => img.URL).Take(10).ToList())
                             {
-                                Message UpMessage = GetPicMessage(Up, i, j, img, child);
-                                ProPic.Message.Add(UpMessage);
+                                ProPic.Message.Add(GetPicMessage(Up, i, j, img, child));
                                 i++;
                                 j++;
                             }
@@ -912,8 +907,7 @@ namespace Imp_Amazon
                     int j = 0;
                     (Up.Product.Images?.ConvertAll(img => img.URL).Take(10).ToList())?.All(img =>
                     {
-                        Message UpMessage = GetPicMessage(Up, i, j, img);
-                        ProPic.Message.Add(UpMessage);
+                        ProPic.Message.Add(GetPicMessage(Up, i, j, img));
                         i++;
                         j++;
                         return true;
