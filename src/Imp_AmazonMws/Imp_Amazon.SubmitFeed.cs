@@ -576,10 +576,10 @@ namespace Imp_Amazon
             var PostBytes = Sy.Text.Encoding.UTF8.GetBytes(PostAddresssb.ToString());
 
             //签名结果  SHA_64
-            var PostHex = Sign.ComputeHash(PostBytes);
+            var SignatureBytes = Sign.ComputeHash(PostBytes);
 
             //得到签名
-            SortList["Signature"] = Sy.Text.Encode.Base64_Encode(PostHex);
+            SortList["Signature"] = Sy.Text.Encode.Base64_Encode(SignatureBytes);
             //拼URl
             PostAddresssb.Length = 0;
             foreach (var pair in SortList)
