@@ -49,7 +49,6 @@ namespace Imp_Amazon
             {
                 UILog(String.Format("{0}当前列表页提取到{1}件商品", Task.Name, Num));
             };
-            Boolean IsBestDeal = false; 
 
             if (SyHtml.Contains(DivClass))
             {
