@@ -116,7 +116,7 @@ namespace Imp_Amazon
         /// </summary>
         public bool ConvertUrl(Sy.String targetUrl, ref string tempURL)
         {
-            tempURL = (string)targetUrl;
+            tempURL = targetUrl;
             return false;
         }
     }

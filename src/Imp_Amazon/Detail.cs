@@ -318,7 +318,7 @@ namespace Imp_Amazon
                 var Images = new List<string>();
                 foreach (Sy.String item in Gallery.Split("},{"))
                 {
-                    string img = item.Contains("\"hiRes\":\"") ? (string)item.Mid("\"hiRes\":\"", "\"") : (string)item.Mid("\"large\":\"", "\"");
+                    string img = item.Contains("\"hiRes\":\"") ? item.Mid("\"hiRes\":\"", "\"") : item.Mid("\"large\":\"", "\"");
                     if (img.Length > 0 && !Images.Contains(img)) Images.Add(img);
                 }
                 PageImages = Images;

@@ -81,7 +81,7 @@ namespace Imp_Amazon
 
                     // The title is the text of the first span whose class includes both markers.
                     if (item.ContainsAll(TitleText1, TitleText2))  
-                        Title = (String)item.SplitEx(TitleText1, 1).Mid(">", "<");
+                        Title = item.SplitEx(TitleText1, 1).Mid(">", "<");
 
 
                     if (SingletonSqlObject<Config>.Instance.ListPrice)
@@ -91,15 +91,15 @@ namespace Imp_Amazon
                         // Prefers the a-offscreen price; falls back to the a-color-base span only
                         // when it is absent.
                         if (item.Contains(PriceText1))
-                            CurrentPrice = (String)item.SplitEx(PriceText1, 1).Mid(">", "<");
+                            CurrentPrice = item.SplitEx(PriceText1, 1).Mid(">", "<");
                         else if (item.Contains(PriceText2))
-                            CurrentPrice = (String)item.SplitEx(PriceText2, 1).BeforeFirst("<");
+                            CurrentPrice = item.SplitEx(PriceText2, 1).BeforeFirst("<");
                     }
 
 
                     var TempText = "<span>";
                     if (item.Contains(TempText))
-                        Company = (String)item.Mid(TempText, "<");
+                        Company = item.Mid(TempText, "<");
 
                     Num++;
                     // Constructing the Detail is what records the product.
@@ -131,14 +131,14 @@ namespace Imp_Amazon
 
                     String TitleText = "data-rows=\"";
                     if (item.Contains(TitleText))
-                        Title = (String)item.SplitEx(TitleText, 1).Mid(">", "<").Trim();
+                        Title = item.SplitEx(TitleText, 1).Mid(">", "<").Trim();
 
 
                     if (SingletonSqlObject<Config>.Instance.ListPrice)
                     {
                         String PriceText1 = "p13n-sc-price";
                         if (item.Contains(PriceText1))
-                            CurrentPrice = (String)item.SplitEx(PriceText1, 1).Mid(">", "<");
+                            CurrentPrice = item.SplitEx(PriceText1, 1).Mid(">", "<");
                     }
 
                     new Detail(Task, Asin, CurrentPrice, Company, Title);
@@ -182,7 +182,7 @@ namespace Imp_Amazon
                             {
                                 Sy.String TempText = item.SplitEx(AsinText, 1);
                                 if (TempText.Contains("\""))
-                                    Asin = (String)TempText.SplitEx("\"", 0).Trim();
+                                    Asin = TempText.SplitEx("\"", 0).Trim();
                             }
 
                             // Asin stays NotFound unless a data-asin attribute is present; only an
@@ -195,7 +195,7 @@ namespace Imp_Amazon
                             {
                                 Sy.String TempText = item.SplitEx(TitleText1, 1);
                                 if (TempText.Contains(TitleText2))
-                                    Title = (String)TempText.SplitEx(TitleText2, 1).Trim();
+                                    Title = TempText.SplitEx(TitleText2, 1).Trim();
                                 // Keeps only the title attribute value, up to its closing quote.
                                 if (Title.Contains("\""))
                                     Title = Title.Split(new String[] { "\"" }, StringSplitOptions.None)[0].Trim();
@@ -237,7 +237,7 @@ namespace Imp_Amazon
                                 else if (item.Contains(PriceText2))
                                 {
                                     Sy.String TempText = item.Split(PriceText2)[1];
-                                    CurrentPrice = (String)TempText.Mid(">", "<");
+                                    CurrentPrice = TempText.Mid(">", "<");
                                 }
                             }
 
@@ -248,7 +248,7 @@ namespace Imp_Amazon
                             {
                                 Sy.String TempText = item.Split(CompanyText)[1];
                                 if (TempText.ContainsOne(new String[] { ">", "<" }))
-                                    Company = (String)TempText.Mid(">", "<");
+                                    Company = TempText.Mid(">", "<");
                             }
 
 
@@ -269,7 +269,7 @@ namespace Imp_Amazon
         public void DealListPage(Model_Task Task, string Html, string DomHtml, Action<string> UILog)
         {
             Mod_GlobalFunction.Nop(DomHtml , UILog);
-            DealListPage(Task, (Sy.String)Html,UILog);
+            DealListPage(Task, Html,UILog);
         }
         
         public Boolean DealListPage(Model_Task Task, Action<String> UILog, Action<String> Process, Object obj = null)
@@ -342,7 +342,7 @@ namespace Imp_Amazon
 
 
                     //处理Html
-                    this.DealListPage(Task, (Sy.String)TempHtml,UILog); 
+                    this.DealListPage(Task, TempHtml,UILog); 
 
                 }
 
@@ -366,7 +366,7 @@ namespace Imp_Amazon
             String Asin_Pos1 = "/dp/";
             var Asin_Pos2 = new String[] {"/", "?"};
             if (item.Contains(Asin_Pos1))
-                return (String)item.Mid(Asin_Pos1, Asin_Pos2);
+                return item.Mid(Asin_Pos1, Asin_Pos2);
             else
                 return null;
         }
