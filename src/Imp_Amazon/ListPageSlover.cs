@@ -38,10 +38,10 @@ namespace Imp_Amazon
         /// </summary>
         void DealListPage(Model_Task Task, Sy.String SyHtml, Action<string> UILog)
         {
-            const String Id1 = "id=\"s-results-list-atf\"";
-            const String Id2 = "id=\"centerBelowMinus\"";
-            const String DivClass = "s-result-list";
-            const String DivClass_2 = "zg-item-immersion";
+            const String ListStartId = "id=\"s-results-list-atf\"";
+            const String ListEndId = "id=\"centerBelowMinus\"";
+            const String SearchResultListClass = "s-result-list";
+            const String BestsellerGridClass = "zg-item-immersion";
 
             // Counts the products created on this page; the count is logged once, after the loop.
             Int32 Num = 0;
@@ -50,7 +50,7 @@ namespace Imp_Amazon
                 UILog(String.Format("{0}当前列表页提取到{1}件商品", Task.Name, Num));
             };
 
-            if (SyHtml.Contains(DivClass))
+            if (SyHtml.Contains(SearchResultListClass))
             {
                 String ItemSeparator = "s-result-item";
                 Sy.String[] Items = SyHtml.Split(ItemSeparator);
@@ -108,7 +108,7 @@ namespace Imp_Amazon
                 }
                 LogCount();
             }
-            else if (SyHtml.Contains(DivClass_2)) 
+            else if (SyHtml.Contains(BestsellerGridClass)) 
             {
                 String ItemSeparator = "zg-item-immersion";
                 Sy.String[] Items = SyHtml.Split(ItemSeparator);
@@ -147,15 +147,15 @@ namespace Imp_Amazon
                 }
                 LogCount();
             }
-            else if (SyHtml.Contains(Id1))
+            else if (SyHtml.Contains(ListStartId))
             {
                 // Keeps the text after the start marker; the end marker then trims it to the block
                 // in between.
-                SyHtml = SyHtml.SplitEx(Id1, 1);
+                SyHtml = SyHtml.SplitEx(ListStartId, 1);
 
-                if (SyHtml.Contains(Id2))
+                if (SyHtml.Contains(ListEndId))
                 {
-                    SyHtml = SyHtml.SplitEx(Id2, 0);
+                    SyHtml = SyHtml.SplitEx(ListEndId, 0);
 
                     String ItemSeparator = "<li id=";
                     if (SyHtml.Contains(ItemSeparator))
