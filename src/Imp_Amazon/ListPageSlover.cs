@@ -76,12 +76,12 @@ namespace Imp_Amazon
 
 
 
-                    String TitleText1 = "<span class=\"a-size"; 
-                    String TitleText2 = "a-text-normal";
+                    String TitleSpanStart = "<span class=\"a-size"; 
+                    String TitleSpanClass = "a-text-normal";
 
                     // The title is the text of the first span whose class includes both markers.
-                    if (item.ContainsAll(TitleText1, TitleText2))  
-                        Title = item.SplitEx(TitleText1, 1).Mid(">", "<");
+                    if (item.ContainsAll(TitleSpanStart, TitleSpanClass))  
+                        Title = item.SplitEx(TitleSpanStart, 1).Mid(">", "<");
 
 
                     if (SingletonSqlObject<Config>.Instance.ListPrice)
@@ -189,13 +189,13 @@ namespace Imp_Amazon
                             // empty value skips the entry here.
                             if (Asin.Length == 0) continue;
 
-                            String TitleText1 = "s-access-detail-page";
-                            String TitleText2 = "title=\"";
-                            if (item.Contains(TitleText1))
+                            String TitleLinkClass = "s-access-detail-page";
+                            String TitleAttr = "title=\"";
+                            if (item.Contains(TitleLinkClass))
                             {
-                                Sy.String TempText = item.SplitEx(TitleText1, 1);
-                                if (TempText.Contains(TitleText2))
-                                    Title = TempText.SplitEx(TitleText2, 1).Trim();
+                                Sy.String TempText = item.SplitEx(TitleLinkClass, 1);
+                                if (TempText.Contains(TitleAttr))
+                                    Title = TempText.SplitEx(TitleAttr, 1).Trim();
                                 // Keeps only the title attribute value, up to its closing quote.
                                 if (Title.Contains("\""))
                                     Title = Title.Split(new String[] { "\"" }, StringSplitOptions.None)[0].Trim();
