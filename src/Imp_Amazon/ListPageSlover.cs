@@ -97,9 +97,9 @@ namespace Imp_Amazon
                     }
 
 
-                    var TempText = "<span>";
-                    if (item.Contains(TempText))
-                        Company = item.Mid(TempText, "<");
+                    var CompanyText = "<span>";
+                    if (item.Contains(CompanyText))
+                        Company = item.Mid(CompanyText, "<");
 
                     Num++;
                     // Constructing the Detail is what records the product.
@@ -221,14 +221,14 @@ namespace Imp_Amazon
                                         if (TempText.ContainsOne(new String[] { "<sup", "<span" }))
                                         {
 
-                                            Sy.String[] TempArr = TempText.Split(new String[]
+                                            Sy.String[] PricePieces = TempText.Split(new String[]
                                             {
                                                "<sup","<span"
                                             }, StringSplitOptions.RemoveEmptyEntries);
                                             String Price = "";
-                                            for (Int32 j = 1; j <= TempArr.Length - 1; j++)
+                                            for (Int32 j = 1; j <= PricePieces.Length - 1; j++)
                                             {
-                                                Price += TempArr[j].Mid(">", "<");
+                                                Price += PricePieces[j].Mid(">", "<");
                                             }
                                             CurrentPrice =  Price ;
                                         }
@@ -335,14 +335,14 @@ namespace Imp_Amazon
                 else
                 {
                     //URL添加页码后GET
-                    var TempURL = Mod_Global.DealPageUrl(Task.IsUrl, Page, "page");
+                    var PageUrl = Mod_Global.DealPageUrl(Task.IsUrl, Page, "page");
                     // The page number is written into the "page" query parameter before fetching.
-                    String TempHtml = Mod_Fun.GetHtml(TempURL, UILog);
+                    String PageHtml = Mod_Fun.GetHtml(PageUrl, UILog);
 
 
 
                     //处理Html
-                    this.DealListPage(Task, TempHtml,UILog); 
+                    this.DealListPage(Task, PageHtml,UILog); 
 
                 }
 
