@@ -272,9 +272,9 @@ namespace Imp_Amazon
             DealListPage(Task, Html,UILog);
         }
         
-        public Boolean DealListPage(Model_Task Task, Action<String> UILog, Action<String> Process, Object obj = null)
+        public Boolean DealListPage(Model_Task Task, Action<String> UILog, Action<String> Process, Object lst = null)
         {
-            Mod_GlobalFunction.Nop(obj);
+            Mod_GlobalFunction.Nop(lst);
 
             // A seller-store URL needs both marketplaceID and seller parameters; such stores are
             // read through the product endpoint instead of HTML pages.
