@@ -353,11 +353,11 @@ namespace Imp_Amazon
                         if (First)
                             Now.Add(new VariantAttr(PID, new List<string> { value }, Attributes, PageImages, PriceValue));
                         else
-                            foreach (var va in Last)
+                            foreach (var variant in Last)
                             {
-                                var tem = va.Clone();
-                                tem.AddAttrValue(item, value);
-                                Now.Add(tem);
+                                var copy = variant.Clone();
+                                copy.AddAttrValue(item, value);
+                                Now.Add(copy);
                             }
                     }
                     Last = Now;
