@@ -44,18 +44,18 @@ namespace VELVERO
             /// Only the first entry of each list is exposed. A null or empty list gives an empty
             /// string, so a missing field never surfaces as null through the interface.
             /// </summary>
-            public string JudgeCount(List<string> list) => list == null || list.Count <= 0 ? string.Empty : list[ 0 ];
+            public string FirstOrEmpty(List<string> list) => list == null || list.Count <= 0 ? string.Empty : list[ 0 ];
 
             /// <summary>
             /// These explicit implementations let the interface return single strings while the
             /// JSON keeps its array shape.
             /// </summary>
-            string IFitmentData.ICls_data.Trim => JudgeCount( Trim );
-            string IFitmentData.ICls_data.Engine => JudgeCount( Engine );
-            string IFitmentData.ICls_data.FitmentComments => JudgeCount( FitmentComments );
-            string IFitmentData.ICls_data.Model => JudgeCount( Model );
-            string IFitmentData.ICls_data.Year => JudgeCount( Year );
-            string IFitmentData.ICls_data.Make => JudgeCount( Make );
+            string IFitmentData.ICls_data.Trim => FirstOrEmpty( Trim );
+            string IFitmentData.ICls_data.Engine => FirstOrEmpty( Engine );
+            string IFitmentData.ICls_data.FitmentComments => FirstOrEmpty( FitmentComments );
+            string IFitmentData.ICls_data.Model => FirstOrEmpty( Model );
+            string IFitmentData.ICls_data.Year => FirstOrEmpty( Year );
+            string IFitmentData.ICls_data.Make => FirstOrEmpty( Make );
         }
 
         public bool NoCompatibilityBySpec { get; set; }
