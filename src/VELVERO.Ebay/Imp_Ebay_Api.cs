@@ -50,10 +50,10 @@ namespace VELVERO
                     // "CallBack({...});" becomes "{...}".
                     json = json.Mid( prefix , suffix );
                     // A null from DeserializeSafety is treated the same as a failed lookup.
-                    Cls_FitmentData rtn = Cls_FitmentData.DeserializeSafety( ( string )json );
+                    Cls_FitmentData data = Cls_FitmentData.DeserializeSafety( ( string )json );
                     // The match is case-sensitive and exact. An error body such as Status Id 1000
                     // "ERROR", or a body without Status, falls through to null.
-                    if( rtn != null && rtn.Status?.Name == "SUCCESS" ) return rtn;
+                    if( data != null && data.Status?.Name == "SUCCESS" ) return data;
                 }
             }
 
