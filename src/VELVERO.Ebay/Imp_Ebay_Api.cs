@@ -50,7 +50,7 @@ namespace VELVERO
                     // "CallBack({...});" becomes "{...}".
                     json = json.Mid( prefix , suffix );
                     // A null from DeserializeSafety is treated the same as a failed lookup.
-                    Cls_FitmentData data = Cls_FitmentData.DeserializeSafety( ( string )json );
+                    Cls_FitmentData data = Cls_FitmentData.DeserializeSafety( json );
                     // The match is case-sensitive and exact. An error body such as Status Id 1000
                     // "ERROR", or a body without Status, falls through to null.
                     if( data != null && data.Status?.Name == "SUCCESS" ) return data;
