@@ -91,16 +91,16 @@ namespace VELVERO
 
                     if (_Keys.Count > 0)
                     {
-                        string _Temp = "";
+                        string _Str_Value = "";
 
-                        // Every matching key overwrites _Temp, so the value of the last match in
-                        // dictionary order wins.
+                        // Every matching key overwrites _Str_Value, so the value of the last match
+                        // in dictionary order wins.
                         foreach (string item in _Keys)
                         {
-                            _Temp = Description[item];
+                            _Str_Value = Description[item];
                         }
 
-                        _Str_CategoryDetail = _Temp;
+                        _Str_CategoryDetail = _Str_Value;
                     }
                     else
                     {
