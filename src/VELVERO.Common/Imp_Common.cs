@@ -24,9 +24,9 @@ namespace VELVERO
         */
         public List<string> GetKeywordsFromHtmlPage(string _HtmlPage)
         {
-            Sy.String _Str_HtmlPage = (Sy.String)_HtmlPage;
+            Sy.String _Str_HtmlPage = _HtmlPage;
 
-            if (!string.IsNullOrEmpty((string)_Str_HtmlPage))
+            if (!string.IsNullOrEmpty(_Str_HtmlPage))
             {
                 // Only these two casings are matched; "<HEAD>" fails.
                 string[] _Array_Head = new string[] { "<head>", "<Head>" };
@@ -50,7 +50,7 @@ namespace VELVERO
                // Takes the text after the first "keywords" marker and keeps what lies between its
                // first and second double quotes, i.e. the content attribute value; other
                // attributes before content would break this.
-               string _Str_Keywords= (string)_Str_Head.SplitEx(_Array_Keywords, 1, StringSplitOptions.None).Split(new char[] { '"' }).ElementAtOrDefault(1);
+               string _Str_Keywords= _Str_Head.SplitEx(_Array_Keywords, 1, StringSplitOptions.None).Split(new char[] { '"' }).ElementAtOrDefault(1);
 
                //如果Keywords正好也为空
                if (string.IsNullOrEmpty(_Str_Keywords))
